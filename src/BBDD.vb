@@ -1,0 +1,117 @@
+Imports System.Data.Odbc
+Imports MySqlConnector
+''' <summary>
+''' Wraps a single MySqlConnection; every command built here shares it and joins whatever
+''' transaction is held in myTrans.
+''' </summary>
+Public Class BBDD
+    'Property
+    Public conexion As MySqlConnection
+    Public conectionString As String
+    Public entorno As Entorno_form = New Entorno_form()
+    Public myTrans As MySqlTransaction
+    Dim tool As Tools = New Tools()
+    Dim err As ControlErrores = New ControlErrores()
+    Dim db As String
+
+    Sub New()
+        conexion = New MySqlConnection
+        ' Entorno_form.entorno picks the server port and the schema name that ultimo_id looks up;
+        ' 0 gives "intranet", any other value gives "Preproduccion".
+        If Entorno_form.entorno = 0 Then
+            conexion.ConnectionString = "server=203.0.113.10;port=23306;user id=<db_user>;" +
+            "password=<db_password>;database=intranet;SslMode=none;Allow User Variables=True;UseCompression=True;"
+            db = "intranet"
+        Else
+            conexion.ConnectionString = "server=203.0.113.10;port=43306;user id=<db_user>;" +
+            "password=<db_password>;database=intranet;SslMode=none;Allow User Variables=True;UseCompression=True;"
+            db = "Preproduccion"
+        End If
+        conectionString = conexion.ConnectionString
+    End Sub
+
+    'Traer datos
+    Public Function consulta(sentenciaSql As String) As MySqlDataReader
+        ' The caller owns the returned reader and must close it before running another command on
+        ' this connection, since a MySQL connection serves one open reader at a time.
+        Return montadorSentencia(sentenciaSql).ExecuteReader()
+    End Function
+
+    'Traer datos con parametros
+    Public Function consulta(sentenciaSql As String, parametros As Dictionary(Of String, Object)) As MySqlDataReader
+        Dim comando As MySqlCommand = montadorSentencia(sentenciaSql)
+        For Each p As KeyValuePair(Of String, Object) In parametros
+            comando.Parameters.AddWithValue(p.Key, p.Value)
+        Next
+        Return comando.ExecuteReader()
+    End Function
+
+    ' Insertar Actualizar
+    Public Function manipuladorDatos(sentenciaSql As String) As Integer
+        Return montadorSentencia(sentenciaSql).ExecuteNonQuery()
+    End Function
+
+    ' Montar y Preparar Sentecias.
+    Private Function montadorSentencia(sentenciaSql As String) As MySqlCommand
+        Dim comando As New MySqlCommand
+        comando.CommandText = sentenciaSql
+        comando.CommandType = CommandType.Text
+        comando.Connection = Me.conexion
+        ' Commands run inside myTrans whenever it has been set; when it is Nothing they run
+        ' outside any transaction.
+        comando.Transaction = Me.myTrans
+        ' A timeout of 0 means no limit, so a slow statement blocks the caller for as long as it
+        ' runs.
+        comando.CommandTimeout = 0
+        Return comando
+    End Function
+
+    'ultimo Id
+    Public Function ultimo_id(tabla As String) As Long
+        Dim rs As MySqlDataReader
+        Dim val As Long
+        Dim parametros As New Dictionary(Of String, Object)
+        parametros.Add("@db", db)
+        parametros.Add("@tabla", tabla)
+        rs = Me.consulta("select auto_increment from information_schema.tables where TABLE_SCHEMA=@db and TABLE_NAME=@tabla", parametros)
+        Do While rs.Read()
+            ' auto_increment is the next id the table will issue, so subtracting 1 gives the last
+            ' id issued, e.g. 101 gives 100. Only the first row is read, and with no row the
+            ' result stays 0.
+            val = (Long.Parse(CType(rs("auto_increment"), String)) - 1)
+            Exit Do
+        Loop
+        rs.Close()
+        Return val
+    End Function
+
+    ' Cerrar Sesion
+    Public Sub cerrarConexion()
+        If conexion.State = Data.ConnectionState.Open Then
+            conexion.Close()
+        End If
+    End Sub
+
+    ' Abrir Conexion
+    Public Sub abrirConexion()
+        conexion.Open()
+    End Sub
+
+    ' Verificadores de estado de conexiones
+    Public Function isOpen() As Boolean
+        ' When there is no internet the connection is closed and False is returned, so callers
+        ' that test isOpen will reopen it.
+        If tool.hayInternet Then
+            If conexion.State = Data.ConnectionState.Open Then
+                Return True
+            Else
+                Return False
+            End If
+        Else
+            conexion.Close()
+            Return False
+        End If
+    End Function
+
+
+End Class

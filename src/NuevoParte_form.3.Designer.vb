@@ -1,0 +1,50 @@
+Partial Class NuevoParte_form
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabPicaje As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage_datos As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage_multiple As System.Windows.Forms.TabPage
+    Friend WithEvents cancelar As System.Windows.Forms.Button
+    Friend WithEvents guardar As System.Windows.Forms.Button
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents notas As System.Windows.Forms.RichTextBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents cc As System.Windows.Forms.TextBox
+    Friend WithEvents retribucion As System.Windows.Forms.TextBox
+    Friend WithEvents new_subasunto As System.Windows.Forms.Button
+    Friend WithEvents ultimo_picaje_worker As System.ComponentModel.BackgroundWorker
+    Friend WithEvents lock_year As System.Windows.Forms.Button
+    Friend WithEvents lock_month As System.Windows.Forms.Button
+    Friend WithEvents lock_day As System.Windows.Forms.Button
+    Friend WithEvents h_normales As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_extras As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_permNoRet As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_permRet As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_sindicales As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_faltaInjust As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_altaPrev As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_medico As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_compensado As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_vacaciones As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_incapac As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_noct As System.Windows.Forms.NumericUpDown
+    Friend WithEvents h_festivos As System.Windows.Forms.NumericUpDown
+End Class

@@ -1,0 +1,4 @@
+Partial Class NuevoParte_form
+    Inherits System.Windows.Forms.Form
+
+End Class
