@@ -13,20 +13,19 @@ Public Class BBDD
     Dim tool As Tools = New Tools()
     Dim err As ControlErrores = New ControlErrores()
     Dim db As String
+    Public db_prod As String = My.Settings.db_prod
+    Public db_dev As String = My.Settings.db_dev
 
     Sub New()
         conexion = New MySqlConnection
-        ' Entorno_form.entorno picks the server port and the schema name that ultimo_id looks up;
-        ' 0 gives "intranet", any other value gives "Preproduccion".
+        ' Entorno_form.entorno picks the database, and ultimo_id looks up the schema it names;
+        ' 0 gives db_prod ("intranet"), any other value gives db_dev ("Preproduccion").
         If Entorno_form.entorno = 0 Then
-            conexion.ConnectionString = "server=203.0.113.10;port=23306;user id=<db_user>;" +
-            "password=<db_password>;database=intranet;SslMode=none;Allow User Variables=True;UseCompression=True;"
-            db = "intranet"
+            conexion.ConnectionString = db_prod
         Else
-            conexion.ConnectionString = "server=203.0.113.10;port=43306;user id=<db_user>;" +
-            "password=<db_password>;database=intranet;SslMode=none;Allow User Variables=True;UseCompression=True;"
-            db = "Preproduccion"
+            conexion.ConnectionString = db_dev
         End If
+        db = conexion.Database
         conectionString = conexion.ConnectionString
     End Sub
 

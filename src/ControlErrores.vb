@@ -8,7 +8,7 @@ Public Class ControlErrores
     ''' network check, no log and no queueing. Data is queued for retry only for "MySqlException",
     ''' and only when a reachability check fails or the code is 1205.
     ''' </summary>
-    Public Function getError(auth_id As String, usuario As String, tipoExcepcion As String, mensaje As String, zona As String, accion As String, data As ArrayList, ErrorCode As Integer) As String
+    Public Function getError(Optional auth_id As String = Nothing, Optional usuario As String = Nothing, Optional tipoExcepcion As String = Nothing, Optional mensaje As String = Nothing, Optional zona As String = Nothing, Optional accion As String = Nothing, Optional data As ArrayList = Nothing, Optional ErrorCode As Integer = 0) As String
         Dim textoError As String = ""
         Dim servidor As Boolean = False
         If (tipoExcepcion = "Incompleted-Auth") Then
@@ -17,8 +17,8 @@ Public Class ControlErrores
         Else
             Try
                 If (My.Computer.Network.IsAvailable) Then
-                    If (My.Computer.Network.Ping("8.8.8.8")) Then
-                        If (My.Computer.Network.Ping("203.0.113.10")) Then
+                    If (My.Computer.Network.Ping(My.Settings.host_internet)) Then
+                        If (My.Computer.Network.Ping(My.Settings.host_servidor)) Then
                             Select Case tipoExcepcion
                                 Case "SqlException", "MySqlException"
                                     textoError = "Error " & ErrorCode & " de BBDD (" & zona & "): " & mensaje

@@ -5,6 +5,10 @@ Public Class Entorno_form
     ''' Shared, so the choice outlives the dialog: 0 is production, 1 is pre-production.
     ''' </summary>
     Public Shared entorno As Integer = 0
+    Public Enum E_Entorno
+        Produccion = 0
+        Desarrollo = 1
+    End Enum
     Private Sub Entorno_form_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim Tools As New Tools
         Tools.CenterForm(Me, Me.ParentForm)

@@ -201,7 +201,7 @@ Public Class FichaEmpleado_form
             ' keeps one row per history entry, newest first.
             query &= " GROUP BY hc.id_historico_contrato ORDER BY hc.f_alta DESC"
 
-            Dim aString As String = conexion.conectionString()
+            Dim aString As String = conexion.conectionString
             Dim sqlDa As New MySqlDataAdapter
             Dim sqlBs As New BindingSource
             sqlDa = New MySqlDataAdapter(query, aString)

@@ -319,12 +319,4 @@ Partial Public Class GenerarInforme
         Next
     End Sub
 
-    ''' <summary>
-    ''' Escapes the value and wraps it in single quotes, so every id and date reaches the query as a
-    ''' quoted string literal.
-    ''' </summary>
-    Private Shared Function literalSql(valor As Object) As String
-        Return "'" & MySqlHelper.EscapeString(Convert.ToString(valor)) & "'"
-    End Function
-
 End Class

@@ -41,4 +41,45 @@ Partial Public Class GenerarInforme
         Me._auth_id = _auth_id
     End Sub
 
+    ''' <summary>
+    ''' Asks for the report's file name. Returns "" when ruta already holds that .xlsx, so the caller
+    ''' asks again; "-1" on cancel, an empty name or a name that can't be a file name; otherwise the name.
+    ''' </summary>
+    Private Function comprobarNombre(ruta As String, nombre As String, texto As String) As String
+        Dim nuevoNombre As String = Trim(InputBox(texto, "Guardar informe", nombre))
+        If nuevoNombre = "" OrElse nuevoNombre.IndexOfAny(System.IO.Path.GetInvalidFileNameChars()) >= 0 Then
+            Return "-1"
+        End If
+        If System.IO.File.Exists(ruta & "\" & nuevoNombre & ".xlsx") Then
+            Return ""
+        End If
+        Return nuevoNombre
+    End Function
+
+    ''' <summary>
+    ''' Says whether the book has a sheet of that name, as Excel compares them (ignoring case),
+    ''' without activating any sheet.
+    ''' </summary>
+    Function BuscarHoja(libro As Microsoft.Office.Interop.Excel.Workbook, nombre As String) As Boolean
+        For i As Integer = 1 To libro.Worksheets.Count
+            If String.Equals(libro.Worksheets(i).Name, nombre, StringComparison.OrdinalIgnoreCase) Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Gives a new sheet the style of the report headers (title in B1, centre in B3) and leaves it
+    ''' active.
+    ''' </summary>
+    Sub formato_hoja(libro As Microsoft.Office.Interop.Excel.Workbook, nombreHoja As String)
+        With libro.Worksheets(nombreHoja)
+            .Range("b1:b3").Font.Name = "SansSerif"
+            .Range("b1:b3").Font.Size = 12
+            .Range("b1:b3").Font.Bold = True
+            .Select()
+        End With
+    End Sub
+
 End Class

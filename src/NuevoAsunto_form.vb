@@ -19,7 +19,7 @@ Public Class NuevoAsunto_form
         Try
             tool.CenterForm(Me, Me.ParentForm)
 
-            Dim conn As New MySqlConnection("server=203.0.113.10;port=23306;user id=usuario_app;password=<DB_PASSWORD>;database=intranet;SslMode=none;Allow User Variables=True")
+            Dim conn As New MySqlConnection(New BBDD().conectionString)
             conn.Open()
 
             Dim strSQL As String

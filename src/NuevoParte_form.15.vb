@@ -260,9 +260,9 @@ Partial Public Class NuevoParte_form
                     Dim Connstr As String
 
                     If Entorno_form.entorno = Entorno_form.E_Entorno.Desarrollo Then
-                        Connstr = "server=203.0.113.10;port=23306;user id=intranet_user;password=<PASSWORD>;database=intranet;SslMode=none"
+                        Connstr = My.Settings.db_dev
                     Else
-                        Connstr = "server=203.0.113.10;port=63306;user id=root;password=<PASSWORD>;database=Preproduccion;SslMode=none"
+                        Connstr = My.Settings.db_prod
                     End If
 
                     Dim conn As MySqlConnector.MySqlConnection

@@ -1,5 +1,4 @@
 Imports MySqlConnector
-Imports System.Deployment
 Imports System.Threading
 
 Public Class Tools
@@ -118,8 +117,8 @@ Public Class Tools
     Public Function hayInternet() As Boolean
         Try
             If My.Computer.Network.IsAvailable Then
-                If My.Computer.Network.Ping("8.8.8.8") Then
-                    If My.Computer.Network.Ping("203.0.113.10") Then
+                If My.Computer.Network.Ping(My.Settings.host_internet) Then
+                    If My.Computer.Network.Ping(My.Settings.host_servidor) Then
                         Return True
                     End If
                 End If
@@ -213,9 +212,9 @@ Public Class Tools
         If hayInternet() Then
             Dim dbConn As New MySqlConnection
             If Entorno_form.entorno = 0 Then
-                dbConn.ConnectionString = "server=203.0.113.10;port=23306;user id=app_user;password=<PASSWORD_PRODUCCION>;database=intranet;SslMode=none"
+                dbConn.ConnectionString = My.Settings.db_prod
             Else
-                dbConn.ConnectionString = "server=203.0.113.10;port=63306;user id=root;password=<PASSWORD_PREPRODUCCION>;database=Preproduccion;SslMode=none"
+                dbConn.ConnectionString = My.Settings.db_dev
             End If
 
             Try

@@ -66,9 +66,9 @@ Public Class VentanaExportar
         PdfWriter.GetInstance(doc, New System.IO.FileStream(rutaOsalida, System.IO.FileMode.Create))
         doc.Open()
         'Resumen Picajes
-        Dim fuenteTitulo As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.TIMES_ROMAN, 12, iTextSharp.text.Font.BOLDITALIC Or iTextSharp.text.Font.UNDERLINE, BaseColor.LIGHT_GRAY)
-        Dim fuenteSubtitulo As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.TIMES_ROMAN, 7, iTextSharp.text.Font.BOLD, BaseColor.BLACK)
-        Dim fuenteDatos As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.TIMES_ROMAN, 6, iTextSharp.text.Font.NORMAL, BaseColor.BLACK)
+        Dim fuenteTitulo As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 12, iTextSharp.text.Font.BOLDITALIC Or iTextSharp.text.Font.UNDERLINE, BaseColor.LightGray)
+        Dim fuenteSubtitulo As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 7, iTextSharp.text.Font.BOLD, BaseColor.BLACK)
+        Dim fuenteDatos As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 6, iTextSharp.text.Font.NORMAL, BaseColor.BLACK)
 
 
         Dim frase As Phrase = New Phrase()

@@ -43,6 +43,46 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("server=127.0.0.1;port=23306;user id=app;password=apppw;database=intranet;SslMode=none;Allow User Variables=True;UseCompression=True;")>  _
+        Public ReadOnly Property db_prod() As String
+            Get
+                Return CType(Me("db_prod"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("server=127.0.0.1;port=23306;user id=app;password=apppw;database=Preproduccion;SslMode=none;Allow User Variables=True;UseCompression=True;")>  _
+        Public ReadOnly Property db_dev() As String
+            Get
+                Return CType(Me("db_dev"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("127.0.0.1")>  _
+        Public ReadOnly Property host_internet() As String
+            Get
+                Return CType(Me("host_internet"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("127.0.0.1")>  _
+        Public ReadOnly Property host_servidor() As String
+            Get
+                Return CType(Me("host_servidor"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("127.0.0.1")>  _
+        Public ReadOnly Property servidor_ldap() As String
+            Get
+                Return CType(Me("servidor_ldap"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
