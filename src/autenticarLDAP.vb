@@ -35,7 +35,7 @@ Public Class autenticarLDAP
 		Try
 			Dim BBDD As New BBDD
 			If Not BBDD.isOpen Then BBDD.abrirConexion()
-			Dim nativeObject As Object = entry.NativeObject
+			entry.RefreshCache()
 			validado = True
 			Dim emailConsulta As String = (emailUser & "@" & _domainEmail).Replace("\", "\\").Replace("'", "''")
 			Dim obtenerIdEmpleado As MySqlDataReader = BBDD.consulta("SELECT cod_empleado, IFNULL(is_activo_doraemon, 0) AS is_activo_doraemon FROM empleados WHERE email = '" & emailConsulta & "'")

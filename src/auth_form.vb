@@ -1,8 +1,10 @@
 Imports System.ComponentModel
 Public Class auth_form
     Dim frml = New ventanaLoad
+    ' Holds the Tools whose timer replays the queued saves, so the timer lives as long as the session.
+    Dim t As Tools
     Private Sub btn_autenticar_Click(sender As Object, e As EventArgs) Handles btn_autenticar.Click
-        Dim t As Tools = New Tools
+        t = New Tools
         Dim e_c As ControlErrores = New ControlErrores
 
         t.CenterForm(Me, Me.ParentForm)
@@ -11,7 +13,7 @@ Public Class auth_form
         If Not email.Text = Nothing And Not password.Text = Nothing Then
 
             Dim auth As autenticarLDAP = New autenticarLDAP
-            If (auth.autenticarUsuarioLDAP("LDAP://", "mail.company.example", email.Text, password.Text)) Then
+            If (auth.autenticarUsuarioLDAP("LDAP://", My.Settings.servidor_ldap, email.Text, password.Text)) Then
                 t.cargarTempo()
                 Dim Inicio_form As Inicio_form = New Inicio_form()
 

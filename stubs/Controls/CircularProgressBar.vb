@@ -79,16 +79,23 @@ Namespace CircularProgressBar
         End Sub
 
         Protected Overrides Sub OnPaintBackground(e As PaintEventArgs)
-            If BackColor = Color.Transparent AndAlso Parent IsNot Nothing Then
-                e.Graphics.Clear(Parent.BackColor)
+            ClearBackground(e.Graphics)
+        End Sub
+
+        ' A transparent bar shows its parent's colour.
+        Private Sub ClearBackground(g As Graphics)
+            If BackColor.A < 255 AndAlso Parent IsNot Nothing Then
+                g.Clear(Parent.BackColor)
             Else
-                e.Graphics.Clear(BackColor)
+                g.Clear(BackColor)
             End If
         End Sub
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             Dim g As Graphics = e.Graphics
             paintedValue = Value
+            ' Mono's ProgressBar draws its own bar before OnPaint; it is painted over here.
+            ClearBackground(g)
             g.SmoothingMode = SmoothingMode.AntiAlias
 
             ' The ring is the largest centred square, less the pen half-width.

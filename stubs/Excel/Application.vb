@@ -1,5 +1,5 @@
-' Stand-in for Microsoft.Office.Interop.Excel: the Application object.
-' There is no Excel process; workbooks live in memory and are written as real .xlsx files through ClosedXML.
+' Stand-in for Microsoft.Office.Interop.Excel, backed by ClosedXML: the Application object.
+' No Excel process runs; workbooks live in memory and are written as real .xlsx files through ClosedXML.
 
 Namespace Microsoft.Office.Interop.Excel
 

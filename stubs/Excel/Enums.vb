@@ -1,5 +1,5 @@
-' Stand-in for Microsoft.Office.Interop.Excel: the enumerations the program names, with Excel's own values.
-' The library writes real .xlsx files through ClosedXML.
+' Stand-in for Microsoft.Office.Interop.Excel, backed by ClosedXML: the enumerations the program names,
+' with Excel's own values. The library writes real .xlsx files through ClosedXML.
 
 Namespace Microsoft.Office.Interop.Excel
 

@@ -1,4 +1,5 @@
-' Stand-in for Microsoft.Office.Interop.Excel: the font of a range (Bold, Name, Size), kept in the ClosedXML style.
+' Stand-in for Microsoft.Office.Interop.Excel, backed by ClosedXML: the font of a range (Bold, Name, Size).
+' It sets the ClosedXML style, which is written to the .xlsx file.
 
 Namespace Microsoft.Office.Interop.Excel
 

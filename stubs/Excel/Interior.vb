@@ -1,4 +1,5 @@
-' Stand-in for Microsoft.Office.Interop.Excel: the fill of a range, kept in the ClosedXML style.
+' Stand-in for Microsoft.Office.Interop.Excel, backed by ClosedXML: the fill colour of a range.
+' It sets the ClosedXML style, which is written to the .xlsx file.
 
 Imports ClosedXML.Excel
 

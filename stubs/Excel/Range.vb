@@ -1,5 +1,5 @@
-' Stand-in for Microsoft.Office.Interop.Excel: a range of cells.
-' A Range is a rectangle on a worksheet; values and formats go to the ClosedXML cells and end up in the .xlsx.
+' Stand-in for Microsoft.Office.Interop.Excel, backed by ClosedXML: a range of cells.
+' A Range is a rectangle on a worksheet; values and formats go to the ClosedXML cells and end up in the .xlsx file.
 
 Imports System.Globalization
 Imports ClosedXML.Excel
@@ -143,7 +143,8 @@ Namespace Microsoft.Office.Interop.Excel
                         Owner.Sheet.Cell(FirstRow + i, FirstColumn + j).Value = ToCellValue(data.GetValue(row0 + i, column0 + j))
                     Next
                 Next
-                ' Cells of the range that the array does not reach are left empty, as Excel does (#N/A aside).
+                ' Cells the array does not reach are left as they were (Excel would write #N/A there;
+                ' the program never passes an array smaller than its range).
             End Set
         End Property
 
@@ -166,20 +167,14 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public Property Formula As Object
-            Get
-                If TopLeft.HasFormula Then Return "=" & TopLeft.FormulaA1
-                Return Text
-            End Get
+        ' An A1 formula such as "=SUM(C6:C10)".
+        Public WriteOnly Property Formula As Object
             Set(value As Object)
                 Area.FormulaA1 = CStr(value)
             End Set
         End Property
 
-        Public Property NumberFormat As Object
-            Get
-                Return Style.NumberFormat.Format
-            End Get
+        Public WriteOnly Property NumberFormat As Object
             Set(value As Object)
                 Style.NumberFormat.Format = CStr(value)
             End Set
@@ -320,9 +315,13 @@ Namespace Microsoft.Office.Interop.Excel
             source.Area.CopyTo(TopLeft)
         End Sub
 
-        ' Clears values and formats.
+        ' Clears values, formats and merges; whole columns lose their column format too.
         Public Sub Clear()
-            Area.Clear(XLClearOptions.All)
+            If WholeColumns Then
+                Owner.Sheet.Columns(FirstColumn, LastColumn).Clear(XLClearOptions.All)
+            Else
+                Area.Clear(XLClearOptions.All)
+            End If
         End Sub
 
         ' There is no selection to keep; the call is accepted.

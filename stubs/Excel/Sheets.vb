@@ -1,5 +1,5 @@
-' Stand-in for Microsoft.Office.Interop.Excel: the Worksheets/Sheets collection of a workbook.
-' Each ClosedXML worksheet is given one Worksheet object, so the same sheet always comes back as the same object.
+' Stand-in for Microsoft.Office.Interop.Excel, backed by ClosedXML: the Worksheets/Sheets collection of a workbook.
+' Each ClosedXML worksheet gets one Worksheet object, so the same sheet always comes back as the same object.
 
 Imports ClosedXML.Excel
 

@@ -1,4 +1,4 @@
-' Stand-in for Microsoft.Office.Interop.Excel: a workbook.
+' Stand-in for Microsoft.Office.Interop.Excel, backed by ClosedXML: a workbook.
 ' It wraps a ClosedXML XLWorkbook; SaveAs writes a real .xlsx file.
 
 Imports System.IO
@@ -52,7 +52,8 @@ Namespace Microsoft.Office.Interop.Excel
                 Active.Sheet.TabSelected = True
                 Active.Sheet.TabActive = True
             End If
-            Book.SaveAs(LocalPath(CStr(Filename)))
+            ' Formula results are stored too, as Excel stores them.
+            Book.SaveAs(LocalPath(CStr(Filename)), New SaveOptions With {.EvaluateFormulasBeforeSaving = True})
         End Sub
 
         ' Closes without saving (the program always sets DisplayAlerts = False first).

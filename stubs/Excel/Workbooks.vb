@@ -1,5 +1,5 @@
-' Stand-in for Microsoft.Office.Interop.Excel: the Workbooks collection (Add and Open).
-' Workbooks are ClosedXML workbooks, so Open reads a real .xlsx file.
+' Stand-in for Microsoft.Office.Interop.Excel, backed by ClosedXML: the Workbooks collection (Add and Open).
+' Each workbook is a ClosedXML XLWorkbook, so Open reads and SaveAs writes real .xlsx files.
 
 Imports ClosedXML.Excel
 

@@ -1,5 +1,5 @@
-' Stand-in for Microsoft.Office.Interop.Excel: a worksheet.
-' It wraps a ClosedXML IXLWorksheet; cell references are resolved here and handed to Range objects.
+' Stand-in for Microsoft.Office.Interop.Excel, backed by ClosedXML: a worksheet.
+' It wraps a ClosedXML IXLWorksheet and turns cell references into Range objects.
 
 Imports System.Text.RegularExpressions
 Imports ClosedXML.Excel
@@ -33,15 +33,8 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        ' Takes an XlSheetVisibility value (or True/False).
-        Public Property Visible As Object
-            Get
-                Select Case Sheet.Visibility
-                    Case XLWorksheetVisibility.Hidden : Return XlSheetVisibility.xlSheetHidden
-                    Case XLWorksheetVisibility.VeryHidden : Return XlSheetVisibility.xlSheetVeryHidden
-                    Case Else : Return XlSheetVisibility.xlSheetVisible
-                End Select
-            End Get
+        ' Takes an XlSheetVisibility value.
+        Public WriteOnly Property Visible As Object
             Set(value As Object)
                 Select Case CInt(value)
                     Case XlSheetVisibility.xlSheetHidden : Sheet.Visibility = XLWorksheetVisibility.Hidden
