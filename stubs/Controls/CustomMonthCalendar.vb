@@ -4,7 +4,8 @@
 ' (in Manual mode the day is toggled into SelectionRanges; dragging extends the range), and only
 ' then MouseDown and, on release, MouseClick are raised. BoldedDates are drawn bold in
 ' ColorTable.DayTextBold. The arrows in the first row of headers scroll by ScrollChange months
-' within MinDate..MaxDate. The control sizes itself from CalendarDimensions and its fonts.
+' within MinDate..MaxDate. The control sizes itself from CalendarDimensions and its fonts, and
+' the months share its client area if the form scales it.
 
 Namespace CustomControls
 
@@ -26,6 +27,7 @@ Namespace CustomControls
     Public Class MonthCalendar
         Inherits Control
 
+        ' Natural width of a day cell.
         Private Const CellWidth As Integer = 20
         Private Const MonthPadding As Integer = 5
 
@@ -172,20 +174,31 @@ Namespace CustomControls
             Return headerFontValue.Height + 6
         End Function
 
-        Private Function RowHeight() As Integer
-            Return Font.Height + 2
-        End Function
-
-        Private Function MonthSize() As Size
-            ' Header, weekday names and six weeks.
-            Return New Size(7 * CellWidth + 2 * MonthPadding, HeaderHeight() + 7 * RowHeight() + MonthPadding)
+        ' The size of one month when the control has its natural size: header, weekday names
+        ' and six weeks.
+        Private Function NaturalMonthSize() As Size
+            Return New Size(7 * CellWidth + 2 * MonthPadding, HeaderHeight() + 7 * (Font.Height + 2) + MonthPadding)
         End Function
 
         Private Sub UpdateSize()
-            Dim m As Size = MonthSize()
+            Dim m As Size = NaturalMonthSize()
             Size = New Size(m.Width * calendarDimensionsValue.Width + 2, m.Height * calendarDimensionsValue.Height + 2)
             Invalidate()
         End Sub
+
+        ' The months share the client area (the form may have scaled the control).
+        Private Function MonthSize() As Size
+            Return New Size(Math.Max(1, (ClientSize.Width - 2) \ calendarDimensionsValue.Width),
+                            Math.Max(1, (ClientSize.Height - 2) \ calendarDimensionsValue.Height))
+        End Function
+
+        Private Function DayWidth() As Integer
+            Return Math.Max(1, (MonthSize().Width - 2 * MonthPadding) \ 7)
+        End Function
+
+        Private Function RowHeight() As Integer
+            Return Math.Max(1, (MonthSize().Height - HeaderHeight() - MonthPadding) \ 7)
+        End Function
 
         Private Function MonthBounds(index As Integer) As Rectangle
             Dim m As Size = MonthSize()
@@ -206,9 +219,9 @@ Namespace CustomControls
             Dim bounds As Rectangle = MonthBounds(index)
             Dim first As New Date(day.Year, day.Month, 1)
             Dim cell As Integer = (CInt(first.DayOfWeek) - CInt(FirstColumn()) + 7) Mod 7 + day.Day - 1
-            Return New Rectangle(bounds.X + MonthPadding + (cell Mod 7) * CellWidth,
+            Return New Rectangle(bounds.X + MonthPadding + (cell Mod 7) * DayWidth(),
                                  bounds.Y + HeaderHeight() + (1 + cell \ 7) * RowHeight(),
-                                 CellWidth, RowHeight())
+                                 DayWidth(), RowHeight())
         End Function
 
         Private Function DayAt(p As Point) As Date?
@@ -346,7 +359,7 @@ Namespace CustomControls
                     ' Weekday names.
                     For c As Integer = 0 To 6
                         Dim dow As DayOfWeek = CType((CInt(FirstColumn()) + c) Mod 7, DayOfWeek)
-                        Dim r As New Rectangle(bounds.X + MonthPadding + c * CellWidth, header.Bottom, CellWidth, RowHeight())
+                        Dim r As New Rectangle(bounds.X + MonthPadding + c * DayWidth(), header.Bottom, DayWidth(), RowHeight())
                         g.DrawString(names.GetShortestDayName(dow), Font, headerBrush, r, center)
                     Next
 
