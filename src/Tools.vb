@@ -169,6 +169,9 @@ Public Class Tools
         For Each frm In Application.OpenForms()
             If (frm.Name.Equals("ventanaLoad")) Then
                 Try
+                    ' The window opening on the other thread has disabled the loader with its own
+                    ' ShowDialog, and a disabled window ignores Close.
+                    frm.Enabled = True
                     frm.close()
                 Catch ex As Exception
                     Exit For
