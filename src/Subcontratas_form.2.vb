@@ -43,7 +43,7 @@ Partial Public Class Subcontratas_form
     Private todosPedidos_empleados As New List(Of String)
     Private pedidos_empleadosSelect As String = ""
 
-    Dim subcontratas As New Subcontratas(_id_empresa, CStr(_auth_id))
+    Dim subcontratas As Subcontratas
 
     Private todasEtts As New List(Of String)
     Private EttsSelect As String = ""
@@ -58,8 +58,9 @@ Partial Public Class Subcontratas_form
     Private ruta_archivos As String = ""
 
     ''' <summary>
-    ''' Every field initializer above, including the Subcontratas instance, runs before this body,
-    ''' so none of them can use the controls that InitializeComponent creates.
+    ''' Every field initializer above runs before this body, so none of them can use the controls
+    ''' that InitializeComponent creates. The Subcontratas instance is created on Load, once the
+    ''' opener has set _id_empresa and _auth_id.
     ''' </summary>
     Public Sub New()
         InitializeComponent()

@@ -2,10 +2,8 @@ Imports MySqlConnector
 Partial Public Class Subcontratas_form
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents dtg_pedidos_nobita As DataGridView
-
     Private Sub Subcontratas_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-
+        subcontratas = New Subcontratas(_id_empresa, CStr(_auth_id))
 
         ' The suggestion lists stay hidden until typing yields more than one match.
         lista_subcontratas.Hide()
@@ -34,7 +32,7 @@ Partial Public Class Subcontratas_form
         AddHandler cb_empresa.SelectedIndexChanged, AddressOf cb_empresa_SelectedIndexChanged
         pintar_documentos_ett()
 
-        formato_dtg(1, dtg_pedidos_nobita)
+        formato_dtg(1, dtg_pedidos_cybenor)
         ' If the user belongs to exactly one company, it is chosen for them. The handler is
         ' attached by now, so cb_empresa_SelectedIndexChanged runs for it.
         If tabla02.Rows.Count = 1 Then
@@ -82,7 +80,9 @@ Partial Public Class Subcontratas_form
         ' query above.
         sender.DisplayMember = "nombre"
         sender.ValueMember = "codigo"
-        ' The text is cleared so that no company looks chosen after binding.
+        ' No company is chosen after binding, and the text is cleared. Binding selects the first
+        ' row, and clearing the text alone leaves it selected under Mono.
+        sender.SelectedIndex = -1
         sender.ResetText()
 
         consulta.cerrarConexion()

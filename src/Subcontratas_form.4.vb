@@ -218,10 +218,10 @@ Partial Public Class Subcontratas_form
 
         ' Clearing the old columns before rebinding keeps columns from the previous table out of
         ' the grid.
-        dtg_pedidos_nobita.Columns.Clear()
+        dtg_pedidos_cybenor.Columns.Clear()
         Dim bindingSource = New BindingSource
         bindingSource.DataSource = todosPedidosAbiertos
-        dtg_pedidos_nobita.DataSource = bindingSource
+        dtg_pedidos_cybenor.DataSource = bindingSource
 
         ' Commissions are loaded only once a centre id is chosen. Keys missing from the result
         ' leave their box unchanged, and a database null shows as empty.
@@ -276,6 +276,7 @@ Partial Public Class Subcontratas_form
             ' passed to it.
             Dim id_subcontrata As String = subcontratas.id_proveedor_murano(centro_cotizacion.Text)
             subcontrata.Text = id_subcontrata
+            subcontrataSelect = subcontratas_ids(subcontrata.Text)("id_proveedor")
 
             ' Orders are limited to the company picked in the combo at this moment; changing it
             ' later does not reload them.
@@ -283,6 +284,10 @@ Partial Public Class Subcontratas_form
 
             todosPedidos = subcontratas.getPedidos(subcontrata.Text, id_empresa_solvirel)
             pedidos_ids = subcontratas.getIdsPedidos()
+
+            ' The documentation panel is repainted and shows what is stored for this ETT.
+            pintar_documentos_ett()
+            rellenar_documentos_ett()
         End If
     End Sub
 
@@ -343,10 +348,10 @@ Partial Public Class Subcontratas_form
         Dim _subcontrata As Subcontratas = New Subcontratas(_id_empresa, _auth_id)
         todosPedidosAbiertos = _subcontrata.getPedidosAbiertos(id_centro_cotizacion)
 
-        dtg_pedidos_nobita.Columns.Clear()
+        dtg_pedidos_cybenor.Columns.Clear()
         Dim bindingSource = New BindingSource
         bindingSource.DataSource = todosPedidosAbiertos
-        dtg_pedidos_nobita.DataSource = bindingSource
+        dtg_pedidos_cybenor.DataSource = bindingSource
     End Sub
     Private Sub elegirpedido()
         If Lista_pedido.SelectedIndex >= 0 Then

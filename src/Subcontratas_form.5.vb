@@ -122,7 +122,7 @@ WHERE t.id_submodulo = 32"
         Dim sql_docs As String
         sql_docs = "SELECT hd.* 
 FROM historico_documentacion_etts AS hd
-WHERE hd.CodigoProveedor = @proveedor AND hd.fecha_fin = (SELECT MAX(a.fecha_fin) FROM historico_documentacion_etts AS a WHERE a.tipo_fichero = hd.tipo_fichero)"
+WHERE hd.CodigoProveedor = @proveedor AND hd.fecha_fin = (SELECT MAX(a.fecha_fin) FROM historico_documentacion_etts AS a WHERE a.tipo_fichero = hd.tipo_fichero AND a.CodigoProveedor = hd.CodigoProveedor)"
 
         Dim adaptador As New MySqlDataAdapter(sql_docs, bd.conexion)
         adaptador.SelectCommand.Parameters.AddWithValue("@proveedor", subcontrataSelect)
@@ -139,9 +139,9 @@ WHERE hd.CodigoProveedor = @proveedor AND hd.fecha_fin = (SELECT MAX(a.fecha_fin
                     If casilla.Name.Contains(id_tipo_fichero) Then
                         casilla.Checked = True
                     End If
-                    If fila("fecha_fin") - 30 < Now Then
+                    If fila("fecha_fin").AddDays(-30) < Now Then
                         casilla.ForeColor = Color.Orange
-                    ElseIf fila("fecha_fin") - 10 < Now Then
+                    ElseIf fila("fecha_fin").AddDays(-10) < Now Then
                         casilla.ForeColor = Color.Red
                     Else
                         casilla.ForeColor = System.Drawing.SystemColors.Control
@@ -153,9 +153,9 @@ WHERE hd.CodigoProveedor = @proveedor AND hd.fecha_fin = (SELECT MAX(a.fecha_fin
                     If caja_texto.Name.Contains(id_tipo_fichero) Then
                         caja_texto.Text = fila("numero_documento")
                     End If
-                    If fila("fecha_fin") - 30 < Now Then
+                    If fila("fecha_fin").AddDays(-30) < Now Then
                         caja_texto.ForeColor = Color.Orange
-                    ElseIf fila("fecha_fin") - 10 < Now Then
+                    ElseIf fila("fecha_fin").AddDays(-10) < Now Then
                         caja_texto.ForeColor = Color.Red
                     Else
                         caja_texto.ForeColor = System.Drawing.SystemColors.Control
@@ -169,9 +169,9 @@ WHERE hd.CodigoProveedor = @proveedor AND hd.fecha_fin = (SELECT MAX(a.fecha_fin
                     ElseIf DateTimePicker.Name.Contains(id_tipo_fichero & "_DTP-fin_") Then
                         DateTimePicker.Value = (fila("fecha_fin"))
                     End If
-                    If fila("fecha_fin") - 30 < Now Then
+                    If fila("fecha_fin").AddDays(-30) < Now Then
                         DateTimePicker.ForeColor = Color.Orange
-                    ElseIf fila("fecha_fin") - 10 < Now Then
+                    ElseIf fila("fecha_fin").AddDays(-10) < Now Then
                         DateTimePicker.ForeColor = Color.Red
                     Else
                         DateTimePicker.ForeColor = System.Drawing.SystemColors.Control
@@ -235,7 +235,28 @@ WHERE hc.id_contrato_ett = " & condiciones_generales_id & " AND hc.F_fin IS NULL
     ''' id_tipo_fichero of its row.
     ''' </summary>
     Private Sub añadir_documento_ett(ByVal sender As Button, ByVal e As System.EventArgs)
+        If subcontrataSelect <> "" Then
+            Dim id_tipo_fichero As String = sender.Name.Split("_")(0)
+            Dim numero_documento As TextBox = Panel_Documentos_Ett.Controls(id_tipo_fichero & "_numero-documento_")
+            Dim DTP_inicio As DateTimePicker = Panel_Documentos_Ett.Controls(id_tipo_fichero & "_DTP-inicio_")
+            Dim DTP_fin As DateTimePicker = Panel_Documentos_Ett.Controls(id_tipo_fichero & "_DTP-fin_")
 
+            Dim bd As New BBDD
+            If bd.isOpen = False Then bd.abrirConexion()
+
+            Dim sql As String = "INSERT INTO historico_documentacion_etts (CodigoProveedor, tipo_fichero, numero_documento, fecha_inicio, fecha_fin) VALUES (@proveedor, @tipo_fichero, @numero, @fecha_inicio, @fecha_fin)"
+            Dim insercion As New MySqlCommand(sql, bd.conexion)
+            insercion.Parameters.AddWithValue("@proveedor", subcontrataSelect)
+            insercion.Parameters.AddWithValue("@tipo_fichero", id_tipo_fichero)
+            insercion.Parameters.AddWithValue("@numero", numero_documento.Text)
+            insercion.Parameters.AddWithValue("@fecha_inicio", DTP_inicio.Value.ToString("yyyy-MM-dd"))
+            insercion.Parameters.AddWithValue("@fecha_fin", DTP_fin.Value.ToString("yyyy-MM-dd"))
+            insercion.ExecuteNonQuery()
+
+            bd.cerrarConexion()
+
+            rellenar_documentos_ett()
+        End If
     End Sub
 
     ''' <summary>
@@ -248,12 +269,12 @@ WHERE hc.id_contrato_ett = " & condiciones_generales_id & " AND hc.F_fin IS NULL
         ' The start date is sent as yyyy-MM-dd text, the form MySQL reads as a DATE.
         Dim fecha_inicio As String = dtp_inicio_condiciones_ett.Value.ToString("yyyy-MM-dd")
 
-        Dim h_inc_Noct As Decimal = IIf(tb_incr_Nocturna.Text.Length = 0, "0.00", Decimal.Parse(tb_incr_Nocturna.Text).ToString.Replace(",", "."))
-        Dim h_inc_fest As Decimal = IIf(tb_incr_Festivo.Text.Length = 0, "0.00", Decimal.Parse(tb_incr_Festivo.Text).ToString.Replace(",", "."))
+        Dim h_inc_Noct As Decimal = If(tb_hora_hasta14.Text.Length = 0, 0D, Decimal.Parse(tb_hora_hasta14.Text))
+        Dim h_inc_fest As Decimal = If(tb_hora_mas14.Text.Length = 0, 0D, Decimal.Parse(tb_hora_mas14.Text))
 
-        Dim Porc_desp As Decimal = IIf(tb_porc_desplazamiento.Text.Length = 0, "0.00", Decimal.Parse(tb_porc_desplazamiento.Text).ToString.Replace(",", "."))
-        Dim Porc_dieta As Decimal = IIf(tb_porc_dieta.Text.Length = 0, "0.00", Decimal.Parse(tb_porc_dieta.Text).ToString.Replace(",", "."))
-        Dim Porc_incid As Decimal = IIf(tb_porc_incidencia.Text.Length = 0, "0.00", Decimal.Parse(tb_porc_incidencia.Text).ToString.Replace(",", "."))
+        Dim Porc_desp As Decimal = If(tb_porc_desplazamiento.Text.Length = 0, 0D, Decimal.Parse(tb_porc_desplazamiento.Text))
+        Dim Porc_dieta As Decimal = If(tb_porc_dieta.Text.Length = 0, 0D, Decimal.Parse(tb_porc_dieta.Text))
+        Dim Porc_incid As Decimal = If(tb_porc_incidencia.Text.Length = 0, 0D, Decimal.Parse(tb_porc_incidencia.Text))
 
         Dim bd As New BBDD
         If bd.isOpen = False Then bd.abrirConexion()
@@ -279,11 +300,12 @@ WHERE hc.id_centro_cotizacion = @centro AND hc.F_fin IS NULL"
 
         'insertamos los nuevo contratos
         sql = "INSERT INTO etts_historico_condiciones_ett_comision_ett (id_centro_cotizacion, Coste_Hora_Facturada_hasta14, Coste_Hora_Facturada_mas14, Porc_Ett_Desplazamiento, Porc_Ett_Dieta, Porc_Ett_Incidencia, 
-                            F_incio, cod_empl_creacion, Fh_creacion) VALUES (@centro, @h_inc_noct, @h_inc_fest, @porc_desp, 
+                            F_inicio, cod_empl_creacion, Fh_creacion) VALUES (@centro, @h_inc_noct, @h_inc_fest, @porc_desp, 
                             @porc_dieta, @porc_incid, @fecha_inicio, @usuario, Now())"
 
-        ' Parameters follow the INSERT column order: @h_inc_noct fills
-        ' Coste_Hora_Facturada_hasta14 and @h_inc_fest fills Coste_Hora_Facturada_mas14. F_fin is
+        ' Parameters follow the INSERT column order: @h_inc_noct (tb_hora_hasta14) fills
+        ' Coste_Hora_Facturada_hasta14 and @h_inc_fest (tb_hora_mas14) fills
+        ' Coste_Hora_Facturada_mas14, the boxes recuperar_datos_comision_ett fills back. F_fin is
         ' left out so the new row starts open.
         Dim insercion As New MySqlCommand(sql, bd.conexion)
         insercion.Parameters.AddWithValue("@centro", centro_cotizacion_id)
@@ -316,9 +338,9 @@ WHERE hc.id_centro_cotizacion = @centro AND hc.F_fin IS NULL"
         Dim cat_id As String = id_puestoSelect
         Dim fecha_inicio As String = dtp_inicio_condiciones_ett.Value.ToString("yyyy-MM-dd")
 
-        Dim h_normal As Decimal = IIf(tb_coste_h_normal.Text.Length = 0, "0.00", Decimal.Parse(tb_coste_h_normal.Text).ToString.Replace(",", "."))
-        Dim hasta14 As Decimal = IIf(tb_hora_hasta14.Text.Length = 0, "0.00", Decimal.Parse(tb_hora_hasta14.Text).ToString.Replace(",", "."))
-        Dim mas14 As Decimal = IIf(tb_hora_mas14.Text.Length = 0, "0.00", Decimal.Parse(tb_hora_mas14.Text).ToString.Replace(",", "."))
+        Dim h_normal As Decimal = If(tb_coste_h_normal.Text.Length = 0, 0D, Decimal.Parse(tb_coste_h_normal.Text))
+        Dim hasta14 As Decimal = If(tb_incr_Nocturna.Text.Length = 0, 0D, Decimal.Parse(tb_incr_Nocturna.Text))
+        Dim mas14 As Decimal = If(tb_incr_Festivo.Text.Length = 0, 0D, Decimal.Parse(tb_incr_Festivo.Text))
 
         Dim bd As New BBDD
         If bd.isOpen = False Then bd.abrirConexion()
@@ -345,10 +367,10 @@ WHERE hc.id_centro_cotizacion = @centro AND hc.id_puesto = @puesto AND hc.F_fin 
 
         'insertamos los nuevo contratos
         sql = "INSERT INTO etts_historico_condiciones_ett_por_categoria (id_centro_cotizacion, id_puesto, Precio_H_Normal, Porc_H_Nocturna, Porc_H_Festiva, 
-                            F_incio, cod_empl_creacion, Fh_creacion) VALUES (@centro, @puesto, @h_normal, @hasta14, @mas14, @fecha_inicio, @usuario, Now())"
+                            F_inicio, cod_empl_creacion, Fh_creacion) VALUES (@centro, @puesto, @h_normal, @hasta14, @mas14, @fecha_inicio, @usuario, Now())"
 
-        ' @hasta14 fills Porc_H_Nocturna and @mas14 fills Porc_H_Festiva, following the column
-        ' order of the INSERT.
+        ' @hasta14 (tb_incr_Nocturna) fills Porc_H_Nocturna and @mas14 (tb_incr_Festivo) fills
+        ' Porc_H_Festiva, following the column order of the INSERT.
         Dim insercion As New MySqlCommand(sql, bd.conexion)
         insercion.Parameters.AddWithValue("@centro", centro_cotizacion_id)
         insercion.Parameters.AddWithValue("@puesto", cat_id)
@@ -417,9 +439,10 @@ WHERE hc.id_centro_cotizacion = @centro AND hc.id_puesto = @puesto AND hc.F_fin 
 
             bd.cerrarConexion()
 
+            todosPedidosAbiertos = subcontratas.getPedidosAbiertos(centroscotizacionSelect)
             Dim origen_datos_pedidos As New BindingSource
             origen_datos_pedidos.DataSource = todosPedidosAbiertos
-            dtg_pedidos_nobita.DataSource = origen_datos_pedidos
+            dtg_pedidos_cybenor.DataSource = origen_datos_pedidos
 
         End If
     End Sub
