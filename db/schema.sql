@@ -328,7 +328,7 @@ CREATE TABLE IF NOT EXISTS tipos_ficheros (
 
 CREATE TABLE IF NOT EXISTS historico_documentacion_etts (
     id               INT(11)     NOT NULL AUTO_INCREMENT,
-    CodigoProveedor  VARCHAR(20) NOT NULL,
+    CodigoProveedor  VARCHAR(36) NOT NULL,
     tipo_fichero     INT(11)     NOT NULL,               -- -> tipos_ficheros.id_tipo_fichero
     numero_documento VARCHAR(50) NULL DEFAULT NULL,
     fecha_inicio     DATE        NULL DEFAULT NULL,
