@@ -188,6 +188,8 @@ Public Class configuracion_form
 
             If hubo_cambios Then
                 _parent.getAlertas()
+                ' getAlertas sets the default company again; the one chosen here is kept.
+                empresa_combo_SelectedIndexChanged(empresa_combo, Nothing)
             End If
 
             Me.Close()

@@ -1,0 +1,180 @@
+Imports System.Reflection
+
+Public Class ConfiguracionTests
+    Implements IDisposable
+
+    Public Sub New()
+        Ui.Empezar()
+        Datos.Cargar()
+        ' 900: employee whose contracts are listed; 901: user with only some permissions, companies 1 and 900;
+        ' 902: employee of company 900.
+        Datos.Ejecutar("INSERT IGNORE INTO empresas (id_empresa, empresa, cod_empresa) VALUES (900, 'Cfg Empresa 900', '900');
+            INSERT IGNORE INTO delegaciones (id_delegacion, delegacion, id_empresa) VALUES (900, 'Cfg Deleg 900', 1);
+            INSERT IGNORE INTO centros_cotizacion (id_centro_cotizacion, centro_cotizacion, cod_empresa) VALUES (900, 'Cfg Cotiz 900', '900');
+            INSERT IGNORE INTO contratos (cod_contrato, tipo_contrato, duracion, jornada) VALUES ('900', 'CONTRATO TEMPORAL', 'OBRA O SERVICIO', 'PARCIAL');
+            INSERT IGNORE INTO empleados (cod_empleado, cod_RRHH, nombre, apellidos, nombre_completo, is_activo_doraemon) VALUES
+                (900, '900', 'Zuriñe', 'Cfgtest Historico', 'CFGTEST HISTORICO, ZURIÑE', 1), (901, '901', 'Iker', 'Cfgtest Usuario', 'CFGTEST USUARIO, IKER', 1),
+                (902, '902', 'Nerea', 'Cfgtest Otra', 'CFGTEST OTRA, NEREA', 1);
+            INSERT IGNORE INTO historico_contratos (id_historico_contrato, cod_empleado, id_centro_cotizacion, id_contrato, f_alta, f_baja, porcentaje_jornada, d_i, categoria_gestoria) VALUES
+                (900, 900, 1, '900', '2018-01-01', '2018-01-10', 50, 'D', 'Peón'), (901, 900, 1, '100', '2019-01-01', NULL, 100, 'I', 'Oficial 1ª'),
+                (902, 902, 900, '100', '2019-01-01', NULL, 100, 'I', 'Peón');
+            INSERT IGNORE INTO contratos_centros_trabajo (id_contrato_centro_trabajo, id_historico_contrato, id_centro_trabajo, f_inicio, f_fin) VALUES
+                (900, 900, 1, '2018-01-01', '2018-01-10'), (901, 901, 2, '2019-01-01', NULL);
+            INSERT IGNORE INTO historico_contratos_condiciones (id_condicion, id_historico_contrato, num_condicion, f_ini_condicion, d_i, coste_hn, coste_hen, coste_hef) VALUES
+                (900, 901, 1, '2019-01-01', 'I', 10, 11, 12), (901, 901, 2, '2020-01-01', 'I', 20, 21, 22);
+            INSERT IGNORE INTO permission_user (permission_id, user_id) SELECT id, 901 FROM permissions WHERE slug IN ('_acceso_nobita', '_modificar_estado_alertas', 'a2', 'a4');
+            INSERT IGNORE INTO empleados_empresas_picajes (id, id_empleado, id_empresa, is_predeterminada) VALUES (900, 901, 1, 1), (901, 901, 900, 0);
+            INSERT IGNORE INTO relacion_empleado_delegacion (cod_empleado, id_delegacion) VALUES (901, 900);
+            INSERT IGNORE INTO asuntos (id_asunto, asunto, estado_asunto_libro, id_delegacion_libro_asuntos) VALUES (900, 'CF9000', 'Abierto', 900);
+            INSERT IGNORE INTO subasuntos (id_subasunto, id_asunto, subasunto, nombre_subasunto, id_delegacion) VALUES (900, 900, 0, 'Cfg mantenimiento', 900);
+            UPDATE asuntos SET mtto_nobita = 0 WHERE id_asunto = 900;
+            DELETE FROM empleados_estados_alertas_picajes WHERE id_empleado = 901;")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ' Windows on the workers' threads close later; the next test must not meet them.
+        For i As Integer = 1 To 10
+            Ui.CerrarTodo()
+            If Application.OpenForms.Count = 0 Then Exit For
+        Next
+    End Sub
+
+    Private Function Inicio(usuario As Long) As Inicio_form
+        Dim f As New Inicio_form With {._auth_id = usuario, ._idsModificar = New List(Of String)}
+        f.Show()
+        Ui.EsperarA(Function() GetType(Inicio_form).GetField("cargaCompletada", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+        Return f
+    End Function
+
+    ''' <summary>Clicks a button of Inicio_form that opens a window through its worker and the loader. Under Mono the
+    ''' loader's ShowDialog may throw "Collection was modified" if the worker's window enters Application.OpenForms at
+    ''' that moment; the window opens all the same.</summary>
+    Private Sub Abrir(b As Button)
+        Try
+            b.PerformClick()
+        Catch ex As InvalidOperationException When ex.Message.StartsWith("Collection was modified")
+        End Try
+    End Sub
+
+    ''' <summary>Runs a protected member (OnKeyDown, OnCellClick...) on the thread of the control, as its own events do.</summary>
+    Private Sub Llamar(c As Control, metodo As String, e As EventArgs)
+        c.Invoke(Sub() c.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e}))
+    End Sub
+
+    ''' <summary>Opens the help from a window (a key or link handler run on its thread) and returns the topic it shows.
+    ''' That thread waits without pumping until the help is filled: under Mono a text box scrolling on one thread
+    ''' can hang if another thread reads the X events meanwhile.</summary>
+    Private Function Ayuda(c As Control, metodo As String, e As EventArgs) As String
+        Dim v As VentanaAyuda = Nothing
+        c.Invoke(Sub()
+                     c.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+                     For i As Integer = 1 To 200
+                         Try
+                             v = Application.OpenForms.OfType(Of VentanaAyuda)().FirstOrDefault(Function(f) f.texto_informativo.ReadOnly)
+                         Catch ex As InvalidOperationException
+                         End Try
+                         If v IsNot Nothing Then Exit For
+                         Threading.Thread.Sleep(100)
+                     Next
+                 End Sub)
+        Dim tema As String = v.ventanas.SelectedNode.Text & "|" & v.texto_informativo.Text.Trim().Split(vbLf)(0).Trim()
+        ' FichaEmpleado_form and configuracion_form keep the help's thread in t: it ends before this thread pumps again.
+        Dim hilo As Threading.Thread = c.FindForm().GetType().GetField("t")?.GetValue(c.FindForm())
+        v.Invoke(Sub() v.Close())
+        hilo?.Join(10000)
+        Return tema
+    End Function
+
+    <Fact>
+    Public Sub Historico_contratos_busca_al_empleado_y_lista_sus_contratos_con_costes()
+        Dim ini As Inicio_form = Inicio(1)
+        Abrir(ini.ficha_empleado)
+        Dim ficha As FichaEmpleado_form = Ui.Esperar(Of FichaEmpleado_form)()
+        ficha.Invoke(Sub() ficha.empleados.Text = "historico cfgtest")
+        Ui.EsperarA(Function() ficha.grid_contratos.Rows.Count = 2)
+        Assert.Equal("(900) CFGTEST HISTORICO, ZURIÑE", ficha.empleados.Text)
+        Assert.Equal("900", ficha.cod_RRHH.Text)
+        Dim g As DataGridView = ficha.grid_contratos
+        Assert.Equal(21, g.Columns.Count)
+        Assert.Equal({"100", "Centro Vitoria (Solvirel-e)", "Contrato indefinido", "20"}, {g(0, 0).Value, g(3, 0).Value, g(9, 0).Value, CDec(g(18, 0).Value).ToString("0")})
+        Assert.Equal({"900", "Centro Bilbao (Solvirel-e)", "10", "Contrato temporal", "Obra o servicio"}, {g(0, 1).Value, g(3, 1).Value, g(8, 1).Value.ToString(), g(9, 1).Value, g(10, 1).Value})
+        Assert.Empty(Ui.Mensajes)
+    End Sub
+
+    <Fact>
+    Public Sub Historico_contratos_sin_verCostesHoras_no_muestra_costes()
+        Dim ini As Inicio_form = Inicio(901)
+        Abrir(ini.ficha_empleado)
+        Dim ficha As FichaEmpleado_form = Ui.Esperar(Of FichaEmpleado_form)()
+        ficha.Invoke(Sub() ficha.empleados.Text = "cfgtest zuri")
+        Ui.EsperarA(Function() ficha.grid_contratos.Rows.Count = 2)
+        Assert.Equal(18, ficha.grid_contratos.Columns.Count)
+        Assert.Equal("OC", ficha.grid_contratos.Columns(17).HeaderText)
+    End Sub
+
+    <Fact>
+    Public Sub Configuracion_cambia_mi_nivel_de_alerta_solo_entre_los_permitidos()
+        Dim ini As Inicio_form = Inicio(901)
+        Abrir(ini.configuracion)
+        Dim cfg As configuracion_form = Ui.Esperar(Of configuracion_form)()
+        Dim fila = Function(cod As String) cfg.grid_alertas.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(4).Value = cod)
+        Dim niveles = Function(cod As String) CType(CType(fila(cod).Cells(3), DataGridViewComboBoxCell).DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r(1).ToString())
+        Assert.Equal({"Bloquear", "Resaltar"}, niveles("A"))
+        Assert.Empty(niveles("B"))
+        cfg.Invoke(Sub()
+                       fila("A").Cells(3).Value = 4
+                       cfg.guardar_conf.PerformClick()
+                   End Sub)
+        Assert.Equal(4, Datos.Valor("SELECT id_estado_alerta FROM empleados_estados_alertas_picajes WHERE id_empleado = 901 AND id_alerta_picaje = 1 AND id_empleado_mod = 901"))
+        Assert.Equal("Bloquear", Inicio_form.miCnf("A")("estado_picaje"))
+        Assert.False(cfg.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub Configuracion_la_empresa_elegida_es_la_de_las_ventanas_que_se_abren_despues()
+        Dim ini As Inicio_form = Inicio(901)
+        Abrir(ini.configuracion)
+        Dim cfg As configuracion_form = Ui.Esperar(Of configuracion_form)()
+        Assert.Equal("Solvirel-e", cfg.empresa_combo.Text)
+        cfg.Invoke(Sub()
+                       cfg.empresa_combo.SelectedIndex = cfg.empresa_combo.FindStringExact("Cfg Empresa 900")
+                       ' Saving a new alert level as well reloads the configuration, which must keep the chosen company.
+                       cfg.grid_alertas.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(4).Value = "A").Cells(3).Value = 2
+                       cfg.guardar_conf.PerformClick()
+                   End Sub)
+        Ui.EsperarA(Function() Not ini.configuracion_worker.IsBusy)
+        Assert.Equal("900", ini.empresa_sel)
+        Abrir(ini.ficha_empleado)
+        Dim ficha As FichaEmpleado_form = Ui.Esperar(Of FichaEmpleado_form)()
+        ficha.Invoke(Sub() ficha.empleados.Text = "cfgtest")
+        Ui.EsperarA(Function() ficha.cod_RRHH.Text <> "")
+        Assert.Equal("(902) CFGTEST OTRA, NEREA", ficha.empleados.Text)
+    End Sub
+
+    <Fact>
+    Public Sub Configuracion_marca_un_asunto_de_mantenimiento()
+        Dim ini As Inicio_form = Inicio(901)
+        Abrir(ini.configuracion)
+        Dim cfg As configuracion_form = Ui.Esperar(Of configuracion_form)()
+        cfg.Invoke(Sub() cfg.TabControl1.SelectedIndex = 1)
+        Ui.EsperarA(Function() cfg.asuntos_mtto.Rows.Count > 0)
+        Dim fila As DataGridViewRow = cfg.asuntos_mtto.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(4).Value = 900)
+        Assert.Equal({"CF9000", "Abierto", "Cfg mantenimiento"}, {fila.Cells(1).Value, fila.Cells(2).Value, fila.Cells(3).Value})
+        Llamar(cfg.asuntos_mtto, "OnCellClick", New DataGridViewCellEventArgs(0, fila.Index))
+        Assert.Equal(1, Datos.Valor("SELECT mtto_nobita FROM asuntos WHERE id_asunto = 900"))
+    End Sub
+
+    <Fact>
+    Public Sub Ayuda_se_abre_en_el_tema_de_la_ventana_que_la_llama()
+        Dim ini As Inicio_form = Inicio(1)
+        Assert.Equal("B-Ventana inicio|Ventana inicio", Ayuda(ini, "OnKeyDown", New KeyEventArgs(Keys.F1)))
+        Abrir(ini.ficha_empleado)
+        Dim ficha As FichaEmpleado_form = Ui.Esperar(Of FichaEmpleado_form)()
+        Assert.Equal("I-Ventana histórico empleado|Ventana histórico empleado", Ayuda(ficha, "OnKeyDown", New KeyEventArgs(Keys.F1)))
+        ficha.Invoke(Sub() ficha.Close())
+        Ui.EsperarA(Function() Not ini.ficha_worker.IsBusy)
+        Abrir(ini.configuracion)
+        Dim cfg As configuracion_form = Ui.Esperar(Of configuracion_form)()
+        Assert.Equal("J-Ventana configuración de alertas|Ventana configuración de alertas", Ayuda(cfg.ayuda, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(cfg.ayuda.Links(0))))
+    End Sub
+End Class
