@@ -346,7 +346,7 @@ Partial Public Class GenerarInforme
                     ' extension added to the name given.
                     wbXl.SaveAs(directorio & "\" & nuevo_nombre & ".xlsx")
 
-                    System.Diagnostics.Process.Start(directorio)
+                    abrirCarpeta(directorio)
                     tool.log(_auth_id, "", "Info", "El informe " & nuevo_nombre & " se ha generado correctamente", "", True)
                     ' Alerts are turned off so closing the workbook does not prompt to save again.
                     appXL.DisplayAlerts = False

@@ -200,7 +200,7 @@ Partial Public Class GenerarInforme
 
                     libro.SaveAs(ruta & "\" & resultado & ".xlsx")
 
-                    Process.Start(ruta)
+                    abrirCarpeta(ruta)
 
                     tool.log(_auth_id, "", "Info", "El informe " & resultado & " se ha generado correctamente", "", True)
 

@@ -139,7 +139,7 @@ Partial Public Class GenerarInforme
                     objLibro.Worksheets("Hoja1").select()
                     objLibro.Worksheets("Hoja1").Range("a1").Select()
                     objLibro.SaveAs(documentPath & "\" & nombre & ".xlsx")
-                    Process.Start(documentPath)
+                    abrirCarpeta(documentPath)
                     tool.log(_auth_id, "", "Info", "El informe " & nombre & " se ha generado correctamente", "", True)
                     ' This stops Excel from showing a save prompt that would block Close.
                     objApp.DisplayAlerts = False

@@ -262,7 +262,7 @@ Partial Public Class GenerarInforme
                     libro.Worksheets(hoja_plantilla).Range("a1").Select()
                     libro.SaveAs(directorio & "\" & nombre & ".xlsx")
 
-                    Diagnostics.Process.Start(directorio)
+                    abrirCarpeta(directorio)
                     tool.log(_auth_id, "", "Info", "El informe " & nombre & " se ha generado correctamente", "", True)
 
                     appExcel.DisplayAlerts = False

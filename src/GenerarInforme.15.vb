@@ -65,8 +65,9 @@ Partial Public Class GenerarInforme
             ' Luego, usa esta hoja en lugar de ActiveSheet
             olibro.Worksheets(nombreAnt).Range(rangeParameter).Value2 = newArray
             olibro.Worksheets(nombreAnt).Range("C:C").NumberFormat = "YYYY-MM-DD"
-            olibro.Worksheets(nombreAnt).Range("AE:AE").NumberFormat = "YYYY-MM-DD"
-            olibro.Worksheets(nombreAnt).Range("AG:AG").NumberFormat = "YYYY-MM-DD"
+            ' The creation and modification dates (fh_creacion_picaje, fh_mod) are columns AI and AK.
+            olibro.Worksheets(nombreAnt).Range("AI:AI").NumberFormat = "YYYY-MM-DD"
+            olibro.Worksheets(nombreAnt).Range("AK:AK").NumberFormat = "YYYY-MM-DD"
 
             ' Primero, asegúrate de que la hoja de trabajo que estás manipulando es la que estás afectando
             olibro.Worksheets(nombreAnt).Range(rangeParameter).EntireColumn.AutoFit()

@@ -176,7 +176,7 @@ Partial Public Class GenerarInforme
 
                     xLibro.SaveAs(ruta & "\" & r & ".xlsx")
 
-                    Process.Start(ruta)
+                    abrirCarpeta(ruta)
 
                     tool.log(_auth_id, "", "Info", "El informe " & r & " se ha generado correctamente", "", True)
 

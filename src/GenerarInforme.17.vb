@@ -209,7 +209,7 @@ Partial Public Class GenerarInforme
                     libro.Worksheets("Hoja1").Range("a1").Select
 
                     libro.SaveAs(carpeta & "\" & nombreCorrecto & ".xlsx")
-                    Process.Start(carpeta)
+                    abrirCarpeta(carpeta)
                     tool.log(_auth_id, "", "Info", "El informe " & nombreCorrecto & " se ha generado correctamente", "", True)
                     'Cerramos todo, obligatoriamente se debe cerrar el excel, sino en segundo plano se queda el proceso corriendo 
                     'esto consume memoria y si generamos muchos informes podemos petar el sistema

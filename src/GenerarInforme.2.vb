@@ -616,7 +616,7 @@ ORDER BY " & _order_by.Replace("w.", "z.") & ";"
                         libro.Worksheets(_nombre_hoja).Range("a1").Select()
                         libro.SaveAs(directorio & "\" & _nombreFichero & ".xlsx")
 
-                        Process.Start(directorio)
+                        abrirCarpeta(directorio)
                         tool.log(Me._auth_id, "", "Info", "El informe " & _nombreFichero & " se ha generado correctamente", "", True)
                         ' Stops Excel from prompting on Close.
                         objExcel.DisplayAlerts = False

@@ -226,7 +226,7 @@ Partial Public Class GenerarInforme
                     libro.Worksheets(hoja_dafault).select()
                     libro.Worksheets(hoja_dafault).Range("a1").Select()
                     libro.SaveAs(urlInforme + "\" + nombre + ".xlsx")
-                    Process.Start(urlInforme)
+                    abrirCarpeta(urlInforme)
                     tool.log(_auth_id, "", "Info", "El informe " + nombre + " se ha generado correctamente", "", True)
 
                     olibro.DisplayAlerts = False

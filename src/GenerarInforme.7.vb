@@ -256,7 +256,7 @@ Partial Public Class GenerarInforme
                     ' result is the bare name; the extension is added here, in the folder checked
                     ' by comprobarNombre.
                     oLibro.SaveAs(pathGuardar & "\" & result & ".xlsx")
-                    Process.Start(pathGuardar)
+                    abrirCarpeta(pathGuardar)
 
                     tool.log(_auth_id, "", "Info", "El informe " & result & " se ha generado correctamente", "", True)
 

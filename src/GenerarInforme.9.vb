@@ -243,7 +243,7 @@ Partial Public Class GenerarInforme
                     oLibro.Worksheets(nombreHojaIncial).select()
                     oLibro.Worksheets(nombreHojaIncial).Range("a1").Select()
                     oLibro.SaveAs(ruta & "\" & test & ".xlsx")
-                    Process.Start(ruta)
+                    abrirCarpeta(ruta)
                     tool.log(_auth_id, "", "Info", "El informe " & test & " se ha generado correctamente", "", True)
                     ' Alerts are turned off so closing shows no Excel dialog.
                     app.DisplayAlerts = False

@@ -57,6 +57,17 @@ Partial Public Class GenerarInforme
     End Function
 
     ''' <summary>
+    ''' Opens the folder of a saved report. With no program to open folders (Mono without xdg-open)
+    ''' Process.Start throws Win32Exception; the report is saved by then, so that is ignored.
+    ''' </summary>
+    Private Sub abrirCarpeta(carpeta As String)
+        Try
+            Process.Start(carpeta)
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Says whether the book has a sheet of that name, as Excel compares them (ignoring case),
     ''' without activating any sheet.
     ''' </summary>
