@@ -32,13 +32,20 @@ Public Class ReformaCalendarioDetalles
             Me.GroupBox_horario.Enabled = False
             Me.GroupBox_alertas.Enabled = False
         Else
-            BackgroundWorker1.RunWorkerAsync()
+            ' Under Mono, controls changed from a worker thread, or from its completion (which Mono
+            ' runs on the first thread that showed a window), can hang in X, so all loads run here.
+            Call cargarCombos()
+            If _id_base > 0 Then
+                RemoveHandler combo_bases.SelectedIndexChanged, AddressOf combo_bases_SelectedIndexChanged
+                combo_bases.SelectedIndex = combo_bases.FindStringExact(_base_text)
+                AddHandler combo_bases.SelectedIndexChanged, AddressOf combo_bases_SelectedIndexChanged
+            End If
             Call getFesNacionales()
             If _id_base > 0 Then
                 Call getFesCentro()
                 Call getFesExtraJorn()
             End If
-            BackgroundWorker2.RunWorkerAsync()
+            Call getDatosCalendario()
         End If
 
         Me.BringToFront()
@@ -316,7 +323,7 @@ Public Class ReformaCalendarioDetalles
         Call cargarAlertasCalCentro()
     End Sub
 
-    Private Sub cargarHorario()
+    Private Sub cargarHorario(Optional porDefecto As Boolean = True)
         Dim conexion As New BBDD
         Me.grid_horario.DataSource = Nothing
         Me.grid_horario.Refresh()
@@ -379,7 +386,7 @@ Public Class ReformaCalendarioDetalles
             conexion.cerrarConexion()
 
             'Si no hay datos para cargar inserto el horario por defecto
-            If myTable.Rows.Count = 0 Then
+            If myTable.Rows.Count = 0 AndAlso porDefecto Then
                 'Insertar horario por defecto
                 Call cargarHorarioPorDef()
             End If
@@ -476,6 +483,19 @@ Public Class ReformaCalendarioDetalles
         Catch ex As Exception
             MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Insertar horario por defecto.", Nothing, Nothing, 0), MsgBoxStyle.Critical)
         End Try
+    End Sub
+
+    ' ventanaVerAlertasCalendario: the same checks written into its grid, on this window unshown
+    ' and without inserting the default timetable.
+    Friend Sub cargarAlertas(grid As DataGridView)
+        grid_alertas = grid
+        Call getFesNacionales()
+        If _id_base > 0 Then
+            Call getFesCentro()
+            Call getFesExtraJorn()
+        End If
+        Call cargarHorario(False)
+        Call cargarAlertasCalCentro()
     End Sub
 
     Private Sub cargarAlertasCalCentro()
@@ -692,7 +712,7 @@ Public Class ReformaCalendarioDetalles
         Dim resp As Integer
         If (combo_tipos_dias.SelectedValue = 2 Or combo_tipos_dias.SelectedValue = 3) And combo_tipos_horas.SelectedValue = "Convencionales" Then
             resp = 2
-        ElseIf f_ini_periodo.Value.ToShortDateString > f_fin_periodo.Value.ToShortDateString And periodo_abierto.Checked = False Then
+        ElseIf f_ini_periodo.Value.Date > f_fin_periodo.Value.Date And periodo_abierto.Checked = False Then
             resp = 3
         ElseIf max.Value = 0 Then
             resp = 4
@@ -902,22 +922,6 @@ Public Class ReformaCalendarioDetalles
             f_fin_periodo.Enabled = False
         Else
             f_fin_periodo.Enabled = True
-        End If
-    End Sub
-
-    Private Sub BackgroundWorker2_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker2.DoWork
-        Call getDatosCalendario()
-    End Sub
-
-    Private Sub BackgroundWorker1_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        Call cargarCombos()
-    End Sub
-
-    Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
-        If _id_base > 0 Then
-            RemoveHandler combo_bases.SelectedIndexChanged, AddressOf combo_bases_SelectedIndexChanged
-            combo_bases.SelectedIndex = combo_bases.FindStringExact(_base_text)
-            AddHandler combo_bases.SelectedIndexChanged, AddressOf combo_bases_SelectedIndexChanged
         End If
     End Sub
 End Class

@@ -16,9 +16,14 @@ Public Class ReformaCalendario_form
         Dim centrar As New Tools
         centrar.CenterForm(Me, ParentForm)
 
-        ' The year list is filled on the worker. The first selection, and with it the first grid
-        ' load, happens in RunWorkerCompleted.
-        BackgroundWorker2.RunWorkerAsync()
+        ' Under Mono, controls changed from a worker thread, or from its completion (which Mono
+        ' runs on the first thread that showed a window), can hang in X, so the years load here.
+        cargarComboAños()
+        ' The year list is ordered newest first and reaches the current year plus one, so index 1
+        ' is usually the current year when next year's dates already exist. Setting the index
+        ' fires SelectedIndexChanged, which first loads both grids, because the handler was
+        ' detached only while binding. The list must hold at least two years.
+        ano_sel.SelectedIndex = 1
     End Sub
 
     'Aquí cargamos los datos de los años para que el usuario elija en cuál se quiere fichar.
@@ -222,7 +227,7 @@ Public Class ReformaCalendario_form
                                         LEFT JOIN delegaciones AS d ON d.id_delegacion = ct.id_delegacion
                                         LEFT JOIN festivos_convenio As fc On fc.id_centro_trabajo = ct.id_centro_trabajo AND YEAR(fc.fecha) = @anyo
                                         LEFT JOIN calendarios_base AS c On c.id_calendario_base = fc.id_calendario_base 
-                                        LEFT JOIN calendarios_validaciones AS v ON v.id_centro_trabajo = ct.id_centro_trabajo AND v.cod_empleado_desvalida IS NULL
+                                        LEFT JOIN calendarios_validaciones AS v ON v.id_centro_trabajo = ct.id_centro_trabajo AND v.anyo = @anyo AND v.cod_empleado_desvalida IS NULL
                                         LEFT JOIN empleados AS emp On emp.cod_empleado = v.cod_empleado_valida
                                         LEFT JOIN empresas AS e On e.id_empresa = c.id_empresa
                                         LEFT JOIN (
@@ -356,13 +361,13 @@ Public Class ReformaCalendario_form
                     basedatosE.abrirConexion()
                 End If
                 Dim myLector As MySqlConnector.MySqlDataReader
-                ' This counts the centre's type 2 holidays for its base calendar and the year. An
-                ' alert is added only for a returned row whose total is 0.
+                ' This counts the centre's type 2 holidays for its base calendar and the year. With
+                ' no GROUP BY one row always comes back, and a total of 0 adds an alert.
                 myLector = basedatosE.consulta("SELECT
                                                         fc.id_centro_trabajo,
 		                                                IFNULL(COUNT(fc.fecha), 0) AS total
                                                     FROM festivos_convenio As fc 
-                                                    WHERE fc.id_calendario_base = " & id_calendario & " AND fc.id_centro_trabajo = " & id_centro & " AND YEAR(fc.fecha) = " & anyo & " AND fc.id_tipo_festivo = 2 GROUP BY fc.id_centro_trabajo;")
+                                                    WHERE fc.id_calendario_base = " & id_calendario & " AND fc.id_centro_trabajo = " & id_centro & " AND YEAR(fc.fecha) = " & anyo & " AND fc.id_tipo_festivo = 2;")
                 While myLector.Read
                     If myLector("total") = 0 Then
                         alertas_Centro += 1
@@ -389,7 +394,7 @@ Public Class ReformaCalendario_form
                                                         fc.id_centro_trabajo,
 		                                                IFNULL(COUNT(fc.fecha), 0) AS total
                                                     FROM festivos_convenio As fc 
-                                                    WHERE fc.id_calendario_base = " & id_calendario & " AND fc.id_centro_trabajo = " & id_centro & " AND YEAR(fc.fecha) = " & anyo & " AND fc.id_tipo_festivo = 3 GROUP BY fc.id_centro_trabajo;")
+                                                    WHERE fc.id_calendario_base = " & id_calendario & " AND fc.id_centro_trabajo = " & id_centro & " AND YEAR(fc.fecha) = " & anyo & " AND fc.id_tipo_festivo = 3;")
                 While myLector.Read
                     If myLector("total") = 0 Then
                         alertas_Centro += 1
@@ -413,15 +418,16 @@ Public Class ReformaCalendario_form
                 ' This reports five flags, and each adds one alert when it is 1. They cover a
                 ' missing conventional rule and a missing extras rule for day type 1, a missing
                 ' weekday link for conventional hours, and a missing extras rule for day type 2 or
-                ' day type 3. The centre id is selected as a constant, so the grouping gives at
-                ' most one row per centre.
+                ' day type 3. MIN makes a flag 1 only when no date of the year has the rule (not
+                ' just the first date). The centre id is selected as a constant, so the grouping
+                ' gives at most one row per centre.
                 myLector = basedatosE.consulta("SELECT
 	                                                        " & id_centro & " AS id_centro_trabajo,
-	                                                        IF(hcsc.id_hora_conv IS NULL, 1, 0) As falta_normal,                                                      
-	                                                        IF(hcse.id_hora_conv IS NULL, 1, 0) As falta_normal_extra,                                                      
-	                                                        IF(s.id_hora_conv IS NULL, 1, 0) As falta_dias,                                                      
-	                                                        IF(he.id_hora_conv IS NULL, 1, 0) As falta_extra,                                                      
-	                                                        IF(hf.id_hora_conv IS NULL, 1, 0) As falta_festivo   
+	                                                        MIN(IF(hcsc.id_hora_conv IS NULL, 1, 0)) As falta_normal,                                                      
+	                                                        MIN(IF(hcse.id_hora_conv IS NULL, 1, 0)) As falta_normal_extra,                                                      
+	                                                        MIN(IF(s.id_hora_conv IS NULL, 1, 0)) As falta_dias,                                                      
+	                                                        MIN(IF(he.id_hora_conv IS NULL, 1, 0)) As falta_extra,                                                      
+	                                                        MIN(IF(hf.id_hora_conv IS NULL, 1, 0)) As falta_festivo   
                                                         FROM fechas AS f 
                                                         LEFT JOIN dias_semana AS d ON d.id_dia_semana = f.id_dia_semana
                                                         LEFT JOIN tipos_dia AS t ON t.id_tipo_dia = d.id_tipo_dia
@@ -601,7 +607,7 @@ Public Class ReformaCalendario_form
             ElseIf e.ColumnIndex = 12 Then
                 Dim basedatosE As New BBDD
                 Dim sql As String = ""
-                ' Column 9 is empty only when no validation row for the centre lacks
+                ' Column 9 is empty only when no validation row for the centre and year lacks
                 ' cod_empleado_desvalida. In that case a new validation is inserted with the
                 ' selected year and _auth_id as the validating employee code.
                 If grid_calendarios_centros.Rows(e.RowIndex).Cells(9).Value = "" Then
@@ -634,6 +640,16 @@ Public Class ReformaCalendario_form
                     MsgBox("Ya está validado")
                 End If
             End If
+        ElseIf e.ColumnIndex = 8 AndAlso e.RowIndex >= 0 Then
+            ' The alert count opens the list of that centre's alerts for the selected year.
+            Dim FormularioAlertas As New ventanaVerAlertasCalendario
+            FormularioAlertas._auth_id = _auth_id
+            FormularioAlertas._id_empresa = _id_empresa
+            FormularioAlertas._centro_sel_title = "Calendario " & grid_calendarios_centros.Rows(e.RowIndex).Cells(3).Value
+            FormularioAlertas._id_centro_trabajo = grid_calendarios_centros.Rows(e.RowIndex).Cells(0).Value
+            FormularioAlertas._anyo_sel = ano_sel.SelectedValue
+            FormularioAlertas._id_base = IIf(IsDBNull(grid_calendarios_centros.Rows(e.RowIndex).Cells(1).Value), 0, grid_calendarios_centros.Rows(e.RowIndex).Cells(1).Value)
+            FormularioAlertas.ShowDialog()
         End If
     End Sub
     Private Sub ChildFormClosedCopiaCal(sender As Object, e As EventArgs)
@@ -656,16 +672,6 @@ Public Class ReformaCalendario_form
     Private Sub grid_calendarios_centros_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles grid_calendarios_centros.DataError
         ' Manejo el error sin anunciarlo con el mensaje estándar
         e.ThrowException = False
-    End Sub
-    Private Sub BackgroundWorker2_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker2.DoWork
-        cargarComboAños()
-    End Sub
-    Private Sub BackgroundWorker2_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker2.RunWorkerCompleted
-        ' The year list is ordered newest first and reaches the current year plus one, so index 1
-        ' is usually the current year when next year's dates already exist. Setting the index
-        ' fires SelectedIndexChanged, which first loads both grids, because the handler was
-        ' detached only while binding. The list must hold at least two years.
-        ano_sel.SelectedIndex = 1
     End Sub
     Private Sub comprobarAlertas_Click(sender As Object, e As EventArgs) Handles comprobarAlertas.Click
         ' Alerts are computed only on demand. After any grid load the alerts column shows '...'
