@@ -13,6 +13,10 @@ Public Class InformesTests
     Public Sub New()
         Ui.Empezar()
         Datos.Cargar()
+        ' Under Mono the fonts of closed windows are freed (through libgdiplus) by the finalizer; do
+        ' it now, while no window is drawing on another thread.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         ' Cuenta/centro 500 with employees 500, 501 and 502 (contracts 500-502; 502's ends on
         ' 2033-03-15) and asunto IN2500; centre 500 has its own agreed hours (8 a weekday).
         ' Entries in March 2033: 500 works 8 normal + 1.5 extra on Monday 7 and 7.5 normal
