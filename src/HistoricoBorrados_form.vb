@@ -11,6 +11,7 @@ Public Class HistoricoBorrados_form
     Public id_empleado As Integer
     Public _id_empresa As String
     Dim err As New ControlErrores
+    Dim negrita As Font
 
     Private Sub HistoricoBorrados_form_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim cn As New Tools
@@ -287,7 +288,10 @@ Public Class HistoricoBorrados_form
             ' Index 32 is pintada, the last column of the query. Value 1 marks a deleted entry,
             ' which is drawn in bold. This index must follow any change to the SELECT list.
             If grid_borrados.Rows(e.RowIndex).Cells(32).Value.ToString = "1" Then
-                e.CellStyle.Font = New Font(grid_borrados.Font, FontStyle.Bold)
+                ' One bold font for every cell: a new Font per painted cell is left to the finalizer,
+                ' which under Mono frees fonts while the windows of other threads draw (native crash).
+                If negrita Is Nothing Then negrita = New Font(grid_borrados.Font, FontStyle.Bold)
+                e.CellStyle.Font = negrita
             End If
         Catch ex As Exception
             ' An error here is raised once per cell being painted, so a single bad row can show

@@ -127,6 +127,14 @@ Partial Public Class NuevoParte_form
     End Sub
 
     Private Sub resumen_worker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles resumen_worker.DoWork
+        ' The summary closes frml in its Load (Tools.cerrarLoad), so frml must be open first (up to 2 s).
+        For espera As Integer = 1 To 200
+            Try
+                If Application.OpenForms.OfType(Of ventanaLoad)().Contains(frml) Then Exit For
+            Catch ex As InvalidOperationException
+            End Try
+            Threading.Thread.Sleep(10)
+        Next
         Dim resumen = New ResumenMensual_form
         resumen.miCnf = _miCnf
         resumen._id_empresa = _id_empresa

@@ -154,7 +154,8 @@ Partial Public Class NuevoParte_form
                 End If
 
                 'FECHA ///////////////
-                If dia <> "" And mes <> "" And ano <> "" Then
+                ' A cleared date (bulk edit) reads "0" under Mono, not "": neither changes the date.
+                If Val(dia) > 0 And Val(mes) > 0 And Val(ano) > 0 Then
                     If Not (Convert.ToInt32(dia) = Convert.ToInt32(f_picaje_old.Split("-")(2))) Or Not (Convert.ToInt32(mes) = Convert.ToInt32(f_picaje_old.Split("-")(1))) Or Not (Convert.ToInt32(ano) = Convert.ToInt32(f_picaje_old.Split("-")(0))) And empleados = "" Then
 
                         f_picaje_old = ano & "-" & mes & "-" & dia
@@ -306,6 +307,7 @@ Partial Public Class NuevoParte_form
 
             If Not segundoPlano Then
                 limpiarCampos()
+                If formResumen IsNot Nothing Then formResumen.cargarResumen()
                 Me.Close()
             End If
         Catch ex As Exception

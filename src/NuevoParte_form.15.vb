@@ -365,7 +365,11 @@ Partial Public Class NuevoParte_form
     End Sub
 
     Private Sub calendario_worker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles calendario_worker.DoWork
-
+        With New NuevoCalendario_form
+            ._id_empresa = _id_empresa
+            ._auth_id = _auth_id
+            .ShowDialog()
+        End With
     End Sub
 
 End Class

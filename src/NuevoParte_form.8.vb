@@ -334,7 +334,7 @@ Partial Public Class NuevoParte_form
 
                 Dim cmdParte As New MySqlCommand(queryParte, conn.conexion, conn.myTrans)
                 cmdParte.Parameters.AddWithValue("@responsable", responsableSelect)
-                cmdParte.Parameters.AddWithValue("@fecha", fecha_old)
+                cmdParte.Parameters.AddWithValue("@fecha", f)
                 Dim reader As MySqlDataReader = cmdParte.ExecuteReader()
                 ' 0 stands for "not found", so the insert below creates the parte. If several rows
                 ' match, the last one read wins.

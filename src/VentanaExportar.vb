@@ -5,12 +5,16 @@ Imports iTextSharp.text.pdf
 
 ''' <summary>
 ''' Caller sets grid, f_ini and f_fin before showing; the first three grid columns are always left
-''' out of the export.
+''' out of the export. For Excel it also sets the filters of GenerarInforme.exportarTablaResumen
+''' (filtros1 on the summary's columns, filtros2 on historico_picajes when f_ini is not "0"),
+''' _auth_id and _id_empresa.
 ''' </summary>
 Public Class VentanaExportar
     Public grid As DataGridView
     Public f_ini As String
     Public f_fin As String
+    Public filtros1, filtros2 As String
+    Public _auth_id, _id_empresa As String
 
     Private Sub pdf_export_Click(sender As Object, e As EventArgs) Handles pdf_export.Click
         ExportDataToPDFTable()
@@ -19,7 +23,8 @@ Public Class VentanaExportar
     End Sub
 
     Private Sub excel_export_Click(sender As Object, e As EventArgs) Handles excel_export.Click
-
+        Dim informe As New GenerarInforme(f_ini, f_fin, New ArrayList, New ArrayList, New ArrayList, New ArrayList, New ArrayList, "Resumen Picajes (" & f_ini & " - " & f_fin & ")", _auth_id, _id_empresa)
+        informe.exportarTablaResumen(filtros1, filtros2)
         Me.Close()
     End Sub
 
