@@ -30,7 +30,12 @@ Public Module Ui
             Return
         End Try
         For Each f As Form In formularios
-            If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" AndAlso f.Tag Is Nothing Then
+            ' The loading window's animation draws its text at every tick; libgdiplus (pango) corrupts its memory when
+            ' another thread's window draws at the same time, so it is stopped.
+            If TypeOf f Is ventanaLoad AndAlso f.Tag Is Nothing AndAlso f.IsHandleCreated Then
+                f.Tag = "quieto"
+                f.BeginInvoke(Sub() CType(f, ventanaLoad).Timer1.Enabled = False)
+            ElseIf f.Visible AndAlso f.GetType().Name = "MessageBoxForm" AndAlso f.Tag Is Nothing Then
                 f.Tag = "respondido"
                 Dim texto As String = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
                 Dim botones As Button() = f.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
