@@ -259,6 +259,7 @@ Public Class NuevoAsunto_form
 
         objAsunto.manipuladorDatos(sql)
         objAsunto.myTrans.Commit()
+        objAsunto.myTrans = Nothing
 
         Dim dr As MySqlDataReader = objAsunto.consulta("SELECT 
 		                                                s.id_subasunto,

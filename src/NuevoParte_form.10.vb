@@ -100,7 +100,7 @@ Partial Public Class NuevoParte_form
                         If c_max("is_max") = "1" Then
                             aviso = 1
                             Exit For
-                        ElseIf c_max("is_min") = "1" And h_normales <> "0" Then
+                        ElseIf c_max("is_min") = "1" Then
                             aviso = 2
                         End If
                     End While
@@ -152,7 +152,7 @@ Partial Public Class NuevoParte_form
 	                                                        LEFT JOIN horas_convenio_dias AS hco_d ON hco_d.id_hora_conv = hco.id_hora_conv
 	                                                        WHERE (hco.f_ini <= '" & fechaSelect & "' AND (hco.f_fin >= '" & fechaSelect & "' OR hco.f_fin IS NULL))
                                                         ) AS h ON ((h.id_dia_semana = f.id_dia_semana AND h.id_tipo_dia = 1) OR (h.id_dia_semana IS NULL AND h.id_tipo_dia = IF( fc.id_festivo IS NOT NULL, 3, 2))) AND h.id_centro_trabajo = ct.id_centro_trabajo AND h.tipo_agrupacion = IF( fc.id_festivo IS NOT NULL OR td.id_tipo_dia = 2, 'Extras', 'Convencionales')
-                                                        WHERE f.fecha >= '" & fechaSelect & "' AND f.fecha <= '" & fechaSelect & "' AND ct.id_centro_trabajo IN (" & empleados_ids(empleado)("id_centro_trabajo") & ") And h.hora_min Is NULL")
+                                                        WHERE f.fecha >= '" & fechaSelect & "' AND f.fecha <= '" & fechaSelect & "' AND ct.id_centro_trabajo IN (" & IIf(empleados_ids(empleado)("id_centro_trabajo") = "", "NULL", empleados_ids(empleado)("id_centro_trabajo")) & ") And h.hora_min Is NULL")
             While c_trabajo.Read()
                 Return c_trabajo("centro_trabajo")
             End While

@@ -199,10 +199,10 @@ Partial Public Class NuevoParte_form
             subasunto.ReadOnly = True
 
             If Not IsNothing(asuntos_ids) Then
-                ' The lookup key leaves out the suffix, e.g. "ASUNTO-A12", while the full coding
-                ' passed on includes it. The key must exist in asuntos_ids.
-                Dim id_sub As String = asuntos_ids(asunto_old + "-" + subasunto_old_letra + subasunto_old_num)("id_subasunto")
-                Dim codificacion As String = asunto_old + "-" + subasunto_old_letra + subasunto_old_num + subasunto_old_letra_post
+                ' The coding is built as Asuntos.getAsuntos builds its keys: "ASUNTO" for the base
+                ' subasunto, "ASUNTO-A12X" otherwise. The key must exist in asuntos_ids.
+                Dim codificacion As String = asunto_old + IIf(subasunto_old_letra <> "" Or subasunto_old_num <> "0" Or subasunto_old_letra_post <> "", "-" + subasunto_old_letra + IIf(subasunto_old_num <> "0", subasunto_old_num, "") + subasunto_old_letra_post, "")
+                Dim id_sub As String = asuntos_ids(codificacion)("id_subasunto")
                 cargarInformacionExtra(id_sub, codificacion)
             End If
 

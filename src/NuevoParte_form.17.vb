@@ -310,6 +310,8 @@ WHERE id_subasunto = " & subasunto_id)
             If combo_delegaciones.ShowDialog(Me) = DialogResult.OK Then
                 ' Se obtiene el Id en función de lo que se ha seleccionado en el combo
                 id_delegacion = combo_delegaciones.IdSeleccionado
+            Else
+                Exit Sub
             End If
         End Using
         Try

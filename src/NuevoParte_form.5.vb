@@ -461,7 +461,8 @@ Partial Public Class NuevoParte_form
                                              asuntos_ids, _auth_id, Nothing, responsableSelect, cod_parteSelect)
             Catch exSQL As MySqlException
                 ' Packed in the same order as the guardarPicaje arguments, without the Nothing
-                ' after _auth_id. Keep both lists in step if the call changes.
+                ' after _auth_id, and then the notes, which guardarPicaje reads from the form.
+                ' Keep both lists in step if the call changes.
                 Dim _parameters As New ArrayList
 
                 _parameters.Add(a_empleados)
@@ -474,6 +475,7 @@ Partial Public Class NuevoParte_form
                 _parameters.Add(_auth_id)
                 _parameters.Add(responsableSelect)
                 _parameters.Add(cod_parteSelect)
+                _parameters.Add(notas.Text)
 
                 err.getError(_auth_id, Nothing, "MySqlException", exSQL.Message, "Insertar Partes", "insertar", _parameters, exSQL.Number)
             Catch ex As Exception

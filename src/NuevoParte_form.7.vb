@@ -61,7 +61,7 @@ Partial Public Class NuevoParte_form
                     validacionHoras = comprobarHorasNormalesMax(empleadosAcomprobar, fechasAcomprobar, "0")
                 End If
 
-                ' A result of 2 means normal hours are over the limit. Alert state 4 shows a
+                ' A result of 2 means normal hours are under the minimum. Alert state 4 shows a
                 ' critical box, 3 a plain box, and 2 tints the group 1 hour fields. All three
                 ' paint the total red.
                 If validacionHoras = 2 Then

@@ -40,6 +40,7 @@ Public Class Tools
 
                         If temp.Key = "insertar" Then
                             For Each value In temp.Value
+                                seleccion.notas.Text = value(10)
                                 seleccion.guardarPicaje(value(0), value(1), value(2), value(3), value(4), value(5), value(6), value(7), True, value(8), value(9))
                                 correctosCola += 1
                             Next

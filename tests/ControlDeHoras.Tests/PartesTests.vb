@@ -1,0 +1,538 @@
+Imports System.Reflection
+
+Public Class PartesTests
+    Implements IDisposable
+
+    Private ini As Inicio_form
+    Private abriendo As IAsyncResult
+
+    Public Sub New()
+        Ui.Empezar()
+        Datos.Cargar()
+        ' 600: the user (responsable); employees 601 of centre 600 (with a timetable), 602 of centre 601 (without), 603 with a
+        ' contract that ended.
+        Datos.Ejecutar("INSERT IGNORE INTO delegaciones (id_delegacion, delegacion, id_empresa, is_permitido_crear_asuntos) VALUES (600, 'Pt Deleg Norte', 1, 1), (601, 'Pt Deleg Sur', 1, 1);
+            INSERT IGNORE INTO relacion_empleado_delegacion (cod_empleado, id_delegacion) VALUES (600, 600);
+            INSERT IGNORE INTO centros_trabajo (id_centro_trabajo, centro_trabajo, cod_ct_asesoria, cod_empresa, id_delegacion) VALUES (600, 'Pt Centro Norte', 'PT600', '1', 600), (601, 'Pt Centro Sur', 'PT601', '1', 600);
+            INSERT IGNORE INTO empleados (cod_empleado, cod_RRHH, nombre, apellidos, nombre_completo, email, is_activo_doraemon) VALUES
+                (600, 'P600', 'Jefe', 'Partestest', 'PARTESTEST, JEFE', 'ptjefe@solvirel-e.com', 1), (601, 'P601', 'Ane', 'Partestest Uno', 'PARTESTEST UNO, ANE', NULL, 1),
+                (602, 'P602', 'Mikel', 'Partestest Dos', 'PARTESTEST DOS, MIKEL', NULL, 1), (603, 'P603', 'Olatz', 'Partestest Tres', 'PARTESTEST TRES, OLATZ', NULL, 1);
+            INSERT IGNORE INTO historico_contratos (id_historico_contrato, cod_empleado, id_centro_cotizacion, id_contrato, f_alta, f_baja, porcentaje_jornada, d_i) VALUES
+                (600, 600, 1, '100', '2020-01-01', NULL, 100, 'I'), (601, 601, 1, '100', '2020-01-01', NULL, 100, 'I'), (602, 602, 1, '100', '2020-01-01', NULL, 100, 'I'), (603, 603, 1, '100', '2020-01-01', '2020-12-31', 100, 'I');
+            INSERT IGNORE INTO contratos_centros_trabajo (id_contrato_centro_trabajo, id_historico_contrato, id_centro_trabajo, f_inicio, f_fin) VALUES
+                (600, 600, 600, '2020-01-01', NULL), (601, 601, 600, '2020-01-01', NULL), (602, 602, 601, '2020-01-01', NULL), (603, 603, 600, '2020-01-01', '2020-12-31');
+            INSERT IGNORE INTO asuntos (id_asunto, asunto, estado_asunto_libro, id_delegacion_libro_asuntos) VALUES (600, 'PT6000', 'Abierto', 600), (601, 'PT6001', 'Cerrado', 600);
+            INSERT IGNORE INTO subasuntos (id_subasunto, id_asunto, subasunto, nombre_subasunto, id_delegacion) VALUES (600, 600, 0, 'Pt obra', 600), (601, 600, 1, 'Pt fase', 600), (602, 601, 0, 'Pt cerrada', 600), (603, 600, 9, 'Pt sobrante', 600);
+            INSERT IGNORE INTO actividades (id_actividad, cod_actividad) VALUES (600, 'PTACT');
+            INSERT IGNORE INTO permission_user (permission_id, user_id) SELECT id, 600 FROM permissions WHERE id_modulo = 10;
+            INSERT IGNORE INTO empleados_empresas_picajes (id, id_empleado, id_empresa, is_predeterminada) VALUES (600, 600, 1, 1);
+            INSERT IGNORE INTO empleados_estados_alertas_picajes (id, id_empleado, id_alerta_picaje, id_estado_alerta) SELECT 600 + id_alerta_picaje, 600, id_alerta_picaje, 1 FROM alertas_picajes;
+            UPDATE empleados_estados_alertas_picajes SET id_estado_alerta = 1 WHERE id_empleado = 600;
+            UPDATE contratos_centros_trabajo SET id_centro_trabajo = 601 WHERE id_contrato_centro_trabajo = 602;
+            DELETE d FROM desglose_picaje d JOIN historico_picajes h ON h.id_hist_picaje = d.id_historico_picaje WHERE h.id_empleado_creacion = 600;
+            DELETE FROM historico_picajes WHERE id_empleado_creacion = 600;
+            DELETE FROM partes_horas WHERE id_empleado_parte = 600;
+            DELETE d FROM desglose_picaje_versiones_old d JOIN historico_picajes_versiones_old v ON v.id_hist_picaje_versiones_old = d.id_historico_picaje_versiones_old WHERE v.id_hist_picaje = 6000;
+            DELETE FROM historico_picajes_versiones_old WHERE id_hist_picaje = 6000;
+            UPDATE subasuntos SET nombre_subasunto = 'Pt sobrante', descripcion = NULL WHERE id_subasunto = 603;
+            UPDATE subasuntos SET id_delegacion = 600 WHERE id_subasunto = 601;
+            DELETE FROM subasuntos WHERE id_asunto = 600 AND id_subasunto NOT IN (600, 601, 603) OR id_asunto IN (SELECT id_asunto FROM asuntos WHERE asunto LIKE 'PTE6%');
+            DELETE FROM asuntos WHERE asunto LIKE 'PTE6%';
+            DELETE FROM festivos_convenio WHERE id_centro_trabajo = 600;
+            INSERT IGNORE INTO horas_convenio (id_hora_conv, id_centro_trabajo, id_tipo_dia, tipo_agrupacion, hora_min, hora_max, f_ini) VALUES
+                (600, 600, 1, 'Convencionales', 8, 8, '2020-01-01'), (601, 600, 2, 'Extras', 0, 8, '2020-01-01'), (602, 600, 3, 'Extras', 0, 8, '2020-01-01');
+            INSERT IGNORE INTO horas_convenio_dias (id_hora_convenio_dia, id_hora_conv, id_dia_semana) VALUES (600, 600, 1), (601, 600, 2), (602, 600, 3), (603, 600, 4), (604, 600, 5);
+            DELETE FROM horas_convenio WHERE id_centro_trabajo = 600 AND id_hora_conv NOT IN (600, 601, 602);")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ' The windows of other threads close there first, one by one from the newest (a dialog before the window that opened
+        ' it, so each ShowDialog returns), while this thread waits without drawing.
+        For Each f As Form In Abiertas().Where(Function(x) x.InvokeRequired).Reverse()
+            f.BeginInvoke(Sub() f.Close())
+            Sin(Function() Not Abiertas().Contains(f))
+        Next
+        Ui.CerrarTodo()
+        Quieto()
+    End Sub
+
+    ' Under Mono, forms opened by the program's workers live on other threads, the workers of every thread report back to the
+    ' first UI thread (this one), and two threads drawing at once can hang or corrupt libgdiplus. So this thread only pumps
+    ' while the window's thread is held still, and waits without pumping while that thread works or draws.
+
+    ''' <summary>Inicio_form (user 600) → Partes; returns the window once it has loaded its lists.</summary>
+    Private Function Partes() As NuevoParte_form
+        ini = New Inicio_form With {._auth_id = 600, ._idsModificar = New List(Of String)}
+        ini.Show()
+        Ui.EsperarA(Function() GetType(Inicio_form).GetField("cargaCompletada", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ini))
+        CType(ini.frml, ventanaLoad).Timer1.Enabled = False
+        ini.partes.PerformClick()
+        Return Ventana(Of NuevoParte_form)()
+    End Function
+
+    Private Function Abiertas() As Form()
+        Do
+            Try
+                Return Application.OpenForms.Cast(Of Form)().ToArray()
+            Catch ex As InvalidOperationException
+            End Try
+        Loop
+    End Function
+
+    ''' <summary>Waits without pumping.</summary>
+    Private Sub Sin(condicion As Func(Of Boolean))
+        Dim fin As DateTime = DateTime.Now.AddSeconds(60)
+        Do Until condicion()
+            If DateTime.Now > fin Then Throw New TimeoutException("La condición no se cumplió a tiempo")
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>The visible window of that type (and condition) once it has loaded.</summary>
+    Private Function Ventana(Of T As Form)(Optional condicion As Func(Of T, Boolean) = Nothing, Optional listo As Func(Of T, Boolean) = Nothing) As T
+        Dim v As T = Nothing
+        Sin(Function()
+                v = Abiertas().OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.IsHandleCreated AndAlso (condicion Is Nothing OrElse condicion(f)))
+                Return v IsNot Nothing
+            End Function)
+        Hacer(v, Sub()
+                 End Sub, If(listo Is Nothing, Nothing, Function() listo(v)))
+        Return v
+    End Function
+
+    ''' <summary>Runs the finalizers now, while no thread draws (libgdiplus frees fonts there).</summary>
+    Private Sub Quieto()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+    End Sub
+
+    ''' <summary>Acts on a window on its own thread, then runs what that started (the workers' replies) with the window's thread
+    ''' held still. (If the action itself waits for those replies, this thread pumps after 3 s.)</summary>
+    Private Sub Hacer(ventana As Control, accion As Action, Optional listo As Func(Of Boolean) = Nothing)
+        Dim hecho As Boolean = False, seguir As Boolean = False, fallo As Exception = Nothing
+        ventana.BeginInvoke(Sub()
+                                Try
+                                    accion()
+                                Catch ex As Exception
+                                    fallo = ex
+                                End Try
+                                hecho = True
+                                Do Until seguir
+                                    Threading.Thread.Sleep(10)
+                                Loop
+                            End Sub)
+        Dim limite As DateTime = DateTime.Now.AddSeconds(3)
+        Do Until hecho OrElse DateTime.Now > limite
+            Threading.Thread.Sleep(10)
+        Loop
+        Ui.EsperarA(Function() hecho, 60)
+        ' A worker that fills the window from its own thread is left to finish without any thread reading X events.
+        If listo IsNot Nothing Then Sin(listo)
+        Quieto()
+        Ui.EsperarA(Function() Not Ocupado(ventana.FindForm()), 60)
+        Ui.Bombear(200)
+        seguir = True
+        If fallo IsNot Nothing Then Throw New Exception("En la ventana", fallo)
+    End Sub
+
+    ''' <summary>Whether a worker of the window is running (but the connection status one, which runs every second, and those
+    ''' that hold another window open).</summary>
+    Private Function Ocupado(f As Form) As Boolean
+        Return f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Any(
+            Function(c) c.FieldType Is GetType(ComponentModel.BackgroundWorker) AndAlso Not {"_BackgroundWorkerCola", "_calendario_worker", "_resumen_worker"}.Contains(c.Name) AndAlso CType(c.GetValue(f), ComponentModel.BackgroundWorker)?.IsBusy)
+    End Function
+
+    ''' <summary>Fills the single-entry tab: date, employee, responsable, asunto (list entries) and hours ("h_normales", 8, ...).</summary>
+    Private Sub Rellenar(np As NuevoParte_form, fecha As Date?, empleado As String, responsable As String, asunto As String, ParamArray horas() As Object)
+        Hacer(np, Sub()
+                      If Not np.ano.Enabled Then np.lock_year.PerformClick()
+                      If Not np.mes.Enabled Then np.lock_month.PerformClick()
+                  End Sub)
+        For Each c As NumericUpDown In If(fecha.HasValue, {np.ano, np.mes, np.dia}, {})
+            Hacer(np, Sub() c.Text = If(c Is np.ano, fecha.Value.Year, If(c Is np.mes, fecha.Value.Month, fecha.Value.Day)))
+        Next
+        If empleado IsNot Nothing Then Elegir(np, np.empleados, np.lista_autocomplete, empleado)
+        If responsable IsNot Nothing Then Elegir(np, np.responsable, np.lista_responsables, responsable)
+        Elegir(np, np.asunto, np.lista_asuntos, asunto)
+        Hacer(np, Sub()
+                      For i As Integer = 0 To horas.Length - 1 Step 2
+                          CType(np.Controls.Find(horas(i), True)(0), NumericUpDown).Value = horas(i + 1)
+                      Next
+                  End Sub)
+    End Sub
+
+    ''' <summary>Types the start of an entry ("partestest", "pt60") in a type-ahead box and clicks the entry in the list it shows.
+    ''' (A lone match is taken by itself, but under Mono the emptied list then fails on the next one: see the report.)</summary>
+    Private Sub Elegir(np As NuevoParte_form, caja As TextBox, lista As ListBox, entrada As String)
+        Hacer(np, Sub() caja.Text = If(entrada.Contains(") "), entrada.Split(" "c)(1).TrimEnd(","c), entrada.Substring(0, 4)).ToLower())
+        Hacer(np, Sub()
+                      lista.SelectedIndex = lista.Items.IndexOf(entrada)
+                      Clic(lista)
+                  End Sub)
+    End Sub
+
+    ''' <summary>The rows of a query, each as its values joined by "|" (dates dd/MM/yyyy, as CStr gives them here).</summary>
+    Private Function Filas(sql As String, ParamArray valores() As Object) As String()
+        Return Datos.Tabla(sql, valores).Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray.Select(Function(v) v & ""))).ToArray()
+    End Function
+
+    ''' <summary>SQL column with the hours of entry h: "id_tipo_hora:horas,...".</summary>
+    Private Const Desglose As String = "(SELECT GROUP_CONCAT(d.id_tipo_hora, ':', d.horas ORDER BY d.id_tipo_hora) FROM desglose_picaje d WHERE d.id_historico_picaje = h.id_hist_picaje)"
+
+    <Fact>
+    Public Sub Guardar_registra_un_parte_con_horas_de_varios_tipos()
+        Dim np As NuevoParte_form = Partes()
+        Rellenar(np, New Date(2025, 3, 4), "(P601) PARTESTEST UNO, ANE", "(P600) PARTESTEST, JEFE", "PT6000-1", "h_normales", 6, "h_noct", 2, "h_extras", 1.5D)
+        Hacer(np, Sub() np.notas.Text = "Montaje")
+        Hacer(np, Sub() GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(np, {New KeyEventArgs(Keys.F12)}))
+        Assert.Equal({"601|Nobita|Montaje|600|04/03/2025|1:6.00,2:1.50,6:2.00"}, Filas("SELECT h.id_subasunto, h.origen_picaje, h.observaciones, p.id_empleado_parte, p.fh_parte_hora, " & Desglose &
+                                                                                  " FROM historico_picajes h JOIN partes_horas p ON p.id_parte_hora = h.id_parte_hora WHERE h.id_historico_contrato = 601"))
+        Assert.Equal("", np.empleados.Text)
+        Assert.Empty(Ui.Mensajes)
+    End Sub
+
+    <Fact>
+    Public Sub Insercion_multiple_registra_cada_empleado_en_cada_fecha_en_un_parte_por_dia()
+        Dim np As NuevoParte_form = Partes()
+        Hacer(np, Sub() np.TabPicaje.SelectedIndex = 1)
+        Hacer(np, Sub() np.empleado_mult.Text = "partestest")
+        Hacer(np, Sub()
+                      np.listado_empleados.SetItemChecked(np.listado_empleados.Items.IndexOf("(P601) PARTESTEST UNO, ANE"), True)
+                      np.listado_empleados.SetItemChecked(np.listado_empleados.Items.IndexOf("(P602) PARTESTEST DOS, MIKEL"), True)
+                      np.calendario.ClickDate(New Date(Today.Year, 2, 3))
+                      np.calendario.ClickDate(New Date(Today.Year, 2, 4))
+                  End Sub)
+        Assert.Equal({"2", "2"}, {np.total_empleados.Text, np.total_fechas.Text})
+        ' With the dates taken from the calendar, no parte of the responsable is chosen: each entry goes to the one of its date.
+        Hacer(np, Sub() np.TabPicaje.SelectedIndex = 0)
+        Rellenar(np, Nothing, Nothing, "(P600) PARTESTEST, JEFE", "PT6000-1", "h_normales", 8)
+        Hacer(np, Sub() np.TabPicaje.SelectedIndex = 1)
+        Hacer(np, Sub() np.guardar_mult.PerformClick())
+        Assert.Equal({"601|03/02/" & Today.Year & "|03/02/" & Today.Year & "|600|1:8.00", "601|04/02/" & Today.Year & "|04/02/" & Today.Year & "|600|1:8.00",
+                      "602|03/02/" & Today.Year & "|03/02/" & Today.Year & "|600|1:8.00", "602|04/02/" & Today.Year & "|04/02/" & Today.Year & "|600|1:8.00"},
+                     Filas("SELECT h.id_historico_contrato, h.f_picaje, p.fh_parte_hora, p.id_empleado_parte, " & Desglose & " FROM historico_picajes h JOIN partes_horas p ON p.id_parte_hora = h.id_parte_hora WHERE h.id_historico_contrato IN (601, 602) ORDER BY 1, 2"))
+        Assert.Empty(Ui.Mensajes)
+    End Sub
+    <Fact>
+    Public Sub Sin_parte_elegido_cada_entrada_va_al_parte_del_responsable_en_su_fecha()
+        Dim np As NuevoParte_form = Partes()
+        For Each empleado As String In {"(P601) PARTESTEST UNO, ANE", "(P602) PARTESTEST DOS, MIKEL"}
+            Rellenar(np, New Date(2025, 3, 11), empleado, Nothing, "PT6000-1", "h_normales", 4)
+            ' The responsable picked and saved at once: the list of his partes, loaded in the background, has not come back.
+            Hacer(np, Sub()
+                          np.responsable.Text = "partestest"
+                          np.lista_responsables.SelectedIndex = np.lista_responsables.Items.IndexOf("(P600) PARTESTEST, JEFE")
+                          Clic(np.lista_responsables)
+                          np.guardar.PerformClick()
+                      End Sub)
+        Next
+        Assert.Equal({"601|11/03/2025|600", "602|11/03/2025|600"}, Filas("SELECT h.id_historico_contrato, p.fh_parte_hora, p.id_empleado_parte FROM historico_picajes h JOIN partes_horas p ON p.id_parte_hora = h.id_parte_hora WHERE h.id_historico_contrato IN (601, 602) ORDER BY 1"))
+        Assert.Equal(1L, Datos.Valor("SELECT COUNT(DISTINCT id_parte_hora) FROM historico_picajes WHERE id_historico_contrato IN (601, 602)"))
+        ' Picking the responsable again lists his partes of the day (read through BBDD.db_prod), the last one chosen.
+        Rellenar(np, Nothing, Nothing, "(P600) PARTESTEST, JEFE", "PT6000-1")
+        Dim parte As String = Datos.Valor("SELECT MAX(id_parte_hora) FROM historico_picajes WHERE id_historico_contrato = 601").ToString()
+        Assert.Equal({"Nuevo", parte}, np.cod_parte.Items.Cast(Of DataRowView)().Select(Function(r) r("id_parte_hora").ToString()))
+        Assert.Equal(parte, np.cod_parte.Text)
+        Assert.Equal(2, np.grid_partes.Rows.Count)
+    End Sub
+
+    ''' <summary>Clicks a cell of a grid on its thread (as the mouse does) without waiting: it may open a dialog.</summary>
+    Private Sub ClicCelda(g As DataGridView, columna As String, fila As Integer)
+        g.BeginInvoke(Sub() GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New DataGridViewCellEventArgs(g.Columns(columna).Index, fila)}))
+    End Sub
+
+    ''' <summary>The NuevoParte_form opened to edit entries, once loaded.</summary>
+    Private Function Edicion() As NuevoParte_form
+        Return Ventana(Of NuevoParte_form)(Function(f) f._idsModificar.Count > 0)
+    End Function
+
+    <Fact>
+    Public Sub Editar_desde_el_ultimo_picaje_y_desde_el_dia_guarda_la_version_anterior()
+        Datos.Ejecutar("INSERT INTO partes_horas (id_parte_hora, fh_parte_hora, id_empleado_parte) VALUES (6000, '2025-05-06', 600);
+            INSERT INTO historico_picajes (id_hist_picaje, id_historico_contrato, revision, id_subasunto, f_picaje, observaciones, id_empleado_creacion, fh_creacion_picaje, origen_picaje, id_parte_hora)
+                VALUES (6000, 601, 1, 600, '2025-05-06', 'Antes', 600, '2025-05-06 10:00:00', 'Nobita', 6000);
+            INSERT INTO desglose_picaje (id_historico_picaje, id_tipo_hora, horas) VALUES (6000, 1, 8);")
+        Dim np As NuevoParte_form = Partes()
+        Assert.Equal("6000", np.grid_ult_picaje(0, 0).Value.ToString())
+        ClicCelda(np.grid_ult_picaje, "acciones", 0)
+        Dim ed As NuevoParte_form = Edicion()
+        Assert.Equal({"(P601) PARTESTEST UNO, ANE", "PT6000", "8,00", "Antes"}, {ed.empleados.Text, ed.asunto.Text, ed.h_normales.Text, ed.notas.Text})
+        Hacer(ed, Sub()
+                      ed.h_normales.Value = 6
+                      ed.h_extras.Value = 2
+                      ed.guardar.PerformClick()
+                  End Sub)
+        Assert.False(ed.Visible)
+        Assert.Equal({"2|600|Antes|1:6.00,2:2.00"}, Filas("SELECT h.revision, h.id_empleado_mod, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6000"))
+        ' The day grid lists the entry's hours; its Editar opens the same editor.
+        Rellenar(np, New Date(2025, 5, 6), "(P601) PARTESTEST UNO, ANE", "(P600) PARTESTEST, JEFE", "PT6000")
+        Assert.Equal(2, np.grid_picaje_dia.Rows.Count)
+        ClicCelda(np.grid_picaje_dia, "acciones", 1)
+        ed = Edicion()
+        Hacer(ed, Sub()
+                      ed.notas.Text = "Despues"
+                      ed.guardar.PerformClick()
+                  End Sub)
+        Assert.Equal({"3|Despues|1:6.00,2:2.00"}, Filas("SELECT h.revision, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6000"))
+        Assert.Equal({"1|Antes|1:8.00", "2|Antes|1:6.00,2:2.00"}, Filas("SELECT v.revision, v.observaciones, (SELECT GROUP_CONCAT(d.id_tipo_hora, ':', d.horas ORDER BY d.id_tipo_hora) FROM desglose_picaje_versiones_old d WHERE d.id_historico_picaje_versiones_old = v.id_hist_picaje_versiones_old) FROM historico_picajes_versiones_old v WHERE v.id_hist_picaje = 6000 ORDER BY 1"))
+    End Sub
+    ''' <summary>Starts an action that opens a dialog (without waiting for it) and returns the dialog once loaded.</summary>
+    Private Function Abrir(Of T As Form)(desde As Control, accion As Action, Optional listo As Func(Of T, Boolean) = Nothing) As T
+        abriendo = desde.BeginInvoke(accion)
+        Return Ventana(Of T)(Nothing, listo)
+    End Function
+
+    ''' <summary>Once the dialog has closed, waits for the action that opened it to end (its window's thread goes on with it).</summary>
+    Private Sub Volver(ventana As Control)
+        Dim limite As DateTime = DateTime.Now.AddSeconds(3)
+        Do Until abriendo.IsCompleted OrElse DateTime.Now > limite
+            Threading.Thread.Sleep(10)
+        Loop
+        Ui.EsperarA(Function() abriendo.IsCompleted, 60)
+        Hacer(ventana, Sub()
+                       End Sub)
+    End Sub
+
+    Private Sub Clic(c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub Nuevo_subasunto_se_crea_y_queda_elegido()
+        Dim np As NuevoParte_form = Partes()
+        Elegir(np, np.asunto, np.lista_asuntos, "PT6000")
+        Dim ns As NuevoSubasunto_form = Abrir(Of NuevoSubasunto_form)(np, Sub() np.new_subasunto.PerformClick())
+        Assert.Equal("PT6000", ns.asunto_lb.Text)
+        Hacer(ns, Sub()
+                      ns.letra_sub.Text = "A"
+                      ns.subasunto.Value = 7
+                      ns.nombre.Text = "Pt montaje"
+                      ns.crear.PerformClick()
+                  End Sub)
+        Volver(np)
+        Assert.Equal({"600|A|7||Pt montaje"}, Filas("SELECT id_asunto, siglas_prev, subasunto, siglas_post, nombre_subasunto FROM subasuntos WHERE id_asunto = 600 AND siglas_prev = 'A'"))
+        Assert.Equal({"Creado subasunto A7 correctamente"}, Ui.Mensajes)
+        Assert.Equal("A7", np.subasunto.Text)
+    End Sub
+
+    <Fact>
+    Public Sub Asunto_nuevo_se_crea_se_modifica_y_se_reabre()
+        Dim np As NuevoParte_form = Partes()
+        Dim na As NuevoAsunto_form = Abrir(Of NuevoAsunto_form)(np, Sub() np.nuevo_asunto.PerformClick(), Function(f) f.estado.DataSource IsNot Nothing AndAlso f.estado.Text = "")
+        Hacer(na, Sub()
+                      na.asunto.Text = "PTE61/601"
+                      na.nombre_asunto.Text = "Pt asunto nuevo"
+                      na.delegacion.Text = "Pt Deleg Norte"
+                      na.div.Text = "MT"
+                      na.act.Text = "PTACT"
+                      na.estado.Text = "Cerrado"
+                      na.cliente.Text = "Cliente Pt"
+                      na.crearAsunto.PerformClick()
+                  End Sub)
+        Assert.Equal({"Cerrado|Cliente Pt|600|600|0|Pt asunto nuevo"}, Filas("SELECT a.estado_asunto_libro, a.cliente, a.id_delegacion_libro_asuntos, a.id_delegacion_proxima, s.subasunto, s.nombre_subasunto FROM asuntos a JOIN subasuntos s ON s.id_asunto = a.id_asunto WHERE a.asunto = 'PTE61/601'"))
+        ' Typing an existing asunto loads it: saving modifies it, and "Cambiar estado" reopens it.
+        Hacer(na, Sub()
+                      na.asunto.Text = "PTE61/601"
+                      GetType(Control).GetMethod("OnLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(na.asunto, {EventArgs.Empty})
+                  End Sub)
+        Assert.Equal({"Cliente Pt", "Cerrado", "True"}, {na.cliente.Text, na.estado.Text, na.Bt_CambiarEstadoAsunto.Visible.ToString()})
+        Hacer(na, Sub()
+                      na.nombre_asunto.Text = "Pt asunto nuevo"
+                      na.delegacion.Text = "Pt Deleg Norte"
+                      na.cliente.Text = "Cliente Pt 2"
+                      na.crearAsunto.PerformClick()
+                  End Sub)
+        Assert.Equal({"Cerrado|Cliente Pt 2"}, Filas("SELECT estado_asunto_libro, cliente FROM asuntos WHERE asunto = 'PTE61/601'"))
+        Hacer(na, Sub()
+                      na.asunto.Text = "PTE61/601"
+                      GetType(Control).GetMethod("OnLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(na.asunto, {EventArgs.Empty})
+                      na.estado.Text = "Abierto"
+                      na.Bt_CambiarEstadoAsunto.PerformClick()
+                  End Sub)
+        Assert.Equal({"Abierto|Cliente Pt 2"}, Filas("SELECT estado_asunto_libro, cliente FROM asuntos WHERE asunto = 'PTE61/601'"))
+        ' Closing the window hands the new asunto to the main window, which finds it.
+        Hacer(na, Sub() na.Close())
+        Volver(np)
+        Hacer(np, Sub() np.asunto.Text = "pte61")
+        Assert.Equal("PTE61/601", np.asunto.Text)
+        Assert.Equal({"Vas a crear un asunto nuevo, ¿Quieres continuar?", "Vas a modificar el asunto indicado, ¿Quieres continuar?"}, Ui.Mensajes)
+    End Sub
+
+    <Fact>
+    Public Sub Subasunto_se_renombra_y_se_borra_solo_si_no_esta_en_uso()
+        Datos.Ejecutar("INSERT INTO historico_picajes (id_hist_picaje, id_historico_contrato, id_subasunto, f_picaje, id_empleado_creacion, fh_creacion_picaje, origen_picaje) VALUES (6001, 601, 601, '2025-05-07', 600, NOW(), 'Nobita')")
+        Dim np As NuevoParte_form = Partes()
+        Elegir(np, np.asunto, np.lista_asuntos, "PT6000-9")
+        Ui.Respuestas.Enqueue("Pt renombrado")
+        Hacer(np, Sub() np.bt_renombrar_subasunto.PerformClick())
+        Assert.Equal({"Pt renombrado|Pt renombrado"}, Filas("SELECT nombre_subasunto, descripcion FROM subasuntos WHERE id_subasunto = 603"))
+        Hacer(np, Sub() np.btn_borrar_subasunto.PerformClick())
+        Assert.Equal(0L, Datos.Valor("SELECT COUNT(*) FROM subasuntos WHERE id_subasunto = 603"))
+        Assert.Equal("0", np.subasunto.Text)
+        Elegir(np, np.asunto, np.lista_asuntos, "PT6000-1")
+        Hacer(np, Sub() np.btn_borrar_subasunto.PerformClick())
+        Assert.Equal(1L, Datos.Valor("SELECT COUNT(*) FROM subasuntos WHERE id_subasunto = 601"))
+        Assert.Equal({"Subasunto eliminado correctamente.", "No se puede eliminar este subasunto porque esta en uso."}, Ui.Mensajes)
+    End Sub
+
+    <Fact>
+    Public Sub Delegacion_autorizada_en_un_subasunto_y_cancelar_no_la_cambia()
+        Dim np As NuevoParte_form = Partes()
+        Elegir(np, np.asunto, np.lista_asuntos, "PT6000-1")
+        Dim ic As FrmInputCombo = Abrir(Of FrmInputCombo)(np, Sub() np.bt_asignar_delegacion.PerformClick())
+        Hacer(ic, Sub()
+                      ic.cmbValores.SelectedIndex = ic.cmbValores.FindStringExact("Pt Deleg Sur")
+                      ic.btnAceptar.PerformClick()
+                  End Sub)
+        Volver(np)
+        Assert.Equal(601L, CLng(Datos.Valor("SELECT id_delegacion FROM subasuntos WHERE id_subasunto = 601")))
+        ic = Abrir(Of FrmInputCombo)(np, Sub() np.bt_asignar_delegacion.PerformClick())
+        Hacer(ic, Sub() ic.btnCancelar.PerformClick())
+        Volver(np)
+        Assert.Equal(601L, CLng(Datos.Valor("SELECT id_delegacion FROM subasuntos WHERE id_subasunto = 601")))
+        Assert.Empty(Ui.Mensajes)
+    End Sub
+    <Fact>
+    Public Sub Nuevo_calendario_guarda_los_festivos_y_las_horas_del_centro()
+        Dim np As NuevoParte_form = Partes()
+        Hacer(np, Sub()
+                      np.TabPicaje.SelectedIndex = 1
+                      CType(GetType(NuevoParte_form).GetField("frml", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(np), ventanaLoad).Timer1.Enabled = False
+                  End Sub)
+        Dim nc As NuevoCalendario_form = Abrir(Of NuevoCalendario_form)(np, Sub() np.new_calendario.PerformClick())
+        Hacer(nc, Sub() nc.centro.Text = "pt centro norte")
+        Hacer(nc, Sub()
+                      nc.new_calendario.ClickDate(New Date(Today.Year, 3, 19))
+                      nc.grid_horas_convenio.Rows.Add(1, "Convencionales", "8", "7", "01/01/" & Today.Year)
+                      nc.guardar_calendario.PerformClick()
+                  End Sub)
+        Assert.Contains("19/03/" & Today.Year, Filas("SELECT fecha FROM festivos_convenio WHERE id_centro_trabajo = 600"))
+        ' The centre's hours, loaded in the grid, are written again with the row typed in.
+        Assert.Equal({"1|Convencionales|8,00|8,00|01/01/2020|", "2|Extras|8,00|0,00|01/01/2020|", "3|Extras|8,00|0,00|01/01/2020|", "1|Convencionales|8,00|7,00|01/01/" & Today.Year & "|"},
+                     Filas("SELECT id_tipo_dia, tipo_agrupacion, hora_max, hora_min, f_ini, f_fin FROM horas_convenio WHERE id_centro_trabajo = 600 AND id_hora_conv > 602 ORDER BY id_hora_conv"))
+        Assert.Equal(0L, Datos.Valor("SELECT COUNT(*) FROM horas_convenio WHERE id_hora_conv BETWEEN 600 AND 602"))
+        Assert.Empty(Ui.Mensajes)
+    End Sub
+    ''' <summary>Sets the user's level (1 Nada, 2 Alerta visual, 3 Mensaje, 4 Bloqueo) of the alerts and reloads them as the
+    ''' configuration window does.</summary>
+    Private Sub Nivel(nivel As Integer, alertas As String)
+        Datos.Ejecutar("UPDATE empleados_estados_alertas_picajes e JOIN alertas_picajes a ON a.id_alerta_picaje = e.id_alerta_picaje SET e.id_estado_alerta = @p0 WHERE e.id_empleado = 600 AND FIND_IN_SET(a.cod_alerta, @p1)", nivel, alertas)
+        If ini IsNot Nothing Then ini.getAlertas()
+    End Sub
+
+    Private Function Picajes(empleado As Integer) As Long
+        Return Datos.Valor("SELECT COUNT(*) FROM historico_picajes h LEFT JOIN historico_contratos c ON c.id_historico_contrato = h.id_historico_contrato WHERE IFNULL(c.cod_empleado, h.id_empleado) = @p0", empleado)
+    End Function
+
+    <Fact>
+    Public Sub Alertas_en_bloqueo_avisan_y_no_dejan_guardar()
+        Datos.Ejecutar("INSERT INTO historico_picajes (id_hist_picaje, id_historico_contrato, id_subasunto, f_picaje, id_empleado_creacion, fh_creacion_picaje, origen_picaje) VALUES
+                (6002, 601, 601, '2025-03-15', 600, NOW(), 'Nobita'), (6003, 601, 601, '2025-03-10', 600, NOW(), 'Nobita');
+            INSERT INTO desglose_picaje (id_historico_picaje, id_tipo_hora, horas) VALUES (6002, 5, 2), (6003, 1, 4);")
+        Nivel(4, "A,B,C,D,E,F,J")
+        Dim np As NuevoParte_form = Partes()
+        ' D: picking a day with fewer hours than the minimum.
+        Rellenar(np, New Date(2025, 3, 10), "(P601) PARTESTEST UNO, ANE", Nothing, "PT6000-1")
+        Assert.Equal(&HFFFF0000, CObj(np.total_convencionales.ForeColor).ToArgb())
+        ' C: more normal hours than the maximum; A: normal hours on a Saturday (unlocked to be typed); F: festive hours on a
+        ' Saturday where the subasunto already has some; B: closed asunto; J: centre without a timetable.
+        For Each caso As Object() In {New Object() {New Date(2025, 3, 4), "(P601) PARTESTEST UNO, ANE", "PT6000-1", "h_normales", 9},
+                                      New Object() {New Date(2025, 3, 8), "(P601) PARTESTEST UNO, ANE", "PT6000-1", "h_normales", 4},
+                                      New Object() {New Date(2025, 3, 15), "(P601) PARTESTEST UNO, ANE", "PT6000-1", "h_festivos", 4},
+                                      New Object() {New Date(2025, 3, 5), "(P601) PARTESTEST UNO, ANE", "PT6001", "h_normales", 4},
+                                      New Object() {New Date(2025, 3, 7), "(P602) PARTESTEST DOS, MIKEL", "PT6000-1", "h_normales", 4}}
+            If caso(2) = "PT6001" Then Hacer(np, Sub() np.buscarCerrados.Checked = True)
+            Rellenar(np, caso(0), caso(1), "(P600) PARTESTEST, JEFE", caso(2))
+            Hacer(np, Sub()
+                          np.desbloquear_horas.PerformClick()
+                          np.h_normales.Value = 0
+                          np.h_festivos.Value = 0
+                          CType(np.Controls.Find(caso(3), True)(0), NumericUpDown).Value = caso(4)
+                          np.guardar.PerformClick()
+                      End Sub)
+        Next
+        Assert.Equal({"Horas convencionales por debajo del mínimo diario", "Horas convencionales por encima del máximo diario", "Horas normales en día no laborable o festivo",
+                      "Horas festivas ya imputadas ese día en el subasunto", "Asunto cerrado", "Centro sin horario de convenio para la fecha (Pt Centro Sur)"}, Ui.Mensajes)
+        Assert.Equal({2L, 0L}, {Picajes(601), Picajes(602)})
+    End Sub
+
+    <Fact>
+    Public Sub Alerta_de_horas_maximas_segun_su_nivel_pregunta_resalta_o_deja_pasar()
+        Dim np As NuevoParte_form = Partes()
+        Dim intento = Sub(respuesta As String)
+                          If respuesta IsNot Nothing Then Ui.Respuestas.Enqueue(respuesta)
+                          Hacer(np, Sub() np.guardar.PerformClick())
+                      End Sub
+        Dim llenar = Sub() Rellenar(np, New Date(2025, 3, 4), "(P601) PARTESTEST UNO, ANE", "(P600) PARTESTEST, JEFE", "PT6000-1", "h_normales", 9)
+        Nivel(3, "C")
+        llenar()
+        intento("No")
+        Assert.Equal(0L, Picajes(601))
+        intento("Yes")
+        Assert.Equal(1L, Picajes(601))
+        Nivel(2, "C")
+        llenar()
+        intento(Nothing)
+        ' Highlighted (255, 204, 204) and not saved.
+        Assert.Equal({1L, &HFFFFCCCC}, {Picajes(601), CLng(CObj(np.h_normales.BackColor).ToArgb())})
+        intento(Nothing)
+        Assert.Equal(2L, Picajes(601))
+        Nivel(1, "C")
+        llenar()
+        intento(Nothing)
+        Assert.Equal(3L, Picajes(601))
+        Assert.Equal({"Horas convencionales por encima del máximo diario ¿Quieres continuar?", "Horas convencionales por encima del máximo diario ¿Quieres continuar?"}, Ui.Mensajes)
+    End Sub
+
+    <Fact>
+    Public Sub Empleado_sin_contrato_con_aviso_se_guarda_pendiente_de_revisar_si_se_acepta()
+        Nivel(3, "E")
+        Dim np As NuevoParte_form = Partes()
+        Rellenar(np, New Date(2025, 3, 6), "(P603) PARTESTEST TRES, OLATZ", "(P600) PARTESTEST, JEFE", "PT6000-1", "h_normales", 8)
+        Ui.Respuestas.Enqueue("No")
+        Hacer(np, Sub() np.guardar.PerformClick())
+        Assert.Equal(0L, Picajes(603))
+        Ui.Respuestas.Enqueue("Yes")
+        Hacer(np, Sub() np.guardar.PerformClick())
+        Assert.Equal({"|603|1|1:8.00"}, Filas("SELECT h.id_historico_contrato, h.id_empleado, h.is_pdte_revisar, " & Desglose & " FROM historico_picajes h WHERE h.id_empleado = 603"))
+        Assert.Equal(2, Ui.Mensajes.Count)
+        Assert.StartsWith("Empleado sin contrato activo, conflicto con : (P603) PARTESTEST TRES, OLATZ", Ui.Mensajes(1))
+    End Sub
+    <Fact>
+    Public Sub Guardados_sin_servidor_quedan_en_cola_y_se_repiten_al_volver()
+        Datos.Ejecutar("INSERT INTO historico_picajes (id_hist_picaje, id_historico_contrato, revision, id_subasunto, f_picaje, observaciones, id_empleado_creacion, fh_creacion_picaje, origen_picaje)
+                VALUES (6004, 601, 1, 601, '2025-03-13', 'Antes', 600, '2025-03-13 10:00:00', 'Nobita');
+            INSERT INTO desglose_picaje (id_historico_picaje, id_tipo_hora, horas) VALUES (6004, 1, 8);")
+        Dim ajustes As Global.ControlDeHoras.My.MySettings = Global.ControlDeHoras.My.MySettings.Default
+        Dim bd As String = ajustes("db_prod")
+        ' While the server does not answer its ping and the database cannot be reached, saves go to the queue.
+        Dim sinServidor = Sub(guardar As Action)
+                              ajustes("host_servidor") = "nohost.invalid"
+                              ajustes("db_prod") = bd.Replace("port=23306", "port=1")
+                              Try
+                                  guardar()
+                              Finally
+                                  ajustes("db_prod") = bd
+                                  ajustes("host_servidor") = "127.0.0.1"
+                              End Try
+                          End Sub
+        Dim np As NuevoParte_form = Partes()
+        Rellenar(np, New Date(2025, 3, 12), "(P602) PARTESTEST DOS, MIKEL", "(P600) PARTESTEST, JEFE", "PT6000-1", "h_normales", 7)
+        Hacer(np, Sub() np.notas.Text = "Sin red")
+        sinServidor(Sub() Hacer(np, Sub() np.guardar.PerformClick()))
+        ClicCelda(np.grid_ult_picaje, "acciones", 0)
+        Dim ed As NuevoParte_form = Edicion()
+        sinServidor(Sub() Hacer(ed, Sub()
+                                        ed.h_normales.Value = 5
+                                        ed.guardar.PerformClick()
+                                    End Sub))
+        Assert.Equal({1, 1}, {Tools.arrayErrores("insertar").Count, Tools.arrayErrores("modificar").Count})
+        Assert.Equal(0L, Picajes(602))
+        ' The queue's timer (started at login) replays them once the server answers.
+        Dim cola As New Tools()
+        cola.cargarTempo()
+        Sin(Function() cola.getElementosArrayErrores() = 0 AndAlso Picajes(602) = 1)
+        Assert.Equal({"602|12/03/2025|Sin red|1:7.00"}, Filas("SELECT h.id_historico_contrato, h.f_picaje, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_historico_contrato = 602"))
+        Sin(Function() Filas("SELECT h.revision, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6004")(0) = "2|1:5.00")
+    End Sub
+End Class
