@@ -40,11 +40,7 @@ Public Class ReformaCalendarioDetalles
                 combo_bases.SelectedIndex = combo_bases.FindStringExact(_base_text)
                 AddHandler combo_bases.SelectedIndexChanged, AddressOf combo_bases_SelectedIndexChanged
             End If
-            Call getFesNacionales()
-            If _id_base > 0 Then
-                Call getFesCentro()
-                Call getFesExtraJorn()
-            End If
+            Call getFestivos()
             Call getDatosCalendario()
         End If
 
@@ -318,8 +314,16 @@ Public Class ReformaCalendarioDetalles
 
     End Sub
 
-    Private Sub getDatosCalendario()
-        Call cargarHorario()
+    Private Sub getFestivos()
+        Call getFesNacionales()
+        If _id_base > 0 Then
+            Call getFesCentro()
+            Call getFesExtraJorn()
+        End If
+    End Sub
+
+    Private Sub getDatosCalendario(Optional porDefecto As Boolean = True)
+        Call cargarHorario(porDefecto)
         Call cargarAlertasCalCentro()
     End Sub
 
@@ -489,13 +493,8 @@ Public Class ReformaCalendarioDetalles
     ' and without inserting the default timetable.
     Friend Sub cargarAlertas(grid As DataGridView)
         grid_alertas = grid
-        Call getFesNacionales()
-        If _id_base > 0 Then
-            Call getFesCentro()
-            Call getFesExtraJorn()
-        End If
-        Call cargarHorario(False)
-        Call cargarAlertasCalCentro()
+        Call getFestivos()
+        Call getDatosCalendario(False)
     End Sub
 
     Private Sub cargarAlertasCalCentro()

@@ -138,10 +138,11 @@ Public Class ResumenMensual_form
         End Try
     End Sub
 
-    Private Function idsSeleccionados() As List(Of String)
+    ''' <summary>The ids of the ticked entries, or of every entry listed (todos); never the totals row.</summary>
+    Private Function idsSeleccionados(Optional todos As Boolean = False) As List(Of String)
         Dim ids As New List(Of String)
         For Each fila As DataGridViewRow In grid_resumen.Rows
-            If fila.Cells("sel").Value = True AndAlso Not IsDBNull(fila.Cells("id_hist_picaje").Value) Then
+            If (todos OrElse fila.Cells("sel").Value = True) AndAlso Not IsDBNull(fila.Cells("id_hist_picaje").Value) Then
                 ids.Add(fila.Cells("id_hist_picaje").Value.ToString())
             End If
         Next
@@ -236,10 +237,9 @@ Public Class ResumenMensual_form
     ''' filter) within the period (inner filter, which it applies only when f_ini is not "0").
     ''' </summary>
     Private Sub exportar_Click(sender As Object, e As EventArgs) Handles exportar.Click
-        Dim ids As New List(Of String) From {"0"}
-        For Each fila As DataGridViewRow In grid_resumen.Rows
-            If Not IsDBNull(fila.Cells("id_hist_picaje").Value) Then ids.Add(fila.Cells("id_hist_picaje").Value.ToString())
-        Next
+        ' "0" keeps the IN list valid when nothing is listed.
+        Dim ids As List(Of String) = idsSeleccionados(True)
+        ids.Insert(0, "0")
         With New VentanaExportar
             .grid = grid_resumen
             .f_ini = f_ini
