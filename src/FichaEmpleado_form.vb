@@ -335,24 +335,19 @@ Public Class FichaEmpleado_form
 
             End If
         ElseIf e.KeyCode = Keys.F1 Then
-            ' The help window runs on its own STA thread, which Windows Forms requires, so its
-            ' ShowDialog does not block this form.
-            t = New System.Threading.Thread(AddressOf lanzarAyuda)
-            t.SetApartmentState(ApartmentState.STA)
-            t.Start()
+            ' The help window is not modal, so it does not block this form.
+            lanzarAyuda()
         End If
     End Sub
 
     Private Sub ayuda_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles ayuda.LinkClicked
-        t = New System.Threading.Thread(AddressOf lanzarAyuda)
-        t.SetApartmentState(ApartmentState.STA)
-        t.Start()
+        lanzarAyuda()
     End Sub
 
     Private Sub lanzarAyuda()
         Dim newVentanaAyuda As New VentanaAyuda
         newVentanaAyuda.indice = 8 'Ficha Empleado
-        newVentanaAyuda.ShowDialog()
+        newVentanaAyuda.Show()
     End Sub
 
     Private Sub FichaEmpleado_form_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

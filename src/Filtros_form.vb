@@ -1398,26 +1398,21 @@ Public Class Filtros_form
     End Sub
 
     Private Sub ayuda_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles ayuda.LinkClicked
-        ' The help window runs modally on its own thread, so it does not block this form. WinForms
-        ' windows need an STA thread.
-        t = New Threading.Thread(AddressOf lanzarAyuda)
-        t.SetApartmentState(Threading.ApartmentState.STA)
-        t.Start()
+        ' The help window is not modal, so it does not block this form.
+        lanzarAyuda()
     End Sub
 
     Private Sub Filtros_form_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview is on, so F1 reaches the form from whichever control has focus.
         If e.KeyCode = Keys.F1 Then
-            t = New Threading.Thread(AddressOf lanzarAyuda)
-            t.SetApartmentState(Threading.ApartmentState.STA)
-            t.Start()
+            lanzarAyuda()
         End If
     End Sub
 
     Private Sub lanzarAyuda()
         Dim ay As New VentanaAyuda()
         ay.indice = 7
-        ay.ShowDialog()
+        ay.Show()
     End Sub
 
     ''' <summary>

@@ -100,9 +100,11 @@ Public Class Inicio_form
             ' Recoge las alertas y las mete en la configuración 
             miConf()
         Catch mysqlEx As MySqlException
-            MsgBox(err.getError(_auth_id, Nothing, "MySqlException", mysqlEx.Message, "Carga Alertas", Nothing, Nothing, mysqlEx.Number), MsgBoxStyle.Critical)
+            Dim mensaje As String = err.getError(_auth_id, Nothing, "MySqlException", mysqlEx.Message, "Carga Alertas", Nothing, Nothing, mysqlEx.Number)
+            Invoke(Sub() MsgBox(mensaje, MsgBoxStyle.Critical))
         Catch ex As Exception
-            MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Carga Alertas", Nothing, Nothing, 0), MsgBoxStyle.Critical)
+            Dim mensaje As String = err.getError(_auth_id, Nothing, "Exception", ex.Message, "Carga Alertas", Nothing, Nothing, 0)
+            Invoke(Sub() MsgBox(mensaje, MsgBoxStyle.Critical))
         End Try
     End Sub
 
@@ -261,7 +263,8 @@ Public Class Inicio_form
     Private Sub partes_Click(sender As Object, e As EventArgs) Handles partes.Click
         If cargaCompletada Then
             ' Starts the worker before ShowDialog, because ShowDialog blocks this handler until
-            ' the loading window closes.
+            ' the loading window closes. The worker's completion opens the window on this thread,
+            ' inside the loading window's loop, and the window's Load closes the loading window.
             partes_worker.RunWorkerAsync()
 
             frml.timer_act = True
@@ -270,7 +273,7 @@ Public Class Inicio_form
             MsgBox("No se han terminado de cargar las alertas y permisos, prueba de nuevo en unos segundos")
         End If
     End Sub
-    Private Sub partes_worker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles partes_worker.DoWork
+    Private Sub partes_worker_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles partes_worker.RunWorkerCompleted
 
         With New NuevoParte_form
             ._auth_id = _auth_id
@@ -291,7 +294,7 @@ Public Class Inicio_form
             MsgBox("No se han terminado de cargar las alertas y permisos, prueba de nuevo en unos segundos")
         End If
     End Sub
-    Private Sub ficha_worker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles ficha_worker.DoWork
+    Private Sub ficha_worker_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles ficha_worker.RunWorkerCompleted
 
         With New FichaEmpleado_form
             ._id_empresa = empresa_sel
@@ -311,7 +314,7 @@ Public Class Inicio_form
             MsgBox("No se han terminado de cargar las alertas y permisos, prueba de nuevo en unos segundos")
         End If
     End Sub
-    Private Sub configuracion_worker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles configuracion_worker.DoWork
+    Private Sub configuracion_worker_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles configuracion_worker.RunWorkerCompleted
         With New configuracion_form()
             ._auth_id = _auth_id
             ._miCnf = miCnf
@@ -355,7 +358,7 @@ Public Class Inicio_form
 
     End Sub
 
-    Private Sub informes_worker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles informes_worker.DoWork
+    Private Sub informes_worker_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles informes_worker.RunWorkerCompleted
         With New Filtros_form()
             ._auth_id = _auth_id
             ._miCnf = miCnf

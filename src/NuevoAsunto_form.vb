@@ -17,7 +17,7 @@ Public Class NuevoAsunto_form
 
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Try
-            tool.CenterForm(Me, Me.ParentForm)
+            Invoke(Sub() tool.CenterForm(Me, Me.ParentForm))
 
             Dim conn As New MySqlConnection(New BBDD().conectionString)
             conn.Open()
@@ -42,10 +42,12 @@ Public Class NuevoAsunto_form
             dataSet = New DataSet
             drAdapter.Fill(dataSet)
 
-            delegacion.DataSource = dataSet.Tables(0)
-            delegacion.DisplayMember = "delegacion"
-            delegacion.ValueMember = "id_delegacion"
-            delegacion.ResetText()
+            Invoke(Sub()
+                       delegacion.DataSource = dataSet.Tables(0)
+                       delegacion.DisplayMember = "delegacion"
+                       delegacion.ValueMember = "id_delegacion"
+                       delegacion.ResetText()
+                   End Sub)
 
 
             strSQL = "SELECT siglas_centro_negocio AS cod_cn FROM centros_negocio"
@@ -60,10 +62,12 @@ Public Class NuevoAsunto_form
             dataSet = New DataSet
             drAdapter.Fill(dataSet)
 
-            cn.DataSource = dataSet.Tables(0)
-            cn.DisplayMember = "cod_cn"
-            cn.ValueMember = "cod_cn"
-            cn.ResetText()
+            Invoke(Sub()
+                       cn.DataSource = dataSet.Tables(0)
+                       cn.DisplayMember = "cod_cn"
+                       cn.ValueMember = "cod_cn"
+                       cn.ResetText()
+                   End Sub)
 
             strSQL = "SELECT id_division, cod_division FROM divisiones"
 
@@ -77,10 +81,12 @@ Public Class NuevoAsunto_form
             dataSet = New DataSet
             drAdapter.Fill(dataSet)
 
-            div.DataSource = dataSet.Tables(0)
-            div.DisplayMember = "cod_division"
-            div.ValueMember = "id_division"
-            div.ResetText()
+            Invoke(Sub()
+                       div.DataSource = dataSet.Tables(0)
+                       div.DisplayMember = "cod_division"
+                       div.ValueMember = "id_division"
+                       div.ResetText()
+                   End Sub)
 
             strSQL = "SELECT id_actividad, cod_actividad FROM actividades"
 
@@ -94,10 +100,12 @@ Public Class NuevoAsunto_form
             dataSet = New DataSet
             drAdapter.Fill(dataSet)
 
-            act.DataSource = dataSet.Tables(0)
-            act.DisplayMember = "cod_actividad"
-            act.ValueMember = "id_actividad"
-            act.ResetText()
+            Invoke(Sub()
+                       act.DataSource = dataSet.Tables(0)
+                       act.DisplayMember = "cod_actividad"
+                       act.ValueMember = "id_actividad"
+                       act.ResetText()
+                   End Sub)
 
             strSQL = "SELECT estado_asunto_libro AS estado FROM estados_asuntos WHERE is_permitido_picar_horas = 1"
 
@@ -111,17 +119,21 @@ Public Class NuevoAsunto_form
             dataSet = New DataSet
             drAdapter.Fill(dataSet)
 
-            estado.DataSource = dataSet.Tables(0)
-            estado.DisplayMember = "estado"
-            estado.ValueMember = "estado"
-            estado.ResetText()
+            Invoke(Sub()
+                       estado.DataSource = dataSet.Tables(0)
+                       estado.DisplayMember = "estado"
+                       estado.ValueMember = "estado"
+                       estado.ResetText()
+                   End Sub)
 
 
             conn.Close()
         Catch ex As MySqlException
-            MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Carga asunto", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
+            Dim mensaje As String = err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Carga asunto", Nothing, Nothing, ex.Number)
+            Invoke(Sub() MsgBox(mensaje, MsgBoxStyle.Critical))
         Catch ex As Exception
-            MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Carga asunto", Nothing, Nothing, 0), MsgBoxStyle.Critical)
+            Dim mensaje As String = err.getError(_auth_id, Nothing, "Exception", ex.Message, "Carga asunto", Nothing, Nothing, 0)
+            Invoke(Sub() MsgBox(mensaje, MsgBoxStyle.Critical))
         End Try
 
     End Sub

@@ -676,22 +676,18 @@ LEFT JOIN empresas AS e On e.cod_empresa = c.cod_empresa WHERE e.id_empresa = " 
 
 
     Private Sub ayuda_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles ayuda.LinkClicked
-        t = New Threading.Thread(AddressOf lanzarAyuda)
-        t.SetApartmentState(Threading.ApartmentState.STA)
-        t.Start()
+        lanzarAyuda()
     End Sub
     Private Sub lanzarAyuda()
         Dim a = New VentanaAyuda
 
         a.indice = 6
-        a.ShowDialog()
+        a.Show()
     End Sub
 
     Private Sub NuevoCalendario_form_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.F1 Then
-            t = New Threading.Thread(AddressOf lanzarAyuda)
-            t.SetApartmentState(Threading.ApartmentState.STA)
-            t.Start()
+            lanzarAyuda()
         End If
     End Sub
 

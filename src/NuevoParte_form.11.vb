@@ -118,23 +118,14 @@ Partial Public Class NuevoParte_form
                 MsgBox("Fecha incorrecta debes poner al menos el mes y el año", MsgBoxStyle.Exclamation, Nothing)
             End If
         Else
-            ' DoWork shows the summary form from the worker thread, while frml is shown modally
-            ' here.
+            ' The worker's completion shows the summary form on this thread, inside frml's loop.
             resumen_worker.RunWorkerAsync()
             frml.timer_act = True
             frml.ShowDialog()
         End If
     End Sub
 
-    Private Sub resumen_worker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles resumen_worker.DoWork
-        ' The summary closes frml in its Load (Tools.cerrarLoad), so frml must be open first (up to 2 s).
-        For espera As Integer = 1 To 200
-            Try
-                If Application.OpenForms.OfType(Of ventanaLoad)().Contains(frml) Then Exit For
-            Catch ex As InvalidOperationException
-            End Try
-            Threading.Thread.Sleep(10)
-        Next
+    Private Sub resumen_worker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles resumen_worker.RunWorkerCompleted
         Dim resumen = New ResumenMensual_form
         resumen.miCnf = _miCnf
         resumen._id_empresa = _id_empresa

@@ -338,8 +338,10 @@ Partial Public Class NuevoParte_form
                 End If
             Next
         End If
-        total_convencionales.Text = sumaConv
-        total_otras.Text = sumaOtras
+        Invoke(Sub()
+                   total_convencionales.Text = sumaConv
+                   total_otras.Text = sumaOtras
+               End Sub)
         bindingSource.DataSource = taulaParte
         e.Result = bindingSource
     End Sub

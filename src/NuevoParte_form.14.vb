@@ -264,12 +264,12 @@ Partial Public Class NuevoParte_form
 
         Catch ex As MySqlException
             err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Carga Tipos Horas", Nothing, Nothing, ex.Number)
-            MsgBox("No se pueden cargar datos", vbCritical)
-            Me.Close()
+            Invoke(Sub() MsgBox("No se pueden cargar datos", vbCritical))
+            Invoke(Sub() Me.Close())
         Catch ex As Exception
             err.getError(_auth_id, Nothing, "Exception", ex.Message, "Carga Tipos Horas", Nothing, Nothing)
-            MsgBox("No se pueden cargar datos", vbCritical)
-            Me.Close()
+            Invoke(Sub() MsgBox("No se pueden cargar datos", vbCritical))
+            Invoke(Sub() Me.Close())
         End Try
 
     End Sub

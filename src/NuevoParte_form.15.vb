@@ -364,7 +364,7 @@ Partial Public Class NuevoParte_form
         frml.ShowDialog()
     End Sub
 
-    Private Sub calendario_worker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles calendario_worker.DoWork
+    Private Sub calendario_worker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles calendario_worker.RunWorkerCompleted
         With New NuevoCalendario_form
             ._id_empresa = _id_empresa
             ._auth_id = _auth_id

@@ -72,14 +72,12 @@ Partial Public Class NuevoParte_form
         Else
             indiceAyuda = 3
         End If
-        t = New Threading.Thread(AddressOf Me.lanzarAyuda)
-        t.SetApartmentState(Threading.ApartmentState.STA)
-        t.Start()
+        lanzarAyuda()
     End Sub
 
     Private Sub lanzarAyuda()
         Dim va As New VentanaAyuda() With {.indice = indiceAyuda}
-        va.ShowDialog()
+        va.Show()
     End Sub
     Private Sub NuevoParte_form_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Dispose(True)
@@ -224,12 +222,16 @@ Partial Public Class NuevoParte_form
     End Sub
 
     Private Sub BackgroundWorkerCola_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorkerCola.DoWork
-        If tool.hayInternet = True Then
+        e.Result = tool.hayInternet
+    End Sub
+
+    Private Sub BackgroundWorkerCola_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorkerCola.RunWorkerCompleted
+        If e.Result = True Then
             ToolStripStatusLabel3.ForeColor = System.Drawing.Color.Green
         Else
             ToolStripStatusLabel3.ForeColor = System.Drawing.Color.Red
         End If
-        ToolStripStatusLabel3.Text = IIf(tool.hayInternet = True, "Conectado", "Sin Conexión") & ";"
+        ToolStripStatusLabel3.Text = IIf(e.Result = True, "Conectado", "Sin Conexión") & ";"
         ToolStripStatusLabel1.Text = " Total Encolados: " & tool.getTotalCola & "; Pendientes: " & tool.getElementosArrayErrores & "; Correctos: " & tool.getCorrectosCola & "; Con error: " & tool.getErroresCola & ";"
     End Sub
 

@@ -151,16 +151,22 @@ Partial Public Class NuevoParte_form
     End Sub
 
     ''' <summary>
-    ''' This shows the count of pending error entries. It does nothing while the label does not
-    ''' exist, and any failure reading the count shows 0 rather than raising.
+    ''' This shows the count of pending error entries. It does nothing while the label or the
+    ''' window does not exist, and any failure reading the count shows 0 rather than raising. It
+    ''' runs on the timer's thread, so the label is written on the window's thread.
     ''' </summary>
     Private Sub estadoArrayError()
 
-        If Not IsNothing(pdteError) Then
+        If Not IsNothing(pdteError) AndAlso IsHandleCreated Then
+            Dim texto As String
             Try
-                pdteError.Text = "Pendientes: " & tool.getElementosArrayErrores()
+                texto = "Pendientes: " & tool.getElementosArrayErrores()
             Catch ex As Exception
-                pdteError.Text = "Pendientes: 0"
+                texto = "Pendientes: 0"
+            End Try
+            Try
+                BeginInvoke(Sub() pdteError.Text = texto)
+            Catch ex As Exception
             End Try
         End If
 

@@ -6,7 +6,7 @@ Imports MySqlConnector
 Partial Public Class NuevoParte_form
     Inherits System.Windows.Forms.Form
 
-    Private Sub cargainicial_worker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles cargaInicial_worker.DoWork
+    Private Sub cargainicial_worker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles cargaInicial_worker.RunWorkerCompleted
         Try
             lista_subasuntos.Sorted = True
             lista_asuntos.Sorted = True
@@ -124,12 +124,12 @@ Partial Public Class NuevoParte_form
         Catch ex As MySqlException
             err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Carga datos Partes", Nothing, Nothing, ex.Number)
             ' Any load failure is logged, reported and closes the form.
-            MsgBox("No se pueden cargar datos", MsgBoxStyle.Critical)
-            Me.Close()
+            Invoke(Sub() MsgBox("No se pueden cargar datos", MsgBoxStyle.Critical))
+            Invoke(Sub() Me.Close())
         Catch ex As Exception
             err.getError(_auth_id, Nothing, "Exception", ex.Message, "Carga datos Partes", Nothing, Nothing, Nothing)
-            MsgBox("No se pueden cargar datos", MsgBoxStyle.Critical)
-            Me.Close()
+            Invoke(Sub() MsgBox("No se pueden cargar datos", MsgBoxStyle.Critical))
+            Invoke(Sub() Me.Close())
         End Try
     End Sub
 
@@ -215,10 +215,8 @@ Partial Public Class NuevoParte_form
             e.Result = BindingUP
         Catch ex As MySqlException
             err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Ultimo Picaje", Nothing, Nothing, ex.Number)
-            grid_ult_picaje.DataSource = Nothing
         Catch ex As Exception
             err.getError(_auth_id, Nothing, "Exception", ex.Message, "Ultimo Picaje", Nothing, Nothing, Nothing)
-            grid_ult_picaje.DataSource = Nothing
         End Try
     End Sub
 

@@ -234,10 +234,12 @@ Partial Public Class NuevoParte_form
                     ' When the contract changed, the employee box is unlocked if locked and
                     ' cleared, forcing a new choice valid for the date.
                     If cambio_contrato Then
-                        If Not empleados.Enabled Then
-                            lock_empleado_Click(lock_empleado, New EventArgs)
-                        End If
-                        empleados.Text = ""
+                        Invoke(Sub()
+                                   If Not empleados.Enabled Then
+                                       lock_empleado_Click(lock_empleado, New EventArgs)
+                                   End If
+                                   empleados.Text = ""
+                               End Sub)
                     End If
                 Else
                     'si no existe empleados.text, ir a por las horas de la nueva fecha

@@ -110,11 +110,8 @@ Partial Public Class NuevoParte_form
                 indiceAyuda = 3
             End If
 
-            ' The help runs on its own thread. Windows Forms UI on that thread needs a
-            ' single-threaded apartment. indiceAyuda is 2 on the first tab and 3 on any other.
-            t = New Thread(New ThreadStart(AddressOf lanzarAyuda))
-            t.SetApartmentState(ApartmentState.STA)
-            t.Start()
+            ' The help window is not modal. indiceAyuda is 2 on the first tab and 3 on any other.
+            lanzarAyuda()
         ElseIf e.KeyCode = Keys.F2 Then
             ' F2 to F7 toggle a field between enabled and disabled. limpiarCampos only clears
             ' enabled fields, so a disabled field keeps its value for the next entry.

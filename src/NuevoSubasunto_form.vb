@@ -178,24 +178,19 @@ Public Class NuevoSubasunto_form
             SendKeys.Send("{TAB}")
             e.Handled = False
         ElseIf e.KeyCode = Keys.F1 Then
-            ' The help dialog runs on its own STA thread so that this form is not blocked. Each
-            ' press starts a new thread, and t keeps only the latest one.
-            t = New Threading.Thread(AddressOf lanzarAyuda)
-            t.SetApartmentState(Threading.ApartmentState.STA)
-            t.Start()
+            ' The help window is not modal, so this form is not blocked. Each press opens a new one.
+            lanzarAyuda()
         End If
     End Sub
 
     Private Sub ayuda_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles ayuda.LinkClicked
-        t = New Threading.Thread(AddressOf lanzarAyuda)
-        t.SetApartmentState(Threading.ApartmentState.STA)
-        t.Start()
+        lanzarAyuda()
     End Sub
 
     Private Sub lanzarAyuda()
         Dim ayuda As New VentanaAyuda
         ayuda.indice = 4
-        ayuda.ShowDialog()
+        ayuda.Show()
     End Sub
 
     Private Sub NuevoSubasunto_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress

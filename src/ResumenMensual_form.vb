@@ -1,6 +1,5 @@
 Imports MySqlConnector
 Imports System.Globalization
-Imports System.Threading
 
 ''' <summary>
 ''' Resumen Picajes: the entries that match the filters of the Partes window, with their hours per
@@ -23,7 +22,6 @@ Public Class ResumenMensual_form
     Private f_ini As String = "0"
     Private f_fin As String = "0"
     Private hayCambios As Boolean = False
-    Private t As Thread
 
     Private Sub ResumenMensual_form_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         CheckForIllegalCrossThreadCalls = False
@@ -254,16 +252,14 @@ Public Class ResumenMensual_form
 
     Private Sub ResumenMensual_form_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F1 Then
-            t = New Thread(AddressOf lanzarAyuda)
-            t.SetApartmentState(ApartmentState.STA)
-            t.Start()
+            lanzarAyuda()
         End If
     End Sub
 
     Private Sub lanzarAyuda()
         Dim ayuda As New VentanaAyuda
         ayuda.indice = 5
-        ayuda.ShowDialog()
+        ayuda.Show()
     End Sub
 
     Private Sub ResumenMensual_form_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed

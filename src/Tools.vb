@@ -6,6 +6,8 @@ Public Class Tools
     Private auth_id, id_historico_picaje, tipo_mensaje, mensaje, motivo As String
     Private tempoCallBack As TimerCallback
     Private tempo As System.Threading.Timer
+    ' The thread of the windows, where cargarTempo is called (the login).
+    Private contexto As SynchronizationContext
     Public Shared arrayErrores As Hashtable = New Hashtable()
     Dim ocupado As Boolean
 
@@ -18,6 +20,7 @@ Public Class Tools
     End Sub
 
     Public Sub cargarTempo()
+        contexto = SynchronizationContext.Current
         tempoCallBack = AddressOf vaciarArray
         tempo = New System.Threading.Timer(tempoCallBack, Nothing, 0, 2000)
         ocupado = False
@@ -32,35 +35,40 @@ Public Class Tools
 
                 If arrayTemp.Count > 0 And ocupado = False Then
                     ocupado = True
-                    Dim seleccion As NuevoParte_form = New NuevoParte_form
+                    ' The hidden Partes window that replays the queue is made, used and disposed on the windows'
+                    ' thread (libgdiplus fails when its fonts are freed on another thread while windows draw).
+                    contexto.Send(Sub(estado)
+                                      Dim seleccion As NuevoParte_form = New NuevoParte_form
 
-                    Dim myEnumerator As IDictionaryEnumerator = arrayTemp.GetEnumerator()
-                    While myEnumerator.MoveNext()
-                        Dim temp As DictionaryEntry = myEnumerator.Current
+                                      Dim myEnumerator As IDictionaryEnumerator = arrayTemp.GetEnumerator()
+                                      While myEnumerator.MoveNext()
+                                          Dim temp As DictionaryEntry = myEnumerator.Current
 
-                        If temp.Key = "insertar" Then
-                            For Each value In temp.Value
-                                seleccion.notas.Text = value(10)
-                                seleccion.guardarPicaje(value(0), value(1), value(2), value(3), value(4), value(5), value(6), value(7), True, value(8), value(9))
-                                correctosCola += 1
-                            Next
+                                          If temp.Key = "insertar" Then
+                                              For Each value In temp.Value
+                                                  seleccion.notas.Text = value(10)
+                                                  seleccion.guardarPicaje(value(0), value(1), value(2), value(3), value(4), value(5), value(6), value(7), True, value(8), value(9))
+                                                  correctosCola += 1
+                                              Next
 
-                        ElseIf temp.Key = "modificar" Then
-                            For Each value In temp.Value
-                                seleccion.modificarPicaje(value(0), value(1), value(2), value(3), value(4), value(5), value(6), value(7), value(8), value(9), value(10), value(11), value(12), value(13), True, value(14), value(15))
-                                correctosCola += 1
-                            Next
-                        ElseIf temp.Key = "logs" Then
-                            Dim bd = New BBDD()
+                                          ElseIf temp.Key = "modificar" Then
+                                              For Each value In temp.Value
+                                                  seleccion.modificarPicaje(value(0), value(1), value(2), value(3), value(4), value(5), value(6), value(7), value(8), value(9), value(10), value(11), value(12), value(13), True, value(14), value(15))
+                                                  correctosCola += 1
+                                              Next
+                                          ElseIf temp.Key = "logs" Then
+                                              Dim bd = New BBDD()
 
-                            If (Not bd.isOpen()) Then : bd.abrirConexion() : End If
-                            For Each sentencia In temp.Value
-                                bd.manipuladorDatos(sentencia)
-                                correctosCola += 1
-                            Next
-                            bd.cerrarConexion()
-                        End If
-                    End While
+                                              If (Not bd.isOpen()) Then : bd.abrirConexion() : End If
+                                              For Each sentencia In temp.Value
+                                                  bd.manipuladorDatos(sentencia)
+                                                  correctosCola += 1
+                                              Next
+                                              bd.cerrarConexion()
+                                          End If
+                                      End While
+                                      seleccion.Dispose()
+                                  End Sub, Nothing)
                     arrayTemp.Clear()
 
                     ocupado = False
@@ -170,8 +178,8 @@ Public Class Tools
         For Each frm In Application.OpenForms()
             If (frm.Name.Equals("ventanaLoad")) Then
                 Try
-                    ' The window opening on the other thread has disabled the loader with its own
-                    ' ShowDialog, and a disabled window ignores Close.
+                    ' The window opening inside the loader's loop has disabled the loader with its
+                    ' own ShowDialog, and a disabled window ignores Close.
                     frm.Enabled = True
                     frm.close()
                 Catch ex As Exception

@@ -159,9 +159,7 @@ Public Class configuracion_form
         If e.KeyCode = Keys.F12 Then
             Call guardarcambios()
         ElseIf e.KeyCode = Keys.F1 Then
-            t = New Thread(AddressOf lanzarAyuda)
-            t.SetApartmentState(ApartmentState.STA)
-            t.Start()
+            lanzarAyuda()
         End If
     End Sub
 
@@ -205,14 +203,12 @@ Public Class configuracion_form
     End Sub
 
     Private Sub ayuda_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles ayuda.LinkClicked
-        t = New Thread(AddressOf lanzarAyuda)
-        t.SetApartmentState(ApartmentState.STA)
-        t.Start()
+        lanzarAyuda()
     End Sub
     Private Sub lanzarAyuda()
         Dim myAyuda As New VentanaAyuda
         myAyuda.indice = 9
-        myAyuda.ShowDialog()
+        myAyuda.Show()
     End Sub
 
     Private Sub empresa_combo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles empresa_combo.SelectedIndexChanged

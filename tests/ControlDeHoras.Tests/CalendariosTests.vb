@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class CalendariosTests
     Implements IDisposable
 
@@ -32,72 +30,28 @@ Public Class CalendariosTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' Innermost window first: Mono ignores Close on a window that has another modal one over it.
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToArray()
-            Try
-                If f.IsHandleCreated Then f.BeginInvoke(Sub() f.Close())
-                Hasta(Function() Not f.Visible, 5)
-            Catch ex As Exception
-            End Try
-        Next
+        Ui.CerrarTodo()
     End Sub
 
-    ''' <summary>Waits without pumping this thread's messages, as all the windows run on another thread: under Mono a
-    ''' second thread reading X events can take the one a window's thread waits for, which then hangs (XIfEvent).</summary>
-    Private Sub Hasta(condicion As Func(Of Boolean), Optional segundos As Integer = 20)
-        Dim fin As DateTime = DateTime.Now.AddSeconds(segundos)
-        Do Until condicion()
-            If DateTime.Now > fin Then Throw New TimeoutException()
-            Threading.Thread.Sleep(50)
-        Loop
-    End Sub
-
-    Private Function Ventana(Of T As Form)() As T
-        Dim f As T = Nothing
-        Hasta(Function()
-                  Try
-                      f = Application.OpenForms.OfType(Of T)().ToArray().FirstOrDefault(Function(x) x.Visible)
-                  Catch ex As InvalidOperationException ' the list changed meanwhile
-                  End Try
-                  Return f IsNot Nothing
-              End Function)
-        Return f
-    End Function
-
-    ''' <summary>Opens Configuración as Inicio_form's configuracion_worker does (modal, on a thread of its own),
-    ''' clicks Calendarios and chooses the year.</summary>
+    ''' <summary>Inicio → Configuración → Calendarios, and chooses the year.</summary>
     Private Function Calendarios(anyo As Integer) As ReformaCalendario_form
-        ' The user's companies as Inicio_form loads them; Inicio_form is not shown, so every window runs on one thread.
-        Dim ini As New Inicio_form With {._auth_id = 1, ._idsModificar = New List(Of String)}
-        ini.getAlertas()
-        Dim hilo As New Threading.Thread(Sub()
-                                             With New configuracion_form With {._auth_id = 1, ._miCnf = Inicio_form.miCnf, ._parent = ini, ._id_empresa = ini.empresa_sel}
-                                                 .ShowDialog()
-                                             End With
-                                         End Sub) With {.IsBackground = True}
-        hilo.Start()
-        Dim cnf As configuracion_form = Ventana(Of configuracion_form)()
-        cnf.BeginInvoke(Sub() cnf.ir_calendarios.PerformClick())
-        Dim cal As ReformaCalendario_form = Ventana(Of ReformaCalendario_form)()
-        En(cal, Sub() cal.ano_sel.SelectedIndex = cal.ano_sel.FindStringExact(anyo.ToString()))
+        Dim cnf As configuracion_form = Ui.Abrir(Of configuracion_form)(Ui.Inicio(1).configuracion)
+        Ui.Lanzar(Sub() cnf.ir_calendarios.PerformClick())
+        Dim cal As ReformaCalendario_form = Ui.Esperar(Of ReformaCalendario_form)()
+        Ui.Hacer(Sub() cal.ano_sel.SelectedIndex = cal.ano_sel.FindStringExact(anyo.ToString()))
         Return cal
     End Function
 
-    ''' <summary>Runs the action on the window's thread and waits for it. (Under Mono, Control.Invoke runs it on
-    ''' this thread while the window is still being created.)</summary>
-    Private Sub En(c As Control, accion As Action)
-        c.EndInvoke(c.BeginInvoke(accion))
-    End Sub
-
     ''' <summary>Waits until the window has closed and its opener has handled the close (reloading its grids).</summary>
-    Private Sub Cerrada(f As Form, abridor As Control)
-        Hasta(Function() Not f.Visible)
-        En(abridor, Sub() abridor.Refresh())
+    Private Sub Cerrada(f As Form)
+        Ui.EsperarA(Function() Not f.Visible)
+        Ui.Listo()
     End Sub
 
-    ''' <summary>Clicks a cell as the user does, without waiting: the handler may show a modal window.</summary>
-    Private Sub Pulsar(g As DataGridView, columna As Integer, fila As Integer)
-        g.BeginInvoke(Sub() GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New DataGridViewCellEventArgs(columna, fila)}))
+    ''' <summary>Clicks a cell's content as the user does; when it opens a modal window, without waiting.</summary>
+    Private Sub Pulsar(g As DataGridView, columna As Integer, fila As Integer, Optional abreVentana As Boolean = True)
+        Dim clic As Action = Sub() Ui.Llamar(g, "OnCellContentClick", New DataGridViewCellEventArgs(columna, fila))
+        If abreVentana Then Ui.Lanzar(clic) Else Ui.Hacer(clic)
     End Sub
 
     ''' <summary>The row whose cell in the given column holds the id.</summary>
@@ -108,8 +62,7 @@ Public Class CalendariosTests
     ''' <summary>Opens the centre's calendar ("Editar") and waits until it has loaded.</summary>
     Private Function Detalles(cal As ReformaCalendario_form, centro As Integer) As ReformaCalendarioDetalles
         Pulsar(cal.grid_calendarios_centros, 10, Fila(cal.grid_calendarios_centros, centro).Index)
-        Dim det As ReformaCalendarioDetalles = Ventana(Of ReformaCalendarioDetalles)()
-        En(det, Sub() det.Refresh()) ' runs once Load has finished on the window's thread
+        Dim det As ReformaCalendarioDetalles = Ui.Esperar(Of ReformaCalendarioDetalles)()
         Return det
     End Function
 
@@ -120,7 +73,7 @@ Public Class CalendariosTests
         Dim completo As DataGridViewRow = Fila(cal.grid_calendarios_centros, 800)
         ' 261 weekdays in 2012 less 4 holidays on weekdays, at 8 hours.
         Assert.Equal({"Cal Deleg 800", "Cal Completo", "Solvirel-e", "1", "1", "2056,00", "..."}, Enumerable.Range(2, 7).Select(Function(i) completo.Cells(i).Value.ToString()))
-        En(cal, Sub() cal.comprobarAlertas.PerformClick())
+        Ui.Hacer(Sub() cal.comprobarAlertas.PerformClick())
         ' 2012 starts on a Sunday, which has no weekday hours: centre 800 still has every rule, so no alert.
         Assert.Equal("Sin validar", Fila(cal.grid_calendarios_centros, 800).Cells(8).Value)
         ' No base calendar, no centre or "exceso jornada" holidays, five missing hour rules and uncovered days.
@@ -133,15 +86,15 @@ Public Class CalendariosTests
         Dim cal As ReformaCalendario_form = Calendarios(2013)
         Assert.True(IsDBNull(cal.grid_calendario_base(2, 0).Value))
         Pulsar(cal.grid_calendario_base, 4, 0)
-        Dim det As ReformaCalendarioDetalles = Ventana(Of ReformaCalendarioDetalles)()
-        En(det, Sub()
+        Dim det As ReformaCalendarioDetalles = Ui.Esperar(Of ReformaCalendarioDetalles)()
+        Ui.Hacer(Sub()
                 det.MonthCalendar1.ClickDate(#1/1/2013#)
                 det.MonthCalendar8.ClickDate(#8/15/2013#)
                 det.MonthCalendar8.ClickDate(#8/16/2013#)
                 det.MonthCalendar8.ClickDate(#8/16/2013#)
                 det.guardar_calendario.PerformClick()
             End Sub)
-        Cerrada(det, cal)
+        Cerrada(det)
         Assert.Equal("2", cal.grid_calendario_base(2, 0).Value.ToString())
         Dim base As Object = Datos.Valor("SELECT id_calendario_base FROM calendarios_base WHERE id_empresa = 1 AND anyo = 2013 AND cod_empleado_crea = 1")
         Assert.Equal({"2013-01-01", "2013-08-15"}, Datos.Tabla("SELECT DATE_FORMAT(fecha, '%Y-%m-%d') FROM festivos_convenio WHERE id_calendario_base = @p0 AND id_centro_trabajo IS NULL AND id_tipo_festivo = 1 ORDER BY fecha", base).Rows.Cast(Of DataRow)().Select(Function(r) r(0)))
@@ -152,14 +105,14 @@ Public Class CalendariosTests
     Public Sub Calendario_de_centro_guarda_su_calendario_base_y_festivos_y_lo_desvalida()
         Dim cal As ReformaCalendario_form = Calendarios(2014)
         Dim det As ReformaCalendarioDetalles = Detalles(cal, 802)
-        En(det, Sub()
+        Ui.Hacer(Sub()
                 det.combo_bases.SelectedIndex = det.combo_bases.FindStringExact("Solvirel-e")
                 det.MonthCalendar3.ClickDate(#3/19/2014#)
                 det.radio_exceso.Checked = True
                 det.MonthCalendar12.ClickDate(#12/24/2014#)
                 det.guardar_calendario.PerformClick()
             End Sub)
-        Cerrada(det, cal)
+        Cerrada(det)
         Dim centro As DataGridViewRow = Fila(cal.grid_calendarios_centros, 802)
         Assert.Equal({"Solvirel-e", "1", "1"}, {centro.Cells(4).Value.ToString(), centro.Cells(5).Value.ToString(), centro.Cells(6).Value.ToString()})
         Assert.Equal({"2014-03-19 801 2", "2014-12-24 801 3"}, Datos.Tabla("SELECT CONCAT_WS(' ', fecha, id_calendario_base, id_tipo_festivo) FROM festivos_convenio WHERE id_centro_trabajo = 802 ORDER BY fecha").Rows.Cast(Of DataRow)().Select(Function(r) r(0)))
@@ -174,7 +127,7 @@ Public Class CalendariosTests
         Assert.Equal(Datos.Valor("SELECT COUNT(*) FROM horas_convenio WHERE id_centro_trabajo IS NULL"), Datos.Valor("SELECT COUNT(*) FROM horas_convenio WHERE id_centro_trabajo = 803"))
         Assert.Contains(det.grid_horario.Rows.Cast(Of DataGridViewRow)(), Function(r) r.Cells(4).Value = "Convencionales" AndAlso r.Cells(3).Value = "L,M,X,J,V")
         ' A closed period whose start day of month is later than its end's (5 March - 1 December).
-        En(det, Sub()
+        Ui.Hacer(Sub()
                 det.combo_tipos_dias.SelectedIndex = det.combo_tipos_dias.FindStringExact("Entre semana")
                 det.combo_tipos_horas.SelectedIndex = det.combo_tipos_horas.FindStringExact("Extras")
                 det.periodo_abierto.Checked = False
@@ -186,8 +139,7 @@ Public Class CalendariosTests
         Assert.Empty(Ui.Mensajes)
         Dim id As Integer = Datos.Valor("SELECT id_hora_conv FROM horas_convenio WHERE id_centro_trabajo = 803 AND f_ini = '2014-03-05' AND f_fin = '2014-12-01' AND id_tipo_dia = 1 AND tipo_agrupacion = 'Extras' AND hora_max = 2")
         Assert.Equal(5L, Datos.Valor("SELECT COUNT(*) FROM horas_convenio_dias WHERE id_hora_conv = @p0", id))
-        Pulsar(det.grid_horario, 8, Fila(det.grid_horario, id, 7).Index)
-        En(det, Sub() det.Refresh())
+        Pulsar(det.grid_horario, 8, Fila(det.grid_horario, id, 7).Index, False)
         Assert.Equal(0L, Datos.Valor("SELECT COUNT(*) FROM horas_convenio WHERE id_hora_conv = @p0", id))
         Assert.Equal(0L, Datos.Valor("SELECT COUNT(*) FROM horas_convenio_dias WHERE id_hora_conv = @p0", id))
         Assert.Null(Fila(det.grid_horario, id, 7))
@@ -198,12 +150,12 @@ Public Class CalendariosTests
         Dim cal As ReformaCalendario_form = Calendarios(2014)
         Dim det As ReformaCalendarioDetalles = Detalles(cal, 807)
         Pulsar(det.grid_horario, 9, Fila(det.grid_horario, 8010, 7).Index)
-        Dim fin As ventanaFinalizarPeriodo = Ventana(Of ventanaFinalizarPeriodo)()
-        En(fin, Sub()
+        Dim fin As ventanaFinalizarPeriodo = Ui.Esperar(Of ventanaFinalizarPeriodo)()
+        Ui.Hacer(Sub()
                 fin.DateTimePicker1.Value = #6/30/2014#
                 fin.Button1.PerformClick()
             End Sub)
-        Cerrada(fin, det)
+        Cerrada(fin)
         Assert.Equal(#6/30/2014#, Fila(det.grid_horario, 8010, 7).Cells(1).Value)
         Assert.Equal(#6/30/2014#, Datos.Valor("SELECT f_fin FROM horas_convenio WHERE id_hora_conv = 8010"))
         Assert.Empty(Ui.Mensajes)
@@ -213,12 +165,12 @@ Public Class CalendariosTests
     Public Sub Copiar_calendario_cierra_el_horario_del_destino_y_le_copia_horas_y_festivos()
         Dim cal As ReformaCalendario_form = Calendarios(2015)
         Pulsar(cal.grid_calendarios_centros, 11, Fila(cal.grid_calendarios_centros, 804).Index)
-        Dim cop As ventanaCopiarcalendario = Ventana(Of ventanaCopiarcalendario)()
-        En(cop, Sub()
+        Dim cop As ventanaCopiarcalendario = Ui.Esperar(Of ventanaCopiarcalendario)()
+        Ui.Hacer(Sub()
                 cop.centros_list.SetItemChecked(cop.centros_list.Items.IndexOf("(805) - Cal Destino"), True)
                 cop.aceptar.PerformClick()
             End Sub)
-        Hasta(Function() Not cop.Visible)
+        Ui.EsperarA(Function() Not cop.Visible)
         Assert.Equal(#12/31/2014#, Datos.Valor("SELECT f_fin FROM horas_convenio WHERE id_hora_conv = 8030"))
         Assert.Equal("2015-01-01 7.00 5", Datos.Valor("SELECT CONCAT_WS(' ', h.f_ini, h.hora_min, COUNT(d.id_hora_convenio_dia)) FROM horas_convenio AS h JOIN horas_convenio_dias AS d ON d.id_hora_conv = h.id_hora_conv WHERE h.id_centro_trabajo = 805 AND h.f_fin IS NULL GROUP BY h.id_hora_conv"))
         Assert.Equal({"2015-05-15 802 2", "2015-12-24 802 3"}, Datos.Tabla("SELECT CONCAT_WS(' ', fecha, id_calendario_base, id_tipo_festivo) FROM festivos_convenio WHERE id_centro_trabajo = 805 ORDER BY fecha").Rows.Cast(Of DataRow)().Select(Function(r) r(0)))
@@ -230,8 +182,7 @@ Public Class CalendariosTests
         ' Centre 806 is validated for 2015 only.
         Dim cal As ReformaCalendario_form = Calendarios(2016)
         Assert.Equal("", Fila(cal.grid_calendarios_centros, 806).Cells(9).Value)
-        Pulsar(cal.grid_calendarios_centros, 12, Fila(cal.grid_calendarios_centros, 806).Index)
-        En(cal, Sub() cal.Refresh())
+        Pulsar(cal.grid_calendarios_centros, 12, Fila(cal.grid_calendarios_centros, 806).Index, False)
         Assert.Equal("DEMO, USUARIO", Fila(cal.grid_calendarios_centros, 806).Cells(9).Value)
         Assert.Equal(1, Datos.Valor("SELECT cod_empleado_valida FROM calendarios_validaciones WHERE id_centro_trabajo = 806 AND anyo = 2016 AND cod_empleado_desvalida IS NULL"))
         Assert.Empty(Ui.Mensajes)
@@ -240,10 +191,9 @@ Public Class CalendariosTests
     <Fact>
     Public Sub El_numero_de_alertas_abre_la_lista_de_alertas_del_centro()
         Dim cal As ReformaCalendario_form = Calendarios(2012)
-        En(cal, Sub() cal.comprobarAlertas.PerformClick())
+        Ui.Hacer(Sub() cal.comprobarAlertas.PerformClick())
         Pulsar(cal.grid_calendarios_centros, 8, Fila(cal.grid_calendarios_centros, 801).Index)
-        Dim ver As ventanaVerAlertasCalendario = Ventana(Of ventanaVerAlertasCalendario)()
-        En(ver, Sub() ver.Refresh())
+        Dim ver As ventanaVerAlertasCalendario = Ui.Esperar(Of ventanaVerAlertasCalendario)()
         Assert.Equal("Calendario Cal Vacio", ver.calendario_text.Text)
         Dim alertas As String() = ver.grid_alertas.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(0).Value.ToString()).ToArray()
         Assert.Equal(Fila(cal.grid_calendarios_centros, 801).Cells(8).Value, alertas.Length.ToString())

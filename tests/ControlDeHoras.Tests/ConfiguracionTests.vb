@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class ConfiguracionTests
     Implements IDisposable
 
@@ -32,65 +30,23 @@ Public Class ConfiguracionTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' Windows on the workers' threads close later; the next test must not meet them.
-        For i As Integer = 1 To 10
-            Ui.CerrarTodo()
-            If Application.OpenForms.Count = 0 Then Exit For
-        Next
+        Ui.CerrarTodo()
     End Sub
 
-    Private Function Inicio(usuario As Long) As Inicio_form
-        Dim f As New Inicio_form With {._auth_id = usuario, ._idsModificar = New List(Of String)}
-        f.Show()
-        Ui.EsperarA(Function() GetType(Inicio_form).GetField("cargaCompletada", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-        Return f
-    End Function
-
-    ''' <summary>Clicks a button of Inicio_form that opens a window through its worker and the loader. Under Mono the
-    ''' loader's ShowDialog may throw "Collection was modified" if the worker's window enters Application.OpenForms at
-    ''' that moment; the window opens all the same.</summary>
-    Private Sub Abrir(b As Button)
-        Try
-            b.PerformClick()
-        Catch ex As InvalidOperationException When ex.Message.StartsWith("Collection was modified")
-        End Try
-    End Sub
-
-    ''' <summary>Runs a protected member (OnKeyDown, OnCellClick...) on the thread of the control, as its own events do.</summary>
-    Private Sub Llamar(c As Control, metodo As String, e As EventArgs)
-        c.Invoke(Sub() c.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e}))
-    End Sub
-
-    ''' <summary>Opens the help from a window (a key or link handler run on its thread) and returns the topic it shows.
-    ''' That thread waits without pumping until the help is filled: under Mono a text box scrolling on one thread
-    ''' can hang if another thread reads the X events meanwhile.</summary>
+    ''' <summary>Opens the help from a window (a key or link handler) and returns the topic it shows.</summary>
     Private Function Ayuda(c As Control, metodo As String, e As EventArgs) As String
-        Dim v As VentanaAyuda = Nothing
-        c.Invoke(Sub()
-                     c.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
-                     For i As Integer = 1 To 200
-                         Try
-                             v = Application.OpenForms.OfType(Of VentanaAyuda)().FirstOrDefault(Function(f) f.texto_informativo.ReadOnly)
-                         Catch ex As InvalidOperationException
-                         End Try
-                         If v IsNot Nothing Then Exit For
-                         Threading.Thread.Sleep(100)
-                     Next
-                 End Sub)
-        Dim tema As String = v.ventanas.SelectedNode.Text & "|" & v.texto_informativo.Text.Trim().Split(vbLf)(0).Trim()
-        ' FichaEmpleado_form and configuracion_form keep the help's thread in t: it ends before this thread pumps again.
-        Dim hilo As Threading.Thread = c.FindForm().GetType().GetField("t")?.GetValue(c.FindForm())
-        v.Invoke(Sub() v.Close())
-        hilo?.Join(10000)
+        Ui.Hacer(Sub() Ui.Llamar(c, metodo, e))
+        Dim v As VentanaAyuda = Ui.Esperar(Of VentanaAyuda)(Function(f) f.texto_informativo.ReadOnly)
+        Dim tema As String = Ui.En(Function() v.ventanas.SelectedNode.Text & "|" & v.texto_informativo.Text.Trim().Split(vbLf)(0).Trim())
+        Ui.En(Sub() v.Close())
         Return tema
     End Function
 
     <Fact>
     Public Sub Historico_contratos_busca_al_empleado_y_lista_sus_contratos_con_costes()
-        Dim ini As Inicio_form = Inicio(1)
-        Abrir(ini.ficha_empleado)
-        Dim ficha As FichaEmpleado_form = Ui.Esperar(Of FichaEmpleado_form)()
-        ficha.Invoke(Sub() ficha.empleados.Text = "historico cfgtest")
+        Dim ini As Inicio_form = Ui.Inicio(1)
+        Dim ficha As FichaEmpleado_form = Ui.Abrir(Of FichaEmpleado_form)(ini.ficha_empleado)
+        Ui.Hacer(Sub() ficha.empleados.Text = "historico cfgtest")
         Ui.EsperarA(Function() ficha.grid_contratos.Rows.Count = 2)
         Assert.Equal("(900) CFGTEST HISTORICO, ZURIÑE", ficha.empleados.Text)
         Assert.Equal("900", ficha.cod_RRHH.Text)
@@ -103,10 +59,9 @@ Public Class ConfiguracionTests
 
     <Fact>
     Public Sub Historico_contratos_sin_verCostesHoras_no_muestra_costes()
-        Dim ini As Inicio_form = Inicio(901)
-        Abrir(ini.ficha_empleado)
-        Dim ficha As FichaEmpleado_form = Ui.Esperar(Of FichaEmpleado_form)()
-        ficha.Invoke(Sub() ficha.empleados.Text = "cfgtest zuri")
+        Dim ini As Inicio_form = Ui.Inicio(901)
+        Dim ficha As FichaEmpleado_form = Ui.Abrir(Of FichaEmpleado_form)(ini.ficha_empleado)
+        Ui.Hacer(Sub() ficha.empleados.Text = "cfgtest zuri")
         Ui.EsperarA(Function() ficha.grid_contratos.Rows.Count = 2)
         Assert.Equal(18, ficha.grid_contratos.Columns.Count)
         Assert.Equal("OC", ficha.grid_contratos.Columns(17).HeaderText)
@@ -114,17 +69,16 @@ Public Class ConfiguracionTests
 
     <Fact>
     Public Sub Configuracion_cambia_mi_nivel_de_alerta_solo_entre_los_permitidos()
-        Dim ini As Inicio_form = Inicio(901)
-        Abrir(ini.configuracion)
-        Dim cfg As configuracion_form = Ui.Esperar(Of configuracion_form)()
+        Dim ini As Inicio_form = Ui.Inicio(901)
+        Dim cfg As configuracion_form = Ui.Abrir(Of configuracion_form)(ini.configuracion)
         Dim fila = Function(cod As String) cfg.grid_alertas.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(4).Value = cod)
         Dim niveles = Function(cod As String) CType(CType(fila(cod).Cells(3), DataGridViewComboBoxCell).DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r(1).ToString())
         Assert.Equal({"Bloquear", "Resaltar"}, niveles("A"))
         Assert.Empty(niveles("B"))
-        cfg.Invoke(Sub()
-                       fila("A").Cells(3).Value = 4
-                       cfg.guardar_conf.PerformClick()
-                   End Sub)
+        Ui.Hacer(Sub()
+                     fila("A").Cells(3).Value = 4
+                     cfg.guardar_conf.PerformClick()
+                 End Sub)
         Assert.Equal(4, Datos.Valor("SELECT id_estado_alerta FROM empleados_estados_alertas_picajes WHERE id_empleado = 901 AND id_alerta_picaje = 1 AND id_empleado_mod = 901"))
         Assert.Equal("Bloquear", Inicio_form.miCnf("A")("estado_picaje"))
         Assert.False(cfg.Visible)
@@ -132,49 +86,44 @@ Public Class ConfiguracionTests
 
     <Fact>
     Public Sub Configuracion_la_empresa_elegida_es_la_de_las_ventanas_que_se_abren_despues()
-        Dim ini As Inicio_form = Inicio(901)
-        Abrir(ini.configuracion)
-        Dim cfg As configuracion_form = Ui.Esperar(Of configuracion_form)()
+        Dim ini As Inicio_form = Ui.Inicio(901)
+        Dim cfg As configuracion_form = Ui.Abrir(Of configuracion_form)(ini.configuracion)
         Assert.Equal("Solvirel-e", cfg.empresa_combo.Text)
-        cfg.Invoke(Sub()
-                       cfg.empresa_combo.SelectedIndex = cfg.empresa_combo.FindStringExact("Cfg Empresa 900")
-                       ' Saving a new alert level as well reloads the configuration, which must keep the chosen company.
-                       cfg.grid_alertas.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(4).Value = "A").Cells(3).Value = 2
-                       cfg.guardar_conf.PerformClick()
-                   End Sub)
-        Ui.EsperarA(Function() Not ini.configuracion_worker.IsBusy)
+        Ui.Hacer(Sub()
+                     cfg.empresa_combo.SelectedIndex = cfg.empresa_combo.FindStringExact("Cfg Empresa 900")
+                     ' Saving a new alert level as well reloads the configuration, which must keep the chosen company.
+                     cfg.grid_alertas.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(4).Value = "A").Cells(3).Value = 2
+                     cfg.guardar_conf.PerformClick()
+                 End Sub)
+        Ui.EsperarA(Function() ini.Enabled)
         Assert.Equal("900", ini.empresa_sel)
-        Abrir(ini.ficha_empleado)
-        Dim ficha As FichaEmpleado_form = Ui.Esperar(Of FichaEmpleado_form)()
-        ficha.Invoke(Sub() ficha.empleados.Text = "cfgtest")
+        Dim ficha As FichaEmpleado_form = Ui.Abrir(Of FichaEmpleado_form)(ini.ficha_empleado)
+        Ui.Hacer(Sub() ficha.empleados.Text = "cfgtest")
         Ui.EsperarA(Function() ficha.cod_RRHH.Text <> "")
         Assert.Equal("(902) CFGTEST OTRA, NEREA", ficha.empleados.Text)
     End Sub
 
     <Fact>
     Public Sub Configuracion_marca_un_asunto_de_mantenimiento()
-        Dim ini As Inicio_form = Inicio(901)
-        Abrir(ini.configuracion)
-        Dim cfg As configuracion_form = Ui.Esperar(Of configuracion_form)()
-        cfg.Invoke(Sub() cfg.TabControl1.SelectedIndex = 1)
+        Dim ini As Inicio_form = Ui.Inicio(901)
+        Dim cfg As configuracion_form = Ui.Abrir(Of configuracion_form)(ini.configuracion)
+        Ui.Hacer(Sub() cfg.TabControl1.SelectedIndex = 1)
         Ui.EsperarA(Function() cfg.asuntos_mtto.Rows.Count > 0)
         Dim fila As DataGridViewRow = cfg.asuntos_mtto.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(4).Value = 900)
         Assert.Equal({"CF9000", "Abierto", "Cfg mantenimiento"}, {fila.Cells(1).Value, fila.Cells(2).Value, fila.Cells(3).Value})
-        Llamar(cfg.asuntos_mtto, "OnCellClick", New DataGridViewCellEventArgs(0, fila.Index))
+        Ui.Hacer(Sub() Ui.Llamar(cfg.asuntos_mtto, "OnCellClick", New DataGridViewCellEventArgs(0, fila.Index)))
         Assert.Equal(1, Datos.Valor("SELECT mtto_nobita FROM asuntos WHERE id_asunto = 900"))
     End Sub
 
     <Fact>
     Public Sub Ayuda_se_abre_en_el_tema_de_la_ventana_que_la_llama()
-        Dim ini As Inicio_form = Inicio(1)
+        Dim ini As Inicio_form = Ui.Inicio(1)
         Assert.Equal("B-Ventana inicio|Ventana inicio", Ayuda(ini, "OnKeyDown", New KeyEventArgs(Keys.F1)))
-        Abrir(ini.ficha_empleado)
-        Dim ficha As FichaEmpleado_form = Ui.Esperar(Of FichaEmpleado_form)()
+        Dim ficha As FichaEmpleado_form = Ui.Abrir(Of FichaEmpleado_form)(ini.ficha_empleado)
         Assert.Equal("I-Ventana histórico empleado|Ventana histórico empleado", Ayuda(ficha, "OnKeyDown", New KeyEventArgs(Keys.F1)))
-        ficha.Invoke(Sub() ficha.Close())
-        Ui.EsperarA(Function() Not ini.ficha_worker.IsBusy)
-        Abrir(ini.configuracion)
-        Dim cfg As configuracion_form = Ui.Esperar(Of configuracion_form)()
+        Ui.En(Sub() ficha.Close())
+        Ui.EsperarA(Function() ini.Enabled)
+        Dim cfg As configuracion_form = Ui.Abrir(Of configuracion_form)(ini.configuracion)
         Assert.Equal("J-Ventana configuración de alertas|Ventana configuración de alertas", Ayuda(cfg.ayuda, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(cfg.ayuda.Links(0))))
     End Sub
 End Class

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports ClosedXML.Excel
 
 ''' <summary>
@@ -13,10 +12,6 @@ Public Class InformesTests
     Public Sub New()
         Ui.Empezar()
         Datos.Cargar()
-        ' Under Mono the fonts of closed windows are freed (through libgdiplus) by the finalizer; do
-        ' it now, while no window is drawing on another thread.
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
         ' Cuenta/centro 500 with employees 500, 501 and 502 (contracts 500-502; 502's ends on
         ' 2033-03-15) and asunto IN2500; centre 500 has its own agreed hours (8 a weekday).
         ' Entries in March 2033: 500 works 8 normal + 1.5 extra on Monday 7 and 7.5 normal
@@ -50,25 +45,12 @@ INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_
 
     ''' <summary>Inicio → Informes (once the alerts have loaded), then picks the report.</summary>
     Private Function Abrir(informe As String) As Filtros_form
-        Dim inicio As New Inicio_form With {._auth_id = 1, ._idsModificar = New List(Of String)}
-        inicio.Show()
-        Dim cargado As FieldInfo = GetType(Inicio_form).GetField("cargaCompletada", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Ui.EsperarA(Function() CBool(cargado.GetValue(inicio)))
-        inicio.BeginInvoke(Sub() inicio.informes.PerformClick())
-        Dim f As Filtros_form = Ui.Esperar(Of Filtros_form)()
-        En(f, Sub() f.GroupBoxTiposInformes.Controls.OfType(Of RadioButton)().First(Function(r) r.Text = informe).Checked = True)
+        Dim f As Filtros_form = Ui.Abrir(Of Filtros_form)(Ui.Inicio(1).informes)
+        Ui.Hacer(Sub() f.GroupBoxTiposInformes.Controls.OfType(Of RadioButton)().First(Function(r) r.Text = informe).Checked = True)
         Return f
     End Function
 
-    ''' <summary>Runs the action on the window's own thread (the worker that opened it).</summary>
-    Private Sub En(f As Form, accion As Action)
-        Dim r As IAsyncResult = f.BeginInvoke(accion)
-        Aguardar(Function() r.IsCompleted)
-        f.EndInvoke(r)
-    End Sub
-
-    ''' <summary>Waits without pumping this thread's windows, so that under Mono only the report's
-    ''' thread touches them meanwhile.</summary>
+    ''' <summary>Waits on this thread, which has no window (the condition does not read the windows).</summary>
     Private Shared Sub Aguardar(condicion As Func(Of Boolean))
         Dim fin As DateTime = DateTime.Now.AddSeconds(120)
         Do Until condicion()
@@ -79,18 +61,18 @@ INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_
 
     ''' <summary>March 2033, then the options (by their code letter).</summary>
     Private Sub Filtrar(f As Filtros_form, ParamArray opciones As String())
-        En(f, Sub()
+        Ui.Hacer(Sub()
                   f.f_inicio_informe.Value = #3/1/2033#
                   f.f_fin_informe.Value = #3/31/2033#
               End Sub)
         For Each o As String In opciones
-            En(f, Sub() CType(f.grupo_opciones.Controls.Cast(Of Control)().First(Function(c) c.Text.StartsWith(o & "-")), Object).Checked = True)
+            Ui.Hacer(Sub() CType(f.grupo_opciones.Controls.Cast(Of Control)().First(Function(c) c.Text.StartsWith(o & "-")), Object).Checked = True)
         Next
     End Sub
 
     ''' <summary>Types in a search box; a single match is selected.</summary>
     Private Sub Escribir(f As Filtros_form, caja As TextBox, texto As String)
-        En(f, Sub() caja.Text = texto)
+        Ui.Hacer(Sub() caja.Text = texto)
     End Sub
 
     Private Sub Centro(f As Filtros_form)
@@ -104,7 +86,7 @@ INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_
         creados.Add(fichero)
         If IO.File.Exists(fichero) Then IO.File.Delete(fichero)
         Ui.Respuestas.Enqueue(nombre)
-        Dim r As IAsyncResult = f.BeginInvoke(Sub() f.generar_informe.PerformClick())
+        Dim r As IAsyncResult = Ui.Lanzar(Sub() f.generar_informe.PerformClick())
         Aguardar(Function() r.IsCompleted OrElse Ui.Mensajes.Count > 0)
         Assert.Empty(Ui.Mensajes)
         Return New XLWorkbook(fichero)
@@ -120,7 +102,7 @@ INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_
         Dim f As Filtros_form = Abrir("Nóminas y finiquitos")
         Filtrar(f, "C")
         Centro(f)
-        En(f, Sub() f.listado_empleados_filtrado.SelectedIndex = 0) ' (Todos)
+        Ui.Hacer(Sub() f.listado_empleados_filtrado.SelectedIndex = 0) ' (Todos)
         Dim libro As XLWorkbook = Generar(f, "Nobita", "informe500_1")
         Dim hoja As IXLWorksheet = libro.Worksheet("Resumen por centro")
         Assert.Equal("Centro Informes", hoja.Cell("B3").GetString())
@@ -223,7 +205,7 @@ INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_
         Dim f As Filtros_form = Abrir("Controles de horas")
         Filtrar(f, "F")
         Centro(f)
-        En(f, Sub() f.listado_empleados_filtrado.SelectedIndex = 0) ' (Todos)
+        Ui.Hacer(Sub() f.listado_empleados_filtrado.SelectedIndex = 0) ' (Todos)
         Escribir(f, f.asunto, "IN2500")
         Dim hoja As IXLWorksheet = Generar(f, "Cybenor", "informe500_8").Worksheet("Cotización Informes")
         Assert.Equal("fh_creacion_picaje", hoja.Cell("AI4").GetString())
@@ -259,7 +241,7 @@ INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_
         Escribir(f, f.empleado, "informes uno")
         Ui.Respuestas.Enqueue("informe500_existe")
         Ui.Respuestas.Enqueue(Nothing)
-        En(f, Sub() f.generar_informe.PerformClick())
+        Ui.Hacer(Sub() f.generar_informe.PerformClick())
         Assert.Empty(Ui.Respuestas) ' asked a second time, then cancelled
         Assert.Empty(Ui.Mensajes)
         Assert.Equal("anterior", IO.File.ReadAllText(existente))

@@ -13,13 +13,13 @@ Public Class LoginTests
     End Sub
 
     Private Function Entrar(usuario As String, clave As String) As auth_form
-        Dim login As New auth_form()
-        login.Show()
-        Ui.Bombear()
-        login.email.Text = usuario
-        login.password.Text = clave
-        login.btn_autenticar.PerformClick()
-        Ui.Bombear()
+        Dim login As auth_form = Ui.En(Function() New auth_form())
+        Ui.Hacer(Sub()
+                     login.Show()
+                     login.email.Text = usuario
+                     login.password.Text = clave
+                     login.btn_autenticar.PerformClick()
+                 End Sub)
         Return login
     End Function
 
@@ -27,9 +27,11 @@ Public Class LoginTests
     Public Sub Sin_usuario_o_contrasena_muestra_Incompleted_Auth()
         Dim login As auth_form = Entrar("demo", "")
         Assert.Equal("Error de autenticación, compruebe que todos los campos estan rellenos.", login.status.Text)
-        login.email.Text = ""
-        login.password.Text = "demopw"
-        login.btn_autenticar.PerformClick()
+        Ui.Hacer(Sub()
+                     login.email.Text = ""
+                     login.password.Text = "demopw"
+                     login.btn_autenticar.PerformClick()
+                 End Sub)
         Assert.Equal("", login.password.Text)
         Assert.StartsWith("Error de autenticación", login.status.Text)
         Assert.True(login.Visible)
@@ -53,7 +55,7 @@ Public Class LoginTests
         Assert.Equal("Error de autenticación para demo, usuario o contraseña incorrectos.", Ui.Mensajes(0))
         Assert.True(login.Visible)
         Assert.Equal("", login.password.Text)
-        Assert.Empty(Application.OpenForms.OfType(Of Inicio_form)())
+        Assert.Empty(Ui.En(Function() Application.OpenForms.OfType(Of Inicio_form)().ToArray()))
     End Sub
 
     <Theory>
@@ -69,6 +71,6 @@ Public Class LoginTests
         Ui.EsperarA(Function() Ui.Mensajes.Count > 0)
         Assert.Equal("no tienes permiso para acceder", Ui.Mensajes(0))
         Assert.True(login.Visible)
-        Assert.Empty(Application.OpenForms.OfType(Of Inicio_form)())
+        Assert.Empty(Ui.En(Function() Application.OpenForms.OfType(Of Inicio_form)().ToArray()))
     End Sub
 End Class

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class PartesTests
     Implements IDisposable
 
@@ -46,40 +44,16 @@ Public Class PartesTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' The windows of other threads close there first, one by one from the newest (a dialog before the window that opened
-        ' it, so each ShowDialog returns), while this thread waits without drawing.
-        For Each f As Form In Abiertas().Where(Function(x) x.InvokeRequired).Reverse()
-            f.BeginInvoke(Sub() f.Close())
-            Sin(Function() Not Abiertas().Contains(f))
-        Next
         Ui.CerrarTodo()
-        Quieto()
     End Sub
-
-    ' Under Mono, forms opened by the program's workers live on other threads, the workers of every thread report back to the
-    ' first UI thread (this one), and two threads drawing at once can hang or corrupt libgdiplus. So this thread only pumps
-    ' while the window's thread is held still, and waits without pumping while that thread works or draws.
 
     ''' <summary>Inicio_form (user 600) → Partes; returns the window once it has loaded its lists.</summary>
     Private Function Partes() As NuevoParte_form
-        ini = New Inicio_form With {._auth_id = 600, ._idsModificar = New List(Of String)}
-        ini.Show()
-        Ui.EsperarA(Function() GetType(Inicio_form).GetField("cargaCompletada", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ini))
-        CType(ini.frml, ventanaLoad).Timer1.Enabled = False
-        ini.partes.PerformClick()
-        Return Ventana(Of NuevoParte_form)()
+        ini = Ui.Inicio(600)
+        Return Ui.Abrir(Of NuevoParte_form)(ini.partes)
     End Function
 
-    Private Function Abiertas() As Form()
-        Do
-            Try
-                Return Application.OpenForms.Cast(Of Form)().ToArray()
-            Catch ex As InvalidOperationException
-            End Try
-        Loop
-    End Function
-
-    ''' <summary>Waits without pumping.</summary>
+    ''' <summary>Waits until the condition, which does not read the windows, holds.</summary>
     Private Sub Sin(condicion As Func(Of Boolean))
         Dim fin As DateTime = DateTime.Now.AddSeconds(60)
         Do Until condicion()
@@ -90,57 +64,15 @@ Public Class PartesTests
 
     ''' <summary>The visible window of that type (and condition) once it has loaded.</summary>
     Private Function Ventana(Of T As Form)(Optional condicion As Func(Of T, Boolean) = Nothing, Optional listo As Func(Of T, Boolean) = Nothing) As T
-        Dim v As T = Nothing
-        Sin(Function()
-                v = Abiertas().OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.IsHandleCreated AndAlso (condicion Is Nothing OrElse condicion(f)))
-                Return v IsNot Nothing
-            End Function)
-        Hacer(v, Sub()
-                 End Sub, If(listo Is Nothing, Nothing, Function() listo(v)))
+        Dim v As T = Ui.Esperar(Of T)(condicion)
+        If listo IsNot Nothing Then Ui.EsperarA(Function() listo(v))
         Return v
     End Function
 
-    ''' <summary>Runs the finalizers now, while no thread draws (libgdiplus frees fonts there).</summary>
-    Private Sub Quieto()
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
+    ''' <summary>Acts on a window on the UI thread, then waits for what that started (the workers' replies).</summary>
+    Private Sub Hacer(ventana As Control, accion As Action)
+        Ui.Hacer(accion)
     End Sub
-
-    ''' <summary>Acts on a window on its own thread, then runs what that started (the workers' replies) with the window's thread
-    ''' held still. (If the action itself waits for those replies, this thread pumps after 3 s.)</summary>
-    Private Sub Hacer(ventana As Control, accion As Action, Optional listo As Func(Of Boolean) = Nothing)
-        Dim hecho As Boolean = False, seguir As Boolean = False, fallo As Exception = Nothing
-        ventana.BeginInvoke(Sub()
-                                Try
-                                    accion()
-                                Catch ex As Exception
-                                    fallo = ex
-                                End Try
-                                hecho = True
-                                Do Until seguir
-                                    Threading.Thread.Sleep(10)
-                                Loop
-                            End Sub)
-        Dim limite As DateTime = DateTime.Now.AddSeconds(3)
-        Do Until hecho OrElse DateTime.Now > limite
-            Threading.Thread.Sleep(10)
-        Loop
-        Ui.EsperarA(Function() hecho, 60)
-        ' A worker that fills the window from its own thread is left to finish without any thread reading X events.
-        If listo IsNot Nothing Then Sin(listo)
-        Quieto()
-        Ui.EsperarA(Function() Not Ocupado(ventana.FindForm()), 60)
-        Ui.Bombear(200)
-        seguir = True
-        If fallo IsNot Nothing Then Throw New Exception("En la ventana", fallo)
-    End Sub
-
-    ''' <summary>Whether a worker of the window is running (but the connection status one, which runs every second, and those
-    ''' that hold another window open).</summary>
-    Private Function Ocupado(f As Form) As Boolean
-        Return f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Any(
-            Function(c) c.FieldType Is GetType(ComponentModel.BackgroundWorker) AndAlso Not {"_BackgroundWorkerCola", "_calendario_worker", "_resumen_worker"}.Contains(c.Name) AndAlso CType(c.GetValue(f), ComponentModel.BackgroundWorker)?.IsBusy)
-    End Function
 
     ''' <summary>Fills the single-entry tab: date, employee, responsable, asunto (list entries) and hours ("h_normales", 8, ...).</summary>
     Private Sub Rellenar(np As NuevoParte_form, fecha As Date?, empleado As String, responsable As String, asunto As String, ParamArray horas() As Object)
@@ -184,7 +116,7 @@ Public Class PartesTests
         Dim np As NuevoParte_form = Partes()
         Rellenar(np, New Date(2025, 3, 4), "(P601) PARTESTEST UNO, ANE", "(P600) PARTESTEST, JEFE", "PT6000-1", "h_normales", 6, "h_noct", 2, "h_extras", 1.5D)
         Hacer(np, Sub() np.notas.Text = "Montaje")
-        Hacer(np, Sub() GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(np, {New KeyEventArgs(Keys.F12)}))
+        Hacer(np, Sub() Ui.Llamar(np, "OnKeyUp", New KeyEventArgs(Keys.F12)))
         Assert.Equal({"601|Nobita|Montaje|600|04/03/2025|1:6.00,2:1.50,6:2.00"}, Filas("SELECT h.id_subasunto, h.origen_picaje, h.observaciones, p.id_empleado_parte, p.fh_parte_hora, " & Desglose &
                                                                                   " FROM historico_picajes h JOIN partes_horas p ON p.id_parte_hora = h.id_parte_hora WHERE h.id_historico_contrato = 601"))
         Assert.Equal("", np.empleados.Text)
@@ -236,9 +168,9 @@ Public Class PartesTests
         Assert.Equal(2, np.grid_partes.Rows.Count)
     End Sub
 
-    ''' <summary>Clicks a cell of a grid on its thread (as the mouse does) without waiting: it may open a dialog.</summary>
+    ''' <summary>Clicks a cell of a grid (as the mouse does) without waiting: it may open a dialog.</summary>
     Private Sub ClicCelda(g As DataGridView, columna As String, fila As Integer)
-        g.BeginInvoke(Sub() GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New DataGridViewCellEventArgs(g.Columns(columna).Index, fila)}))
+        abriendo = Ui.Lanzar(Sub() Ui.Llamar(g, "OnCellClick", New DataGridViewCellEventArgs(g.Columns(columna).Index, fila)))
     End Sub
 
     ''' <summary>The NuevoParte_form opened to edit entries, once loaded.</summary>
@@ -278,23 +210,18 @@ Public Class PartesTests
     End Sub
     ''' <summary>Starts an action that opens a dialog (without waiting for it) and returns the dialog once loaded.</summary>
     Private Function Abrir(Of T As Form)(desde As Control, accion As Action, Optional listo As Func(Of T, Boolean) = Nothing) As T
-        abriendo = desde.BeginInvoke(accion)
+        abriendo = Ui.Lanzar(accion)
         Return Ventana(Of T)(Nothing, listo)
     End Function
 
-    ''' <summary>Once the dialog has closed, waits for the action that opened it to end (its window's thread goes on with it).</summary>
+    ''' <summary>Once the dialog has closed, waits for the action that opened it to end and for what that started.</summary>
     Private Sub Volver(ventana As Control)
-        Dim limite As DateTime = DateTime.Now.AddSeconds(3)
-        Do Until abriendo.IsCompleted OrElse DateTime.Now > limite
-            Threading.Thread.Sleep(10)
-        Loop
         Ui.EsperarA(Function() abriendo.IsCompleted, 60)
-        Hacer(ventana, Sub()
-                       End Sub)
+        Ui.Listo()
     End Sub
 
     Private Sub Clic(c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+        Ui.Llamar(c, "OnClick", EventArgs.Empty)
     End Sub
 
     <Fact>
@@ -333,7 +260,7 @@ Public Class PartesTests
         ' Typing an existing asunto loads it: saving modifies it, and "Cambiar estado" reopens it.
         Hacer(na, Sub()
                       na.asunto.Text = "PTE61/601"
-                      GetType(Control).GetMethod("OnLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(na.asunto, {EventArgs.Empty})
+                      Ui.Llamar(na.asunto, "OnLeave", EventArgs.Empty)
                   End Sub)
         Assert.Equal({"Cliente Pt", "Cerrado", "True"}, {na.cliente.Text, na.estado.Text, na.Bt_CambiarEstadoAsunto.Visible.ToString()})
         Hacer(na, Sub()
@@ -345,7 +272,7 @@ Public Class PartesTests
         Assert.Equal({"Cerrado|Cliente Pt 2"}, Filas("SELECT estado_asunto_libro, cliente FROM asuntos WHERE asunto = 'PTE61/601'"))
         Hacer(na, Sub()
                       na.asunto.Text = "PTE61/601"
-                      GetType(Control).GetMethod("OnLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(na.asunto, {EventArgs.Empty})
+                      Ui.Llamar(na.asunto, "OnLeave", EventArgs.Empty)
                       na.estado.Text = "Abierto"
                       na.Bt_CambiarEstadoAsunto.PerformClick()
                   End Sub)
@@ -395,10 +322,7 @@ Public Class PartesTests
     <Fact>
     Public Sub Nuevo_calendario_guarda_los_festivos_y_las_horas_del_centro()
         Dim np As NuevoParte_form = Partes()
-        Hacer(np, Sub()
-                      np.TabPicaje.SelectedIndex = 1
-                      CType(GetType(NuevoParte_form).GetField("frml", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(np), ventanaLoad).Timer1.Enabled = False
-                  End Sub)
+        Hacer(np, Sub() np.TabPicaje.SelectedIndex = 1)
         Dim nc As NuevoCalendario_form = Abrir(Of NuevoCalendario_form)(np, Sub() np.new_calendario.PerformClick())
         Hacer(nc, Sub() nc.centro.Text = "pt centro norte")
         Hacer(nc, Sub()
@@ -417,7 +341,7 @@ Public Class PartesTests
     ''' configuration window does.</summary>
     Private Sub Nivel(nivel As Integer, alertas As String)
         Datos.Ejecutar("UPDATE empleados_estados_alertas_picajes e JOIN alertas_picajes a ON a.id_alerta_picaje = e.id_alerta_picaje SET e.id_estado_alerta = @p0 WHERE e.id_empleado = 600 AND FIND_IN_SET(a.cod_alerta, @p1)", nivel, alertas)
-        If ini IsNot Nothing Then ini.getAlertas()
+        If ini IsNot Nothing Then Ui.En(Sub() ini.getAlertas())
     End Sub
 
     Private Function Picajes(empleado As Integer) As Long
@@ -530,7 +454,7 @@ Public Class PartesTests
         Assert.Equal(0L, Picajes(602))
         ' The queue's timer (started at login) replays them once the server answers.
         Dim cola As New Tools()
-        cola.cargarTempo()
+        Ui.En(Sub() cola.cargarTempo())
         Sin(Function() cola.getElementosArrayErrores() = 0 AndAlso Picajes(602) = 1)
         Assert.Equal({"602|12/03/2025|Sin red|1:7.00"}, Filas("SELECT h.id_historico_contrato, h.f_picaje, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_historico_contrato = 602"))
         Sin(Function() Filas("SELECT h.revision, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6004")(0) = "2|1:5.00")

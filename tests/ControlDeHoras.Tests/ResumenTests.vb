@@ -1,5 +1,4 @@
 Imports System.Globalization
-Imports System.Reflection
 
 ''' <summary>Resumen Picajes (ResumenMensual_form), opened from the Partes window's "ver total" button.</summary>
 Public Class ResumenTests
@@ -44,71 +43,20 @@ Public Class ResumenTests
             INSERT INTO desglose_picaje_borrado (id_desglose_picaje, id_historico_picaje, id_tipo_hora, horas) VALUES (7005, 7005, 1, 2.5);")
     End Sub
 
-    ''' <summary>Under Mono a dialog disables the windows of every thread, and a disabled window ignores
-    ''' Close: each window is enabled before closing it, the newest first, until none is left.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        For vuelta As Integer = 1 To 20
-            Dim abiertas As Form() = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).Reverse().ToArray()
-            If abiertas.Length = 0 Then Exit For
-            For Each f As Form In abiertas
-                Try
-                    f.BeginInvoke(Sub()
-                                      f.Enabled = True
-                                      f.Close()
-                                  End Sub)
-                Catch ex As Exception
-                End Try
-            Next
-            Ui.Bombear(300)
-        Next
         Ui.CerrarTodo()
-        ' Fonts and regions left to the finalizer are freed now, while no window draws: libgdiplus
-        ' crashes when it frees them during another thread's drawing.
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
     End Sub
 
-    ''' <summary>Runs on the window's own thread and waits, pumping this one (the program posts work here).</summary>
-    Private Sub En(c As Control, accion As Action)
-        Dim hecho As Boolean = False
-        Ui.EsperarA(Function() c.IsHandleCreated)
-        c.BeginInvoke(Sub()
-                          accion()
-                          hecho = True
-                      End Sub)
-        Ui.EsperarA(Function() hecho, 60)
-    End Sub
-
-    ''' <summary>The Partes window as partes_worker_DoWork opens it, on a thread of its own, with the menu's
-    ''' configuration; date 07/07/2037, "ver total" (Resumen Picajes). The menu is closed and the status
-    ''' bar timer stopped: drawing from several threads at once makes libgdiplus (pango) crash.</summary>
+    ''' <summary>Inicio → Partes, date 07/07/2037, "ver total" (Resumen Picajes).</summary>
     Private Function Resumen() As ResumenMensual_form
-        Dim ini As New Inicio_form With {._auth_id = 1, ._idsModificar = New List(Of String)}
-        ini.Show()
-        Ui.EsperarA(Function() GetType(Inicio_form).GetField("cargaCompletada", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ini))
-        ini.Close()
-        Dim np As NuevoParte_form = Nothing
-        Dim partes As New ComponentModel.BackgroundWorker
-        AddHandler partes.DoWork, Sub()
-                                      np = New NuevoParte_form With {._auth_id = ini._auth_id, ._idsModificar = New List(Of String), ._miCnf = Inicio_form.miCnf, ._id_empresa = ini.empresa_sel}
-                                      np.ShowDialog()
-                                  End Sub
-        partes.RunWorkerAsync()
-        ' Its Load starts Timer1 at the end.
-        Ui.EsperarA(Function() np IsNot Nothing AndAlso np.IsHandleCreated AndAlso np.Timer1.Enabled, 60)
-        En(np, Sub()
-                   np.Timer1.Enabled = False
-                   np.ano.Text = "2037"
-                   np.mes.Text = "7"
-                   np.dia.Text = "7"
-               End Sub)
-        np.BeginInvoke(Sub() np.ver_total.PerformClick())
-        Dim r As ResumenMensual_form = Nothing
-        Ui.EsperarA(Function()
-                        r = Application.OpenForms.OfType(Of ResumenMensual_form)().FirstOrDefault(Function(f) f._diaObj Is np.dia)
-                        Return r IsNot Nothing AndAlso r.grid_resumen.DataSource IsNot Nothing AndAlso Not Application.OpenForms.OfType(Of ventanaLoad)().Any(Function(f) f.Visible)
-                    End Function, 60)
-        Return r
+        Dim np As NuevoParte_form = Ui.Abrir(Of NuevoParte_form)(Ui.Inicio(1).partes)
+        Ui.Hacer(Sub()
+                     np.ano.Text = "2037"
+                     np.mes.Text = "7"
+                     np.dia.Text = "7"
+                 End Sub)
+        Ui.Lanzar(Sub() np.ver_total.PerformClick())
+        Return Ui.Esperar(Of ResumenMensual_form)(Function(f) f._diaObj Is np.dia)
     End Function
 
     Private Function Fila(r As ResumenMensual_form, id As Integer) As DataGridViewRow
@@ -116,7 +64,7 @@ Public Class ResumenTests
     End Function
 
     Private Function Marcar(r As ResumenMensual_form, ParamArray idsMarcados As Integer()) As ResumenMensual_form
-        En(r, Sub()
+        Ui.Hacer(Sub()
                   For Each id In idsMarcados
                       Fila(r, id).Cells("sel").Value = True
                   Next
@@ -144,19 +92,16 @@ Public Class ResumenTests
     <Fact>
     Public Sub Modificar_dos_marcados_abre_Partes_en_edicion_multiple_y_la_lista_muestra_el_cambio()
         Dim r As ResumenMensual_form = Marcar(Resumen(), 7000, 7001)
-        r.BeginInvoke(Sub() r.modificar.PerformClick())
+        Ui.Lanzar(Sub() r.modificar.PerformClick())
         Dim edicion As NuevoParte_form = Nothing
         Ui.EsperarA(Function()
                         edicion = Application.OpenForms.OfType(Of NuevoParte_form)().FirstOrDefault(Function(f) f.formResumen Is r)
                         Return edicion IsNot Nothing AndAlso edicion.Visible
                     End Function, 60)
         Assert.Equal({"7000", "7001"}, edicion._idsModificar.OrderBy(Function(i) i))
-        Ui.Bombear(2000)
-        En(edicion, Sub()
-                        edicion.Timer1.Enabled = False
-                        edicion.h_normales.Text = "5"
-                    End Sub)
-        edicion.BeginInvoke(Sub() edicion.guardar.PerformClick())
+        Ui.Listo()
+        Ui.Hacer(Sub() edicion.h_normales.Text = "5")
+        Ui.Lanzar(Sub() edicion.guardar.PerformClick())
         Ui.EsperarA(Function() Not edicion.Visible, 60)
         Assert.Equal(New Object() {5D, 5D}, Datos.Tabla("SELECT horas FROM desglose_picaje WHERE id_historico_picaje IN (7000, 7001) AND id_tipo_hora = 1 ORDER BY id_historico_picaje").Rows.Cast(Of DataRow)().Select(Function(x) x(0)).ToArray())
         Assert.Equal(New Object() {3, 2}, Datos.Tabla("SELECT revision FROM historico_picajes WHERE id_hist_picaje IN (7000, 7001) ORDER BY id_hist_picaje").Rows.Cast(Of DataRow)().Select(Function(x) x(0)).ToArray())
@@ -168,7 +113,7 @@ Public Class ResumenTests
     Public Sub Eliminar_mueve_el_picaje_sus_horas_y_sus_versiones_a_borrados()
         Dim r As ResumenMensual_form = Marcar(Resumen(), 7000)
         Ui.Respuestas.Enqueue("Yes")
-        r.BeginInvoke(Sub() r.eliminar.PerformClick())
+        Ui.Lanzar(Sub() r.eliminar.PerformClick())
         Ui.EsperarA(Function() Fila(r, 7000) Is Nothing AndAlso Fila(r, 7001) IsNot Nothing)
         Assert.Equal("¿Eliminar los 1 picajes seleccionados?", Ui.Mensajes.Single())
         Assert.Equal(0L, Datos.Valor("SELECT COUNT(*) FROM historico_picajes WHERE id_hist_picaje = 7000") + Datos.Valor("SELECT COUNT(*) FROM desglose_picaje WHERE id_historico_picaje = 7000") +
@@ -185,7 +130,7 @@ Public Class ResumenTests
     <Fact>
     Public Sub Ver_borrados_abre_el_historico_de_borrados()
         Dim r As ResumenMensual_form = Resumen()
-        r.BeginInvoke(Sub() r.ver_borrados.PerformClick())
+        Ui.Lanzar(Sub() r.ver_borrados.PerformClick())
         Dim hb As HistoricoBorrados_form = Ui.Esperar(Of HistoricoBorrados_form)()
         Ui.EsperarA(Function() hb.grid_borrados.Rows.Count > 0)
         Dim f As DataGridViewRow = hb.grid_borrados.Rows.Cast(Of DataGridViewRow)().Single(Function(x) x.Cells(2).Value.ToString() = "RESUMENTEST DOS, UNAI" AndAlso x.Cells(1).Value = New Date(2037, 7, 7))
@@ -195,7 +140,7 @@ Public Class ResumenTests
     <Fact>
     Public Sub Doble_clic_en_un_picaje_abre_sus_cambios()
         Dim r As ResumenMensual_form = Resumen()
-        r.BeginInvoke(Sub() GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(r.grid_resumen, {New DataGridViewCellEventArgs(4, Fila(r, 7000).Index)}))
+        Ui.Lanzar(Sub() Ui.Llamar(r.grid_resumen, "OnCellDoubleClick", New DataGridViewCellEventArgs(4, Fila(r, 7000).Index)))
         Dim h As HistoricoCambiosPicaje = Ui.Esperar(Of HistoricoCambiosPicaje)()
         Ui.EsperarA(Function() h.grid_hist_cambios.Rows.Count = 2)
         Assert.Equal({"2-8", "1-6"}, h.grid_hist_cambios.Rows.Cast(Of DataGridViewRow)().Select(Function(x) x.Cells(1).Value & "-" & CDec(x.Cells(6).Value).ToString("0.##")))
@@ -206,9 +151,9 @@ Public Class ResumenTests
         Dim pdf As String = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "ejemplo.pdf")
         IO.File.Delete(pdf)
         Dim r As ResumenMensual_form = Resumen()
-        r.BeginInvoke(Sub() r.exportar.PerformClick())
+        Ui.Lanzar(Sub() r.exportar.PerformClick())
         Dim v As VentanaExportar = Ui.Esperar(Of VentanaExportar)()
-        v.BeginInvoke(Sub() v.pdf_export.PerformClick())
+        Ui.Lanzar(Sub() v.pdf_export.PerformClick())
         Ui.EsperarA(Function() Ui.Mensajes.Contains("PDF Creado correctamente !!!"))
         Dim p As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout " & pdf & " -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim texto As String = p.StandardOutput.ReadToEnd()
@@ -222,12 +167,11 @@ Public Class ResumenTests
         Dim xlsx As String = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "Cybenor", "Informes", "Resumen 7000.xlsx")
         IO.File.Delete(xlsx)
         Dim r As ResumenMensual_form = Resumen()
-        r.BeginInvoke(Sub() r.exportar.PerformClick())
+        Ui.Lanzar(Sub() r.exportar.PerformClick())
         Dim v As VentanaExportar = Ui.Esperar(Of VentanaExportar)()
         Ui.Respuestas.Enqueue("Resumen 7000")
-        v.BeginInvoke(Sub() v.excel_export.PerformClick())
-        Ui.EsperarA(Function() IO.File.Exists(xlsx), 60)
-        Ui.Bombear(1000)
+        Dim exportado As IAsyncResult = Ui.Lanzar(Sub() v.excel_export.PerformClick())
+        Ui.EsperarA(Function() exportado.IsCompleted, 60)
         Using libro As New ClosedXML.Excel.XLWorkbook(xlsx)
             Dim hoja = libro.Worksheet(1)
             Assert.Equal("Desde 2037-07-07 hasta 2037-07-07", hoja.Cell("A2").GetString())

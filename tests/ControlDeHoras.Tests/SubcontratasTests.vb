@@ -38,7 +38,7 @@ DELETE FROM historico_documentacion_etts WHERE tipo_fichero = 1000;")
     End Sub
 
     ''' <summary>Runs the action on the next window of that type once it is shown, from inside the
-    ''' modal loop that ShowDialog runs for it.</summary>
+    ''' modal loop that ShowDialog runs for it (call it on the UI thread).</summary>
     Private Sub AlAbrirse(Of T As Form)(accion As Action(Of T))
         Dim reloj As New Timer With {.Interval = 100}
         AddHandler reloj.Tick, Sub()
@@ -50,23 +50,22 @@ DELETE FROM historico_documentacion_etts WHERE tipo_fichero = 1000;")
         reloj.Start()
     End Sub
 
-    ''' <summary>Inicio → Subcontratas; runs the steps in the window (ShowDialog) once its lists have
-    ''' loaded, then closes it and passes on any failure.</summary>
+    ''' <summary>Inicio → Subcontratas; runs the steps in the window once its lists have loaded, then closes it and
+    ''' passes on any failure.</summary>
     Private Sub Abrir(pasos As Action(Of Subcontratas_form))
-        Dim inicio As New Inicio_form With {._auth_id = 1, ._idsModificar = New List(Of String)}
-        inicio.Show()
-        Ui.Bombear()
+        Dim inicio As Inicio_form = Ui.Inicio(1)
+        Ui.Lanzar(Sub() inicio.Subcontratas.PerformClick())
+        Dim f As Subcontratas_form = Ui.Esperar(Of Subcontratas_form)()
         Dim fallo As Exception = Nothing
-        AlAbrirse(Of Subcontratas_form)(Sub(f)
-                                            Try
-                                                Ui.EsperarA(Function() Not f.BackgroundWorker_cargarDatos.IsBusy)
-                                                pasos(f)
-                                            Catch ex As Exception
-                                                fallo = ex
-                                            End Try
-                                            f.Close()
-                                        End Sub)
-        inicio.Subcontratas.PerformClick()
+        Ui.En(Sub()
+                  Try
+                      pasos(f)
+                  Catch ex As Exception
+                      fallo = ex
+                  End Try
+                  f.Close()
+              End Sub)
+        Ui.EsperarA(Function() inicio.Enabled)
         If fallo IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(fallo).Throw()
     End Sub
 

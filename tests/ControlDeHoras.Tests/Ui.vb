@@ -2,9 +2,10 @@ Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
-''' Drives the program's windows as a user does: pumps messages, waits for a window, and answers
-''' the message and input boxes that the program shows (Mono shows MsgBox as a MessageBox form and
-''' InputBox as a plain form with a TextBox).
+''' Runs the program's windows on one UI thread of their own, as the program does, and drives them
+''' from the test's thread as a user does: acts on that thread, waits for its windows and workers, and
+''' answers the message and input boxes that the program shows (Mono shows MsgBox as a MessageBox form
+''' and InputBox as a plain form with a TextBox).
 ''' </summary>
 Public Module Ui
     ''' <summary>Texts of the message boxes answered, in order.</summary>
@@ -12,30 +13,35 @@ Public Module Ui
     ''' <summary>Answers for the next boxes: a button text for a message box ("Sí", "No"...), or the
     ''' text for an input box (Nothing cancels it). With none queued, the first button is pressed.</summary>
     Public Respuestas As New Queue(Of String)
-    Private vigilante As Timer
+    ''' <summary>A control of the UI thread, through which actions are run there.</summary>
+    Private hilo As Control
 
     Public Sub Empezar()
         SyncLock Mensajes
             Mensajes.Clear()
             Respuestas.Clear()
         End SyncLock
-        If vigilante Is Nothing Then vigilante = New Timer(AddressOf Vigilar, Nothing, 100, 100)
+        If hilo IsNot Nothing Then Return
+        Dim listo As New ManualResetEvent(False)
+        Dim t As New Thread(Sub()
+                                hilo = New Control()
+                                hilo.CreateControl()
+                                Dim vigilante As New Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
+                                AddHandler vigilante.Tick, Sub() Vigilar()
+                                listo.Set()
+                                ' Salir ends the message loop with Application.ExitThread; the next test needs it again.
+                                Do
+                                    Application.Run()
+                                Loop
+                            End Sub) With {.IsBackground = True}
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        listo.WaitOne()
     End Sub
 
-    Private Sub Vigilar(estado As Object)
-        Dim formularios As Form()
-        Try
-            formularios = Application.OpenForms.Cast(Of Form)().ToArray()
-        Catch ex As InvalidOperationException
-            Return
-        End Try
-        For Each f As Form In formularios
-            ' The loading window's animation draws its text at every tick; libgdiplus (pango) corrupts its memory when
-            ' another thread's window draws at the same time, so it is stopped.
-            If TypeOf f Is ventanaLoad AndAlso f.Tag Is Nothing AndAlso f.IsHandleCreated Then
-                f.Tag = "quieto"
-                f.BeginInvoke(Sub() CType(f, ventanaLoad).Timer1.Enabled = False)
-            ElseIf f.Visible AndAlso f.GetType().Name = "MessageBoxForm" AndAlso f.Tag Is Nothing Then
+    Private Sub Vigilar()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" AndAlso f.Tag Is Nothing Then
                 f.Tag = "respondido"
                 Dim texto As String = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
                 Dim botones As Button() = f.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
@@ -64,42 +70,96 @@ Public Module Ui
         Next
     End Sub
 
-    ''' <summary>Processes window messages for the given time.</summary>
-    Public Sub Bombear(Optional ms As Integer = 300)
-        Dim fin As DateTime = DateTime.Now.AddMilliseconds(ms)
-        Do
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop While DateTime.Now < fin
+    ''' <summary>Runs the action on the UI thread and waits for it (not for one that opens a modal window:
+    ''' see Lanzar).</summary>
+    Public Sub En(accion As Action)
+        hilo.Invoke(accion)
     End Sub
 
-    ''' <summary>Pumps messages until the condition holds; fails after the timeout.</summary>
-    Public Sub EsperarA(condicion As Func(Of Boolean), Optional segundos As Integer = 20)
+    Public Function En(Of T)(funcion As Func(Of T)) As T
+        Return hilo.Invoke(funcion)
+    End Function
+
+    ''' <summary>Starts the action on the UI thread without waiting for it: it may open a modal window.</summary>
+    Public Function Lanzar(accion As Action) As IAsyncResult
+        Return hilo.BeginInvoke(accion)
+    End Function
+
+    ''' <summary>Runs the action on the UI thread, then waits for what it started (see Listo).</summary>
+    Public Sub Hacer(accion As Action)
+        En(accion)
+        Listo()
+    End Sub
+
+    ''' <summary>Runs a protected member of a control (OnKeyDown, OnCellClick...) as its own events do; call it on the
+    ''' UI thread.</summary>
+    Public Sub Llamar(c As Control, metodo As String, e As EventArgs)
+        c.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    ''' <summary>Waits until the condition, checked on the UI thread, holds; fails after the timeout.</summary>
+    Public Sub EsperarA(condicion As Func(Of Boolean), Optional segundos As Integer = 30)
         Dim fin As DateTime = DateTime.Now.AddSeconds(segundos)
-        Do Until condicion()
+        Do Until En(condicion)
             If DateTime.Now > fin Then Throw New TimeoutException("La condición no se cumplió a tiempo")
-            Bombear(50)
+            Thread.Sleep(50)
         Loop
     End Sub
 
-    ''' <summary>Waits until a window of that type is open and visible, and returns it.</summary>
-    Public Function Esperar(Of T As Form)(Optional segundos As Integer = 20) As T
+    ''' <summary>Waits until a window of that type (and condition) is shown, its Load over (Mono's Form raises Shown once,
+    ''' after Load), and its workers have finished; returns it.</summary>
+    Public Function Esperar(Of T As Form)(Optional condicion As Func(Of T, Boolean) = Nothing, Optional segundos As Integer = 30) As T
         Dim encontrado As T = Nothing
+        Dim mostrado As FieldInfo = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
         EsperarA(Function()
-                     encontrado = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                     encontrado = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso CBool(mostrado.GetValue(f)) AndAlso (condicion Is Nothing OrElse condicion(f)))
                      Return encontrado IsNot Nothing
                  End Function, segundos)
+        Listo()
         Return encontrado
     End Function
 
-    ''' <summary>Closes every open window but the test host's, so each test starts clean.</summary>
+    ''' <summary>Waits until no worker of an open window runs (but the connection status one of Partes, which runs every
+    ''' second), so that what they read is on the controls, no message box waits for its answer, and the UI thread is
+    ''' not inside a handler that pumps messages with DoEvents while it waits for one.</summary>
+    Public Sub Listo(Optional segundos As Integer = 60)
+        EsperarA(Function() Not New StackTrace().GetFrames().Any(Function(m) {"DoEvents", "InputBox"}.Contains(m.GetMethod().Name) OrElse m.GetMethod().DeclaringType Is GetType(MessageBox)) AndAlso
+                     Not Application.OpenForms.Cast(Of Form)().Any(
+                     Function(f) f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Any(
+                         Function(c) c.FieldType Is GetType(ComponentModel.BackgroundWorker) AndAlso c.Name <> "_BackgroundWorkerCola" AndAlso
+                                     CType(c.GetValue(f), ComponentModel.BackgroundWorker)?.IsBusy)), segundos)
+    End Sub
+
+    ''' <summary>Shows Inicio_form for the user, as the login does, and waits until its menu can be used.</summary>
+    Public Function Inicio(usuario As Long) As Inicio_form
+        Dim f As Inicio_form = En(Function() New Inicio_form With {._auth_id = usuario, ._idsModificar = New List(Of String)})
+        En(Sub() f.Show())
+        Dim cargado As FieldInfo = GetType(Inicio_form).GetField("cargaCompletada", BindingFlags.NonPublic Or BindingFlags.Instance)
+        EsperarA(Function() CBool(cargado.GetValue(f)))
+        Return f
+    End Function
+
+    ''' <summary>Clicks a menu button that opens a window (behind the loading window) and returns that window once loaded.</summary>
+    Public Function Abrir(Of T As Form)(boton As Button) As T
+        Lanzar(Sub() boton.PerformClick())
+        Return Esperar(Of T)()
+    End Function
+
+    ''' <summary>Closes every open window, the innermost first (a modal one returns to the code that opened it), so
+    ''' each test starts clean.</summary>
     Public Sub CerrarTodo()
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+        For intento As Integer = 1 To 50
+            Dim f As Form = En(Function() Application.OpenForms.Cast(Of Form)().LastOrDefault())
+            If f Is Nothing Then Return
+            Lanzar(Sub()
+                       f.Enabled = True
+                       f.Close()
+                       If Not f.IsDisposed AndAlso Not f.Modal Then f.Dispose()
+                   End Sub)
             Try
-                f.BeginInvoke(Sub() f.Close())
-            Catch ex As Exception
+                EsperarA(Function() Not Application.OpenForms.Cast(Of Form)().Contains(f), 10)
+            Catch ex As TimeoutException
             End Try
         Next
-        Bombear(200)
     End Sub
 End Module
