@@ -215,7 +215,8 @@ Partial Public Class NuevoParte_form
 
         Dim lista_fecha As New System.Collections.Generic.List(Of String)
         abrirAsincrona()
-        Dim fecha As String = ano.Value & "-" & mes.Value & "-" & dia.Value
+        ' Reading Value validates what was typed and rewrites the box, so it is read on the window's thread.
+        Dim fecha As String = Invoke(Function() ano.Value & "-" & mes.Value & "-" & dia.Value)
         lista_fecha.Add(fecha)
 
         If festivo_worker.CancellationPending Then
