@@ -8,7 +8,9 @@ Public Class BBDD
     'Property
     Public conexion As MySqlConnection
     Public conectionString As String
-    Public entorno As Entorno_form = New Entorno_form()
+    ' Not made here: BBDD is made on the workers' threads too, and a form made there measures
+    ' its text with libgdiplus beside the windows' thread, which corrupts libgdiplus under Mono.
+    Public entorno As Entorno_form
     Public myTrans As MySqlTransaction
     Dim tool As Tools = New Tools()
     Dim err As ControlErrores = New ControlErrores()

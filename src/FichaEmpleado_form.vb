@@ -80,6 +80,8 @@ Public Class FichaEmpleado_form
         Else
             'Limpiamos los datos de la ficha
             cod_RRHH.Text = ""
+            ' Back to the first column before the columns go: Mono's grid keeps the first one shown.
+            If grid_contratos.RowCount > 0 Then grid_contratos.CurrentCell = grid_contratos(0, 0)
             grid_contratos.DataSource = Nothing
             grid_contratos.Refresh()
         End If
@@ -138,6 +140,7 @@ Public Class FichaEmpleado_form
     Private Sub rellenarTabla()
         Try
             cod_RRHH.Text = empleados_ids(empleados.Text)("cod_RRHH")
+            If grid_contratos.RowCount > 0 Then grid_contratos.CurrentCell = grid_contratos(0, 0)
             grid_contratos.DataSource = Nothing
             grid_contratos.Refresh()
 

@@ -280,7 +280,7 @@ Public Class Filtros_form
             If infor(sender.text).Item("permite_filtrar_fechas") = 1 Then
                 ActivarDesactivarGroupbox(grupo_fechas, True, True, "")
 
-                f_inicio_informe.Value = Date.Now
+                f_inicio_informe.Value = New Date(Date.Now.Year, Date.Now.Month, Date.Now.Day)
                 f_fin_informe.Value = New Date(Date.Now.Year, Date.Now.Month, Date.Now.Day)
                 ' For id_tipo_informe "1" the start is the first of the month and only the month
                 ' is displayed. CustomFormat is shown only when Format is Custom. f_inicio keeps

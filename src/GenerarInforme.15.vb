@@ -53,8 +53,10 @@ Partial Public Class GenerarInforme
 
             Dim rangeParameter As String = ""
             If centroPestaña Then
-                ' Per-centre sheets always start data at row 5; e.g. rf 10 gives A5 to row 14.
-                rangeParameter = String.Format("A5:{0}{1}", columnName, rf + 4)
+                ' Each block goes under the last filled row of column A: the first one at row 5,
+                ' under the headers in row 4; e.g. rf 10 on a new sheet gives A5 to row 14.
+                Dim filaIni As Long = olibro.Worksheets(nombreAnt).Cells(olibro.Worksheets(nombreAnt).Cells.Rows.Count, "A").End(Excel.XlDirection.xlUp).Row + 1
+                rangeParameter = String.Format("A{0}:{1}{2}", filaIni, columnName, rf + filaIni - 1)
             Else
                 ' Rows are appended from the row in variable, which is then moved below the block;
                 ' e.g. variable 5 and rf 10 give A5 to row 14, and variable becomes 15.

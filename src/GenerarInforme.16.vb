@@ -164,8 +164,8 @@ Partial Public Class GenerarInforme
 
                     'Formateamos las columnas de fechas'
                     xLibro.Worksheets("Hoja1").Range("C:C", Type.Missing).NumberFormat = "YYYY-MM-DD"
-                    xLibro.Worksheets("Hoja1").Range("AD:AD", Type.Missing).NumberFormat = "YYYY-MM-DD"
-                    xLibro.Worksheets("Hoja1").Range("AF:AF", Type.Missing).NumberFormat = "YYYY-MM-DD"
+                    xLibro.Worksheets("Hoja1").Range("AE:AE", Type.Missing).NumberFormat = "YYYY-MM-DD"
+                    xLibro.Worksheets("Hoja1").Range("AG:AG", Type.Missing).NumberFormat = "YYYY-MM-DD"
 
                     'Autodimensionamos las columnas'
                     xLibro.Worksheets("Hoja1").Range(rango, Type.Missing).EntireColumn.AutoFit

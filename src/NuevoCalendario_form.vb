@@ -475,6 +475,11 @@ Public Class NuevoCalendario_form
         AddHandler dpt.KeyPress, AddressOf dpt_KeyPress
     End Sub
 
+    Private Sub grid_horas_convenio_RowEnter(sender As Object, e As DataGridViewCellEventArgs) Handles grid_horas_convenio.RowEnter
+        ' Mono adds the new row without raising RowsAdded, so its combo cells get their lists here.
+        If CType(grid_horas_convenio.Rows(e.RowIndex).Cells(0), DataGridViewComboBoxCell).DataSource Is Nothing Then grid_horas_convenio_RowsAdded(sender, New DataGridViewRowsAddedEventArgs(e.RowIndex, 1))
+    End Sub
+
 
     Private Sub grid_horas_convenio_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles grid_horas_convenio.CellClick
 

@@ -44,7 +44,7 @@ Partial Public Class NuevoParte_form
             End If
 
             ' The list is sized one row taller than its item count.
-            lista_asuntos.Height = lista_asuntos.ItemHeight * (lista_asuntos.Items.Count + 1)
+            lista_asuntos.Height = lista_asuntos.ItemHeight * (Math.Max(lista_asuntos.Items.Count, 1) + 1)
 
         Else
             limpiarCamposAsuntosRelacionados()
@@ -72,13 +72,13 @@ Partial Public Class NuevoParte_form
     End Sub
 
     Private Sub ChildFormClosed(ByVal sender As Object, ByVal e As EventArgs)
-        ' The key is "topic-subtopic", the same format AsuntoSel uses for the summary lookup.
-        ' Hashtable.Add throws if that key already exists.
-        todosAsuntos.Add(asunto.Text & "-" & sender._creado)
-        asuntos_ids.Add(asunto.Text & "-" & sender._creado, sender._datos_creado)
-        lista_asuntos.Items.Clear()
-        lista_asuntos.Items.AddRange(todosAsuntos.ToArray)
         If Not IsNothing(sender._creado) Then
+            ' The key is "topic-subtopic", the same format AsuntoSel uses for the summary lookup.
+            ' Hashtable.Add throws if that key already exists.
+            todosAsuntos.Add(asunto.Text & "-" & sender._creado)
+            asuntos_ids.Add(asunto.Text & "-" & sender._creado, sender._datos_creado)
+            lista_asuntos.Items.Clear()
+            lista_asuntos.Items.AddRange(todosAsuntos.ToArray)
             subasunto.Text = sender._creado
             lista_subasuntos.Items.Add(sender._creado)
             AsuntoSel = asunto.Text & "-" & sender._creado

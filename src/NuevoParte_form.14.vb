@@ -285,8 +285,9 @@ Partial Public Class NuevoParte_form
     '###### END Worker Tipos de Horas ######
     '################################################################################################################
 
-    Private Sub campo_MouseClick(sender As Object, e As MouseEventArgs) Handles dia.MouseClick, ano.MouseClick, mes.MouseClick, notas.MouseClick, h_huelga.MouseClick, h_sanciones.MouseClick, h_noct.MouseClick, h_festivos.MouseClick, h_normales.MouseClick, h_extras.MouseClick, h_extras_nocturnas.MouseClick, h_extras_mantenimiento.MouseClick, h_extra_fest_mant.MouseClick, h_extra_noct_mant.MouseClick, h_vacaciones.MouseClick, h_incapac.MouseClick, h_permNoRet.MouseClick, h_permRet.MouseClick, h_sindicales.MouseClick, h_faltaInjust.MouseClick, h_altaPrev.MouseClick, h_medico.MouseClick, h_compensado.MouseClick
+    Private Sub campo_MouseClick(sender As Object, e As MouseEventArgs) Handles dia.MouseUp, ano.MouseUp, mes.MouseUp, notas.MouseUp, h_huelga.MouseUp, h_sanciones.MouseUp, h_noct.MouseUp, h_festivos.MouseUp, h_normales.MouseUp, h_extras.MouseUp, h_extras_nocturnas.MouseUp, h_extras_mantenimiento.MouseUp, h_extra_fest_mant.MouseUp, h_extra_noct_mant.MouseUp, h_vacaciones.MouseUp, h_incapac.MouseUp, h_permNoRet.MouseUp, h_permRet.MouseUp, h_sindicales.MouseUp, h_faltaInjust.MouseUp, h_altaPrev.MouseUp, h_medico.MouseUp, h_compensado.MouseUp
         ' sender is late bound, so every control in this list must expose a ReadOnly property.
+        ' MouseUp: under Mono a click on a NumericUpDown's text raises no MouseClick on it.
         sender.ReadOnly = False
     End Sub
 

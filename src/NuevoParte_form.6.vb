@@ -44,8 +44,9 @@ Partial Public Class NuevoParte_form
 				lista_responsables.BringToFront()
 			End If
 
-			' One spare row of height: 3 items at 13 px give 52 px.
-			lista_responsables.Height = lista_responsables.ItemHeight * (lista_responsables.Items.Count + 1)
+			' One spare row of height: 3 items at 13 px give 52 px. An empty list keeps one row:
+			' Mono's ListBox fails to select its item once it was shrunk to none.
+			lista_responsables.Height = lista_responsables.ItemHeight * (Math.Max(lista_responsables.Items.Count, 1) + 1)
 		End If
 	End Sub
 
@@ -360,7 +361,7 @@ Partial Public Class NuevoParte_form
 				lista_autocomplete.BringToFront()
 			End If
 
-			lista_autocomplete.Height = lista_autocomplete.ItemHeight * (lista_autocomplete.Items.Count + 1)
+			lista_autocomplete.Height = lista_autocomplete.ItemHeight * (Math.Max(lista_autocomplete.Items.Count, 1) + 1)
 		Else
 			' Only an empty box clears the fields. A single character leaves them as they are.
 			If sender.Text.ToString.Count = 0 Then

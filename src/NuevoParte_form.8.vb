@@ -517,6 +517,7 @@ Partial Public Class NuevoParte_form
         If asunto.Enabled = True Then
             asunto.Text = ""
             subasunto.Text = ""
+            AsuntoSel = ""
 
             'Eliminamos el color del campo asunto
             asunto.BackColor = Color.White

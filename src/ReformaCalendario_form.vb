@@ -640,8 +640,15 @@ Public Class ReformaCalendario_form
                     MsgBox("Ya está validado")
                 End If
             End If
-        ElseIf e.ColumnIndex = 8 AndAlso e.RowIndex >= 0 Then
-            ' The alert count opens the list of that centre's alerts for the selected year.
+        End If
+    End Sub
+    ''' <summary>
+    ''' The alert count opens the list of that centre's alerts for the selected year, on a click
+    ''' anywhere in the cell (Mono puts a text cell's content at its left edge, away from the
+    ''' centred count).
+    ''' </summary>
+    Private Sub grid_calendarios_centros_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles grid_calendarios_centros.CellClick
+        If e.ColumnIndex = 8 AndAlso e.RowIndex >= 0 Then
             Dim FormularioAlertas As New ventanaVerAlertasCalendario
             FormularioAlertas._auth_id = _auth_id
             FormularioAlertas._id_empresa = _id_empresa

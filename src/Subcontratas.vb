@@ -737,12 +737,13 @@ LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cot
     ''' Tag 1 marks a selected button and 0 an unselected one. A left click makes this the only
     ''' selected button; a right click clears just this one.
     ''' </summary>
-    Public Sub seleccionar_boton_unico(sender As Button, e As MouseEventArgs)
+    Public Sub seleccionar_boton_unico(sender As Button, e As EventArgs)
         Dim bt_ = New Button
         bt_ = sender
         Dim tbl = New TableLayoutPanel
         tbl = bt_.Parent
-        If e.Button = MouseButtons.Left = True Then
+        ' Mono raises Click with a plain EventArgs, which counts as a left click.
+        If Not TypeOf e Is MouseEventArgs OrElse CType(e, MouseEventArgs).Button = MouseButtons.Left Then
             ' The search covers every button under the same parent, including buttons inside
             ' nested containers.
             For Each bt In Me.ObtenerControles(Of Button)(tbl)
@@ -751,7 +752,7 @@ LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cot
             Next
             bt_.BackColor = Color.PaleGreen
             bt_.Tag = 1
-        ElseIf e.Button = MouseButtons.Right = True Then
+        ElseIf CType(e, MouseEventArgs).Button = MouseButtons.Right Then
             bt_.BackColor = SystemColors.Control
             bt_.Tag = 0
         End If

@@ -144,7 +144,7 @@ Partial Public Class Subcontratas_form
             End If
 
             ' The list gets one spare row of height. For example, 5 items at 13 px give 78 px.
-            Me.Lista_empleados.Height = Me.Lista_empleados.ItemHeight * (Me.Lista_empleados.Items.Count + 1)
+            Me.Lista_empleados.Height = Me.Lista_empleados.ItemHeight * (Math.Max(Me.Lista_empleados.Items.Count, 1) + 1)
         Else
 
             Dim n As Integer = sender.Text.ToString().Count()
@@ -233,7 +233,7 @@ Partial Public Class Subcontratas_form
 
             End If
 
-            Me.Lista_categorias.Height = Me.Lista_categorias.ItemHeight * (Me.Lista_categorias.Items.Count + 1)
+            Me.Lista_categorias.Height = Me.Lista_categorias.ItemHeight * (Math.Max(Me.Lista_categorias.Items.Count, 1) + 1)
         End If
     End Sub
 

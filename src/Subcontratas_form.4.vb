@@ -106,7 +106,7 @@ Partial Public Class Subcontratas_form
                 Lista_categorias_portugal.BringToFront()
             End If
             'Ajustar tamaño lista
-            Lista_categorias_portugal.Height = (Lista_categorias_portugal.ItemHeight * (Lista_categorias_portugal.Items.Count + 1))
+            Lista_categorias_portugal.Height = (Lista_categorias_portugal.ItemHeight * (Math.Max(Lista_categorias_portugal.Items.Count, 1) + 1))
         Else
             sender.Text.ToString.Count()
         End If
@@ -204,7 +204,7 @@ Partial Public Class Subcontratas_form
                 Lista_centrocotizacion.BringToFront()
             End If
             'Ajustar tamaño lista
-            Lista_centrocotizacion.Height = (Lista_centrocotizacion.ItemHeight * (Lista_centrocotizacion.Items.Count + 1))
+            Lista_centrocotizacion.Height = (Lista_centrocotizacion.ItemHeight * (Math.Max(Lista_centrocotizacion.Items.Count, 1) + 1))
         Else
             sender.Text.ToString.Count()
         End If
@@ -337,7 +337,7 @@ Partial Public Class Subcontratas_form
                 Lista_pedido.BringToFront()
             End If
             'Ajustar tamaño lista
-            Lista_pedido.Height = (Lista_pedido.ItemHeight * (Lista_pedido.Items.Count + 1))
+            Lista_pedido.Height = (Lista_pedido.ItemHeight * (Math.Max(Lista_pedido.Items.Count, 1) + 1))
         Else
             sender.Text.ToString.Count()
         End If
@@ -415,7 +415,7 @@ Partial Public Class Subcontratas_form
                 Lista_pedidos_empleados.BringToFront()
             End If
             'Ajustar tamaño lista
-            Lista_pedidos_empleados.Height = (Lista_pedidos_empleados.ItemHeight * (Lista_pedidos_empleados.Items.Count + 1))
+            Lista_pedidos_empleados.Height = (Lista_pedidos_empleados.ItemHeight * (Math.Max(Lista_pedidos_empleados.Items.Count, 1) + 1))
         Else
             sender.Text.ToString.Count()
         End If

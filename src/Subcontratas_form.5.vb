@@ -481,7 +481,7 @@ WHERE hc.id_centro_cotizacion = @centro AND hc.id_puesto = @puesto AND hc.F_fin 
             End If
 
             ' The list gets one spare row. At 13 px per item, 4 items give 13 * 5 = 65 px.
-            Lista_etts.Height = Lista_etts.ItemHeight * (Lista_etts.Items.Count + 1)
+            Lista_etts.Height = Lista_etts.ItemHeight * (Math.Max(Lista_etts.Items.Count, 1) + 1)
         Else
             sender.Text.ToString().Count
         End If

@@ -274,7 +274,7 @@ WHERE hc.id_centro_cotizacion = '" & ett & "' AND id_puesto = '" & MySqlHelper.E
 
     End Sub
 
-    Public Sub filtrar_empleados(sender As Button, e As MouseEventArgs)
+    Public Sub filtrar_empleados(sender As Button, e As EventArgs)
         Dim ff As New Subcontratas(_id_empresa, _auth_id)
 
         Dim listadogr = ff.ObtenerControles(Of GroupBox)(tlp_certificar)
@@ -332,7 +332,7 @@ WHERE hc.id_centro_cotizacion = '" & ett & "' AND id_puesto = '" & MySqlHelper.E
                                     If datosPro.Key = pro Then
                                         datosCuenta = datosPro.Value
                                         For Each propie As DictionaryEntry In datosCuenta
-                                            If datosCuenta("id_proveeor").value = pro Then
+                                            If datosCuenta("id_proveedor") = pro Then
                                                 Dim tipo_coste As String = propie.Value
                                                 desc_coste = 1
                                             End If

@@ -176,6 +176,10 @@ Public Class configuracion_form
             End If
 
             For i_cA_grid = 0 To grid_alertas.Rows.Count - 1
+                ' Mono keeps the shown name ("Bloquear") as the combo cell's value; it is turned back into its id.
+                For Each estado As DataRow In If(TryCast(CType(grid_alertas.Rows(i_cA_grid).Cells(3), DataGridViewComboBoxCell).DataSource, DataTable), New DataTable).Rows
+                    If estado("estado_picaje").Equals(grid_alertas.Rows(i_cA_grid).Cells(3).Value) Then grid_alertas.Rows(i_cA_grid).Cells(3).Value = estado("id_estado_picaje")
+                Next
                 If grid_alertas.Rows(i_cA_grid).Cells(3).Value <> Nothing AndAlso (grid_alertas.Rows(i_cA_grid).Cells(3).Value.ToString() <> "" And grid_alertas.Rows(i_cA_grid).Cells(5).Value.ToString() <> grid_alertas.Rows(i_cA_grid).Cells(3).Value.ToString()) Then
                     hubo_cambios = True
                     miBbdd.manipuladorDatos("UPDATE empleados_estados_alertas_picajes Set id_estado_alerta = " & grid_alertas.Rows(i_cA_grid).Cells(3).Value & ", id_empleado_mod = " & _auth_id & ", fh_mod = Now() WHERE id = " & grid_alertas.Rows(i_cA_grid).Cells(0).Value)
@@ -255,7 +259,8 @@ Public Class configuracion_form
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         For iRows = 0 To table.Rows.Count - 1
             asuntos_mtto.Rows.Add()
-            asuntos_mtto.Item(0, iRows).Value = table.Rows(iRows)("mtto")
+            ' As a Boolean: Mono's check box cell draws nothing else as ticked.
+            asuntos_mtto.Item(0, iRows).Value = CBool(table.Rows(iRows)("mtto"))
             asuntos_mtto.Item(1, iRows).Value = table.Rows(iRows)("asunto")
             asuntos_mtto.Item(2, iRows).Value = table.Rows(iRows)("estado")
             asuntos_mtto.Item(3, iRows).Value = table.Rows(iRows)("nombre_subasunto")

@@ -192,7 +192,8 @@ Public Class CalendariosTests
     Public Sub El_numero_de_alertas_abre_la_lista_de_alertas_del_centro()
         Dim cal As ReformaCalendario_form = Calendarios(2012)
         Ui.Hacer(Sub() cal.comprobarAlertas.PerformClick())
-        Pulsar(cal.grid_calendarios_centros, 8, Fila(cal.grid_calendarios_centros, 801).Index)
+        ' A click on the centred count, in the middle of the cell.
+        Ui.Lanzar(Sub() Ui.RatonCelda(cal.grid_calendarios_centros, 8, Fila(cal.grid_calendarios_centros, 801).Index))
         Dim ver As ventanaVerAlertasCalendario = Ui.Esperar(Of ventanaVerAlertasCalendario)()
         Assert.Equal("Calendario Cal Vacio", ver.calendario_text.Text)
         Dim alertas As String() = ver.grid_alertas.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(0).Value.ToString()).ToArray()

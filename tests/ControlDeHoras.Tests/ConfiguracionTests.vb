@@ -25,7 +25,7 @@ Public Class ConfiguracionTests
             INSERT IGNORE INTO relacion_empleado_delegacion (cod_empleado, id_delegacion) VALUES (901, 900);
             INSERT IGNORE INTO asuntos (id_asunto, asunto, estado_asunto_libro, id_delegacion_libro_asuntos) VALUES (900, 'CF9000', 'Abierto', 900);
             INSERT IGNORE INTO subasuntos (id_subasunto, id_asunto, subasunto, nombre_subasunto, id_delegacion) VALUES (900, 900, 0, 'Cfg mantenimiento', 900);
-            UPDATE asuntos SET mtto_nobita = 0 WHERE id_asunto = 900;
+            UPDATE asuntos SET mtto_nobita = 1 WHERE id_asunto = 900;
             DELETE FROM empleados_estados_alertas_picajes WHERE id_empleado = 901;")
     End Sub
 
@@ -42,6 +42,18 @@ Public Class ConfiguracionTests
         Return tema
     End Function
 
+    ''' <summary>Chooses the level in the alert's "Cnf. Nueva" drop-down, as the user does, and leaves the cell.</summary>
+    Private Sub ElegirNivel(cfg As configuracion_form, alerta As String, nivel As String)
+        Ui.Hacer(Sub()
+                     Dim g As DataGridView = cfg.grid_alertas
+                     g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(4).Value = alerta).Cells(3)
+                     g.BeginEdit(True)
+                     Dim lista As ComboBox = g.EditingControl
+                     lista.SelectedIndex = lista.FindStringExact(nivel)
+                     g.EndEdit()
+                 End Sub)
+    End Sub
+
     <Fact>
     Public Sub Historico_contratos_busca_al_empleado_y_lista_sus_contratos_con_costes()
         Dim ini As Inicio_form = Ui.Inicio(1)
@@ -54,6 +66,11 @@ Public Class ConfiguracionTests
         Assert.Equal(21, g.Columns.Count)
         Assert.Equal({"100", "Centro Vitoria (Solvirel-e)", "Contrato indefinido", "20"}, {g(0, 0).Value, g(3, 0).Value, g(9, 0).Value, CDec(g(18, 0).Value).ToString("0")})
         Assert.Equal({"900", "Centro Bilbao (Solvirel-e)", "10", "Contrato temporal", "Obra o servicio"}, {g(0, 1).Value, g(3, 1).Value, g(8, 1).Value.ToString(), g(9, 1).Value, g(10, 1).Value})
+        ' Scrolled to the costs on the right, the next employee is listed.
+        Ui.Arrastrar(g, 30, g.Height - 8, g.Width - 5, g.Height - 8)
+        Ui.Hacer(Sub() ficha.empleados.Text = "")
+        Ui.Hacer(Sub() ficha.empleados.Text = "etxeberria")
+        Ui.EsperarA(Function() ficha.grid_contratos.Rows.Count = 1 AndAlso ficha.cod_RRHH.Text = "3")
         Assert.Empty(Ui.Mensajes)
     End Sub
 
@@ -75,10 +92,8 @@ Public Class ConfiguracionTests
         Dim niveles = Function(cod As String) CType(CType(fila(cod).Cells(3), DataGridViewComboBoxCell).DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r(1).ToString())
         Assert.Equal({"Bloquear", "Resaltar"}, niveles("A"))
         Assert.Empty(niveles("B"))
-        Ui.Hacer(Sub()
-                     fila("A").Cells(3).Value = 4
-                     cfg.guardar_conf.PerformClick()
-                 End Sub)
+        ElegirNivel(cfg, "A", "Bloquear")
+        Ui.Hacer(Sub() cfg.guardar_conf.PerformClick())
         Assert.Equal(4, Datos.Valor("SELECT id_estado_alerta FROM empleados_estados_alertas_picajes WHERE id_empleado = 901 AND id_alerta_picaje = 1 AND id_empleado_mod = 901"))
         Assert.Equal("Bloquear", Inicio_form.miCnf("A")("estado_picaje"))
         Assert.False(cfg.Visible)
@@ -89,12 +104,10 @@ Public Class ConfiguracionTests
         Dim ini As Inicio_form = Ui.Inicio(901)
         Dim cfg As configuracion_form = Ui.Abrir(Of configuracion_form)(ini.configuracion)
         Assert.Equal("Solvirel-e", cfg.empresa_combo.Text)
-        Ui.Hacer(Sub()
-                     cfg.empresa_combo.SelectedIndex = cfg.empresa_combo.FindStringExact("Cfg Empresa 900")
-                     ' Saving a new alert level as well reloads the configuration, which must keep the chosen company.
-                     cfg.grid_alertas.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(4).Value = "A").Cells(3).Value = 2
-                     cfg.guardar_conf.PerformClick()
-                 End Sub)
+        Ui.Hacer(Sub() cfg.empresa_combo.SelectedIndex = cfg.empresa_combo.FindStringExact("Cfg Empresa 900"))
+        ' Saving a new alert level as well reloads the configuration, which must keep the chosen company.
+        ElegirNivel(cfg, "A", "Resaltar")
+        Ui.Hacer(Sub() cfg.guardar_conf.PerformClick())
         Ui.EsperarA(Function() ini.Enabled)
         Assert.Equal("900", ini.empresa_sel)
         Dim ficha As FichaEmpleado_form = Ui.Abrir(Of FichaEmpleado_form)(ini.ficha_empleado)
@@ -104,15 +117,19 @@ Public Class ConfiguracionTests
     End Sub
 
     <Fact>
-    Public Sub Configuracion_marca_un_asunto_de_mantenimiento()
+    Public Sub Configuracion_marca_y_desmarca_un_asunto_de_mantenimiento()
         Dim ini As Inicio_form = Ui.Inicio(901)
         Dim cfg As configuracion_form = Ui.Abrir(Of configuracion_form)(ini.configuracion)
         Ui.Hacer(Sub() cfg.TabControl1.SelectedIndex = 1)
         Ui.EsperarA(Function() cfg.asuntos_mtto.Rows.Count > 0)
         Dim fila As DataGridViewRow = cfg.asuntos_mtto.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(4).Value = 900)
         Assert.Equal({"CF9000", "Abierto", "Cfg mantenimiento"}, {fila.Cells(1).Value, fila.Cells(2).Value, fila.Cells(3).Value})
-        Ui.Hacer(Sub() Ui.Llamar(cfg.asuntos_mtto, "OnCellClick", New DataGridViewCellEventArgs(0, fila.Index)))
-        Assert.Equal(1, Datos.Valor("SELECT mtto_nobita FROM asuntos WHERE id_asunto = 900"))
+        ' Shown ticked, as stored; each click on the box turns it over, on screen and in the database.
+        Assert.Equal(True, fila.Cells(0).Value)
+        Ui.Hacer(Sub() Ui.RatonCelda(cfg.asuntos_mtto, 0, fila.Index))
+        Assert.Equal({"False", "0"}, {fila.Cells(0).EditedFormattedValue.ToString(), Datos.Valor("SELECT mtto_nobita FROM asuntos WHERE id_asunto = 900").ToString()})
+        Ui.Hacer(Sub() Ui.RatonCelda(cfg.asuntos_mtto, 0, fila.Index))
+        Assert.Equal({"True", "1"}, {fila.Cells(0).EditedFormattedValue.ToString(), Datos.Valor("SELECT mtto_nobita FROM asuntos WHERE id_asunto = 900").ToString()})
     End Sub
 
     <Fact>

@@ -15,17 +15,21 @@ Public Module Ui
     Public Respuestas As New Queue(Of String)
     ''' <summary>A control of the UI thread, through which actions are run there.</summary>
     Private hilo As Control
+    ''' <summary>Exceptions that reached the UI thread's message loop (a window's event or paint) since the last check.</summary>
+    Private fallos As New List(Of Exception)
 
     Public Sub Empezar()
         SyncLock Mensajes
             Mensajes.Clear()
             Respuestas.Clear()
         End SyncLock
+        fallos.Clear()
         If hilo IsNot Nothing Then Return
         Dim listo As New ManualResetEvent(False)
         Dim t As New Thread(Sub()
                                 hilo = New Control()
                                 hilo.CreateControl()
+                                AddHandler Application.ThreadException, Sub(o, e) fallos.Add(e.Exception)
                                 Dim vigilante As New Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
                                 AddHandler vigilante.Tick, Sub() Vigilar()
                                 listo.Set()
@@ -97,6 +101,36 @@ Public Module Ui
         c.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
     End Sub
 
+    ''' <summary>A click of the left button at (x, y) of the control, handed over as Mono's X11 driver does (call it on
+    ''' the UI thread).</summary>
+    Public Sub Raton(c As Control, x As Integer, y As Integer)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
+        Llamar(c, "OnMouseDown", e)
+        If GetType(Control).GetMethod("GetStyle", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {ControlStyles.StandardClick}) Then
+            Llamar(c, "OnClick", e)
+            Llamar(c, "OnMouseClick", e)
+        End If
+        Llamar(c, "OnMouseUp", e)
+    End Sub
+
+    ''' <summary>A click in the middle of a grid's cell (call it on the UI thread).</summary>
+    Public Sub RatonCelda(g As DataGridView, columna As Integer, fila As Integer)
+        Dim r As Rectangle = g.GetCellDisplayRectangle(columna, fila, False)
+        Raton(g, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+    End Sub
+
+    ''' <summary>Drags the mouse with the left button down over the control, from (x1, y1) to (x2, y2), with real X
+    ''' events (xdotool); then waits for what that started.</summary>
+    Public Sub Arrastrar(c As Control, x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer)
+        Dim desde As Point = En(Function() c.PointToScreen(New Point(x1, y1)))
+        Dim hasta As Point = En(Function() c.PointToScreen(New Point(x2, y2)))
+        For Each paso As String In {$"mousemove {desde.X} {desde.Y}", "mousedown 1", $"mousemove {(desde.X + hasta.X) \ 2} {hasta.Y}", $"mousemove {hasta.X} {hasta.Y}", "mouseup 1"}
+            Process.Start(New ProcessStartInfo("xdotool", paso) With {.UseShellExecute = False}).WaitForExit()
+            Thread.Sleep(100)
+        Next
+        Listo()
+    End Sub
+
     ''' <summary>Waits until the condition, checked on the UI thread, holds; fails after the timeout.</summary>
     Public Sub EsperarA(condicion As Func(Of Boolean), Optional segundos As Integer = 30)
         Dim fin As DateTime = DateTime.Now.AddSeconds(segundos)
@@ -119,10 +153,13 @@ Public Module Ui
         Return encontrado
     End Function
 
-    ''' <summary>Waits until no worker of an open window runs (but the connection status one of Partes, which runs every
-    ''' second), so that what they read is on the controls, no message box waits for its answer, and the UI thread is
+    ''' <summary>Fails with the first exception that reached the UI thread's message loop; then waits until no worker
+    ''' of an open window runs (but the connection status one of Partes, which runs every second), so that what they
+    ''' read is on the controls, no message box waits for its answer, and the UI thread is
     ''' not inside a handler that pumps messages with DoEvents while it waits for one.</summary>
     Public Sub Listo(Optional segundos As Integer = 60)
+        Dim fallo As Exception = En(Function() fallos.FirstOrDefault())
+        If fallo IsNot Nothing Then Throw New Exception("Excepción en la ventana", fallo)
         EsperarA(Function() Not New StackTrace().GetFrames().Any(Function(m) {"DoEvents", "InputBox"}.Contains(m.GetMethod().Name) OrElse m.GetMethod().DeclaringType Is GetType(MessageBox)) AndAlso
                      Not Application.OpenForms.Cast(Of Form)().Any(
                      Function(f) f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Any(
