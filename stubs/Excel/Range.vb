@@ -126,7 +126,9 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        ' Takes a 2-D array (any lower bounds). Like Excel, rows and columns beyond the range are dropped.
+        ' Takes a 2-D array (any lower bounds). Like Excel, rows and columns beyond the range are dropped,
+        ' and a date goes in as its serial number (Value2 has no Date type): it shows as a date only where
+        ' the column is given a date format.
         Public WriteOnly Property Value2 As Object
             Set(value As Object)
                 Dim data As Array = TryCast(value, Array)
@@ -140,7 +142,9 @@ Namespace Microsoft.Office.Interop.Excel
                 Dim column0 As Integer = data.GetLowerBound(1)
                 For i As Integer = 0 To rows - 1
                     For j As Integer = 0 To columns - 1
-                        Owner.Sheet.Cell(FirstRow + i, FirstColumn + j).Value = ToCellValue(data.GetValue(row0 + i, column0 + j))
+                        Dim dato As Object = data.GetValue(row0 + i, column0 + j)
+                        If TypeOf dato Is Date Then dato = CDate(dato).ToOADate()
+                        Owner.Sheet.Cell(FirstRow + i, FirstColumn + j).Value = ToCellValue(dato)
                     Next
                 Next
                 ' Cells the array does not reach are left as they were (Excel would write #N/A there;

@@ -221,6 +221,42 @@ INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_
     End Sub
 
     <Fact>
+    Public Sub Controles_de_horas_con_una_hoja_por_cotizacion_lleva_los_partes_de_sus_dos_centros()
+        ' Cotización 500 gets a second centre, 501, with employee 503 (from April 2033); each centre has an entry in April.
+        Datos.Ejecutar("INSERT IGNORE INTO centros_trabajo (id_centro_trabajo, centro_trabajo, cod_ct_asesoria, cod_empresa, id_delegacion) VALUES (501, 'Nave Informes', 'CI501', '1', 1);
+INSERT IGNORE INTO empleados (cod_empleado, cod_RRHH, nombre, apellidos, nombre_completo, is_activo_doraemon) VALUES (503, '503', 'Ane', 'Informes Cuatro', 'INFORMES CUATRO, ANE', 1);
+INSERT IGNORE INTO historico_contratos (id_historico_contrato, cod_empleado, id_centro_cotizacion, id_contrato, f_alta, f_baja, porcentaje_jornada, d_i) VALUES (503, 503, 500, '100', '2033-04-01', NULL, 100, 'I');
+INSERT IGNORE INTO contratos_centros_trabajo (id_contrato_centro_trabajo, id_historico_contrato, id_centro_trabajo, f_inicio, f_fin) VALUES (503, 503, 501, '2033-04-01', NULL);
+INSERT IGNORE INTO historico_picajes (id_hist_picaje, id_historico_contrato, id_empleado, id_subasunto, f_picaje, id_empleado_creacion, fh_creacion_picaje, is_pdte_revisar, origen_picaje) VALUES
+ (5005, 500, 500, 500, '2033-04-04', 1, NOW(), 0, 'Nobita'), (5006, 503, 503, 500, '2033-04-05', 1, NOW(), 0, 'Nobita');
+INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_tipo_hora, horas) VALUES (5005, 5005, 1, 8.00), (5006, 5006, 1, 6.00);")
+        Dim f As Filtros_form = Abrir("Controles de horas")
+        Ui.Hacer(Sub()
+                     f.f_inicio_informe.Value = #4/1/2033#
+                     f.f_fin_informe.Value = #4/30/2033#
+                     CType(f.grupo_opciones.Controls.Cast(Of Control)().First(Function(c) c.Text.StartsWith("F-")), Object).Checked = True
+                 End Sub)
+        Escribir(f, f.cuenta_cotizacion, "48/5000500")
+        Escribir(f, f.centro, "informes")
+        Ui.Hacer(Sub() f.listado_centros_filtrado.SelectedIndex = 0) ' (Todos): both centres
+        Ui.Hacer(Sub() f.listado_empleados_filtrado.SelectedIndex = 0)
+        Escribir(f, f.asunto, "IN2500")
+        Dim hoja As IXLWorksheet = Generar(f, "Cybenor", "informe500_8f").Worksheet("Cotización Informes")
+        Assert.Equal(8.0, Fila(hoja, "A", 5005).Cell("K").GetDouble())
+        Assert.Equal(6.0, Fila(hoja, "A", 5006).Cell("K").GetDouble())
+    End Sub
+
+    <Fact>
+    Public Sub Un_informe_de_un_dia_con_las_fechas_que_da_la_ventana_se_genera()
+        ' An entry of today, pending review.
+        Datos.Ejecutar("REPLACE INTO historico_picajes (id_hist_picaje, id_historico_contrato, id_empleado, id_subasunto, f_picaje, observaciones, id_empleado_creacion, fh_creacion_picaje, is_pdte_revisar, origen_picaje) VALUES (5007, 500, 500, 500, CURDATE(), 'Informes hoy', 1, NOW(), 1, 'Nobita');
+REPLACE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_tipo_hora, horas) VALUES (5007, 5007, 1, 2.00);")
+        Dim f As Filtros_form = Abrir("Partes pendientes de revisar")
+        Dim r As IXLRow = Fila(Generar(f, "Cybenor", "informe500_dia").Worksheet("Hoja1"), "E", "Informes hoy")
+        Assert.Equal(Today, r.Cell("B").GetDateTime())
+    End Sub
+
+    <Fact>
     Public Sub Control_horas_por_asunto_da_cada_parte_del_asunto()
         Dim f As Filtros_form = Abrir("Control horas por asunto")
         Filtrar(f)

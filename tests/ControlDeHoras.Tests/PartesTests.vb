@@ -93,14 +93,21 @@ Public Class PartesTests
                   End Sub)
     End Sub
 
-    ''' <summary>Types the start of an entry ("partestest", "pt60") in a type-ahead box and clicks the entry in the list it shows.
-    ''' (A lone match is taken by itself, but under Mono the emptied list then fails on the next one: see the report.)</summary>
+    ''' <summary>Types an entry in a type-ahead box ("partestest uno, ane", "pt6000-1"): a lone match is taken by itself, as it is
+    ''' again at each Rellenar; otherwise the entry is clicked in the list shown.</summary>
     Private Sub Elegir(np As NuevoParte_form, caja As TextBox, lista As ListBox, entrada As String)
-        Hacer(np, Sub() caja.Text = If(entrada.Contains(") "), entrada.Split(" "c)(1).TrimEnd(","c), entrada.Substring(0, 4)).ToLower())
-        Hacer(np, Sub()
-                      lista.SelectedIndex = lista.Items.IndexOf(entrada)
-                      Clic(lista)
-                  End Sub)
+        Hacer(np, Sub() caja.Text = entrada.Substring(entrada.IndexOf(") ") + 1).Trim().ToLower())
+        If Ui.En(Function() lista.Visible) Then
+            Hacer(np, Sub()
+                          lista.SelectedIndex = lista.Items.IndexOf(entrada)
+                          Clic(lista)
+                      End Sub)
+        End If
+    End Sub
+
+    ''' <summary>A click in an hour box's text, as the user does before typing.</summary>
+    Private Sub ClicEn(caja As NumericUpDown)
+        Ui.Hacer(Sub() Ui.Raton(caja.Controls.OfType(Of TextBox)().First(), 5, 5))
     End Sub
 
     ''' <summary>The rows of a query, each as its values joined by "|" (dates dd/MM/yyyy, as CStr gives them here).</summary>
@@ -121,6 +128,15 @@ Public Class PartesTests
                                                                                   " FROM historico_picajes h JOIN partes_horas p ON p.id_parte_hora = h.id_parte_hora WHERE h.id_historico_contrato = 601"))
         Assert.Equal("", np.empleados.Text)
         Assert.Empty(Ui.Mensajes)
+        ' The save emptied the Asunto box: saving again without choosing one is refused.
+        Elegir(np, np.empleados, np.lista_autocomplete, "(P601) PARTESTEST UNO, ANE")
+        Elegir(np, np.responsable, np.lista_responsables, "(P600) PARTESTEST, JEFE")
+        Hacer(np, Sub()
+                      np.h_normales.Value = 2
+                      Ui.Llamar(np, "OnKeyUp", New KeyEventArgs(Keys.F12))
+                  End Sub)
+        Assert.Equal({"Falta el asunto"}, Ui.Mensajes)
+        Assert.Single(Filas("SELECT h.id_hist_picaje FROM historico_picajes h WHERE h.id_historico_contrato = 601"))
     End Sub
 
     <Fact>
@@ -189,6 +205,11 @@ Public Class PartesTests
         ClicCelda(np.grid_ult_picaje, "acciones", 0)
         Dim ed As NuevoParte_form = Edicion()
         Assert.Equal({"(P601) PARTESTEST UNO, ANE", "PT6000", "8,00", "Antes"}, {ed.empleados.Text, ed.asunto.Text, ed.h_normales.Text, ed.notas.Text})
+        ' The hours are shown read-only until the user clicks in their box.
+        Assert.True(ed.h_normales.ReadOnly)
+        ClicEn(ed.h_normales)
+        ClicEn(ed.h_extras)
+        Assert.False(ed.h_normales.ReadOnly Or ed.h_extras.ReadOnly)
         Hacer(ed, Sub()
                       ed.h_normales.Value = 6
                       ed.h_extras.Value = 2
@@ -227,6 +248,15 @@ Public Class PartesTests
     <Fact>
     Public Sub Nuevo_subasunto_se_crea_y_queda_elegido()
         Dim np As NuevoParte_form = Partes()
+        Elegir(np, np.asunto, np.lista_asuntos, "PT6000")
+        ' Closed twice without creating: the asunto list stays as it was.
+        For vez As Integer = 1 To 2
+            Dim cerrado As NuevoSubasunto_form = Abrir(Of NuevoSubasunto_form)(np, Sub() np.new_subasunto.PerformClick())
+            Hacer(cerrado, Sub() cerrado.Close())
+            Volver(np)
+        Next
+        Hacer(np, Sub() np.asunto.Text = "pt600")
+        Assert.DoesNotContain("PT6000-", np.lista_asuntos.Items.Cast(Of String)())
         Elegir(np, np.asunto, np.lista_asuntos, "PT6000")
         Dim ns As NuevoSubasunto_form = Abrir(Of NuevoSubasunto_form)(np, Sub() np.new_subasunto.PerformClick())
         Assert.Equal("PT6000", ns.asunto_lb.Text)
@@ -325,9 +355,25 @@ Public Class PartesTests
         Hacer(np, Sub() np.TabPicaje.SelectedIndex = 1)
         Dim nc As NuevoCalendario_form = Abrir(Of NuevoCalendario_form)(np, Sub() np.new_calendario.PerformClick())
         Hacer(nc, Sub() nc.centro.Text = "pt centro norte")
+        Hacer(nc, Sub() nc.new_calendario.ClickDate(New Date(Today.Year, 3, 19)))
+        ' A new hours row, its day and hour types chosen from their lists.
+        Dim g As DataGridView = nc.grid_horas_convenio
+        Dim fila As Integer = Ui.En(Function() g.NewRowIndex)
+        For Each celda As String() In {New String() {"0", "Entre semana"}, New String() {"1", "Convencionales"}, New String() {"2", "8"}, New String() {"3", "7"}}
+            Hacer(nc, Sub()
+                          g.CurrentCell = g(CInt(celda(0)), fila)
+                          g.BeginEdit(True)
+                          If TypeOf g.EditingControl Is ComboBox Then
+                              Dim lista As ComboBox = g.EditingControl
+                              lista.SelectedIndex = lista.FindStringExact(celda(1))
+                          Else
+                              g.EditingControl.Text = celda(1)
+                          End If
+                          g.EndEdit()
+                      End Sub)
+        Next
         Hacer(nc, Sub()
-                      nc.new_calendario.ClickDate(New Date(Today.Year, 3, 19))
-                      nc.grid_horas_convenio.Rows.Add(1, "Convencionales", "8", "7", "01/01/" & Today.Year)
+                      g(4, fila).Value = "01/01/" & Today.Year
                       nc.guardar_calendario.PerformClick()
                   End Sub)
         Assert.Contains("19/03/" & Today.Year, Filas("SELECT fecha FROM festivos_convenio WHERE id_centro_trabajo = 600"))

@@ -1,4 +1,5 @@
 Imports System.Globalization
+Imports ClosedXML.Excel
 
 ''' <summary>Resumen Picajes (ResumenMensual_form), opened from the Partes window's "ver total" button.</summary>
 Public Class ResumenTests
@@ -179,6 +180,9 @@ Public Class ResumenTests
             Assert.Equal(Fila(r, 7000) IsNot Nothing, ids.Contains("7000"))
             Assert.Equal(r.grid_resumen.Rows.Count - 1, ids.Count())
             Assert.DoesNotContain("7002", ids)
+            ' The creation timestamp reads as a date, the name beside it as text.
+            Dim n As Integer = hoja.Column("A").CellsUsed(Function(c) c.GetString() = "7000").First().Address.RowNumber
+            Assert.Equal({XLDataType.Text, XLDataType.DateTime}, {hoja.Cell(n, "AD").DataType, hoja.Cell(n, "AE").DataType})
         End Using
         Assert.Empty(Ui.Mensajes)
     End Sub

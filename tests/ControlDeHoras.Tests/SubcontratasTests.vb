@@ -197,6 +197,10 @@ DELETE FROM historico_documentacion_etts WHERE tipo_fichero = 1000;")
                   Assert.Contains("Certificaciones Mil SL", textos("gb_ett"))
                   Assert.Contains("ETT1000", textos("gb_asuntos"))
                   Assert.DoesNotContain("Trabajo Temporal Mil SL", textos("gb_ett"))
+                  ' Clicking the ETT's button selects it alone (Mono raises Click with a plain EventArgs, as PerformClick does).
+                  Dim ett As Button = f.tlp_certificar.Controls("gb_ett").Controls(0).Controls.OfType(Of Button)().First(Function(b) b.Text = "Certificaciones Mil SL")
+                  ett.PerformClick()
+                  Assert.Equal(1, CInt(ett.Tag))
               End Sub)
         Assert.Empty(Ui.Mensajes)
     End Sub
