@@ -1433,6 +1433,7 @@ Public Class Filtros_form
     Private Sub open_generados_Click(sender As Object, e As EventArgs) Handles open_generados.Click
         Dim mostrar_files As New FileManager
         mostrar_files.ShowDialog()
+        mostrar_files.Dispose()
     End Sub
 
     Private Sub Filtros_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress

@@ -281,6 +281,9 @@ Public Class Inicio_form
             ._miCnf = miCnf
             ._id_empresa = empresa_sel
             .ShowDialog()
+            ' A closed dialog is disposed: under Mono the message boxes it showed stay owned by it, and their
+            ' finalizers would lay it out on the GC's thread once its fonts are freed.
+            .Dispose()
         End With
     End Sub
 
@@ -300,6 +303,7 @@ Public Class Inicio_form
             ._id_empresa = empresa_sel
             ._auth_id = _auth_id
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
@@ -321,6 +325,7 @@ Public Class Inicio_form
             ._parent = Me
             ._id_empresa = empresa_sel
             .ShowDialog()
+            .Dispose()
 
         End With
     End Sub
@@ -364,6 +369,7 @@ Public Class Inicio_form
             ._miCnf = miCnf
             ._id_empresa = empresa_sel
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
@@ -399,6 +405,7 @@ Public Class Inicio_form
             ._miCnf = miCnf
             ._id_empresa = empresa_sel
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 End Class

@@ -63,6 +63,7 @@ Partial Public Class NuevoParte_form
 
             AddHandler opc.FormClosed, AddressOf ChildFormClosed
             opc.ShowDialog()
+            opc.Dispose()
 
             asunto.Select()
         Else
@@ -142,6 +143,7 @@ Partial Public Class NuevoParte_form
         resumen._diaObj = dia
 
         resumen.ShowDialog()
+        resumen.Dispose()
     End Sub
 
     Private Sub h_normales_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles h_compensado.KeyPress, h_extra_fest_mant.KeyPress, h_extra_noct_mant.KeyPress, h_extras_mantenimiento.KeyPress, h_extras_nocturnas.KeyPress, h_extras.KeyPress, h_festivos.KeyPress, h_normales.KeyPress, h_medico.KeyPress, h_noct.KeyPress, h_permNoRet.KeyPress, h_permRet.KeyPress, h_sindicales.KeyPress, h_sanciones.KeyPress, h_vacaciones.KeyPress, h_altaPrev.KeyPress, h_huelga.KeyPress, h_incapac.KeyPress, h_faltaInjust.KeyPress

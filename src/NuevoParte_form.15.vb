@@ -369,6 +369,7 @@ Partial Public Class NuevoParte_form
             ._id_empresa = _id_empresa
             ._auth_id = _auth_id
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 

@@ -87,6 +87,7 @@ Partial Public Class NuevoParte_form
         Dim f As New NuevoAsunto_form With {._auth_id = _auth_id, ._id_empresa = _id_empresa}
         AddHandler f.FormClosed, AddressOf ChildFormClosedAsunto
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     Private Sub cargar_emple_subasunto_Click(sender As Object, e As EventArgs) Handles cargar_emple_subasunto.Click

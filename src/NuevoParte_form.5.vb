@@ -223,6 +223,7 @@ Partial Public Class NuevoParte_form
     Private Sub ultimo_picaje_worker_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles ultimo_picaje_worker.RunWorkerCompleted
         ' Columns are cleared before rebinding so the Editar button column is not added twice on a
         ' reload.
+        If grid_ult_picaje.RowCount > 0 Then grid_ult_picaje.CurrentCell = grid_ult_picaje(1, 0)
         grid_ult_picaje.DataSource = Nothing
         grid_ult_picaje.Refresh()
         grid_ult_picaje.Columns.Clear()
@@ -284,6 +285,7 @@ Partial Public Class NuevoParte_form
                     ' on the caller's user, configuration and company.
                     Dim partes_modif = New NuevoParte_form With {._idsModificar = ids, ._auth_id = Me._auth_id, ._miCnf = Me._miCnf, ._id_empresa = Me._id_empresa, .formResumen = Nothing}
                     partes_modif.ShowDialog()
+                    partes_modif.Dispose()
                 Else
                     MsgBox("No has seleccionado ningún parte")
                 End If

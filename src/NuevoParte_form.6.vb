@@ -379,6 +379,7 @@ Partial Public Class NuevoParte_form
 		baja.Text = ""
 
 		fecha_contrato.Text = "-"
+		If grid_picaje_dia.RowCount > 0 Then grid_picaje_dia.CurrentCell = grid_picaje_dia(1, 0)
 		grid_picaje_dia.DataSource = Nothing
 		grid_picaje_dia.Refresh()
 		total_convencionales.Text = "-"

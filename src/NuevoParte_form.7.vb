@@ -7,7 +7,9 @@ Partial Public Class NuevoParte_form
 
     Private Sub eleccion_empleado_worker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles eleccion_empleado_worker.RunWorkerCompleted
         ' The columns are cleared before rebinding so the button column is not added again on
-        ' every reload.
+        ' every reload. Mono's grid keeps its first shown column when the columns go, and then fails
+        ' to paint: the first visible cell takes it back to the left.
+        If grid_picaje_dia.RowCount > 0 Then grid_picaje_dia.CurrentCell = grid_picaje_dia(1, 0)
         grid_picaje_dia.DataSource = Nothing
         grid_picaje_dia.Refresh()
         grid_picaje_dia.Columns.Clear()
@@ -105,6 +107,7 @@ Partial Public Class NuevoParte_form
                     newParte._id_empresa = _id_empresa
                     newParte.formResumen = Nothing
                     newParte.ShowDialog()
+                    newParte.Dispose()
                 Else
                     MsgBox("no has seleccionado ningún parte")
                 End If
@@ -384,6 +387,7 @@ Partial Public Class NuevoParte_form
                     n.Text = meses(Int32.Parse(mes.Text))
                 End If
             End If
+            If grid_picaje_dia.RowCount > 0 Then grid_picaje_dia.CurrentCell = grid_picaje_dia(1, 0)
             grid_picaje_dia.DataSource = Nothing
             grid_picaje_dia.Refresh()
             festivo.Text = ""

@@ -807,6 +807,7 @@ Public Class ReformaCalendarioDetalles
                 Dim vFinalizacion As New ventanaFinalizarPeriodo With {._auth_id = _auth_id, ._id_hora_conv = grid_horario.Rows(e.RowIndex).Cells(7).Value}
                 AddHandler vFinalizacion.FormClosed, AddressOf ChildFormClosedVentana
                 vFinalizacion.ShowDialog()
+                vFinalizacion.Dispose()
             End If
 
         End If

@@ -570,6 +570,7 @@ Public Class ReformaCalendario_form
             'cargue de nuevo al tabla y 
             AddHandler FormularioDetalles.FormClosed, AddressOf ChildFormClosed
             FormularioDetalles.ShowDialog()
+            FormularioDetalles.Dispose()
         End If
 
     End Sub
@@ -592,6 +593,7 @@ Public Class ReformaCalendario_form
                 ' both grids so totals and holiday counts reflect the edits.
                 AddHandler FormularioDetallesCalendario.FormClosed, AddressOf ChildFormClosed
                 FormularioDetallesCalendario.ShowDialog()
+                FormularioDetallesCalendario.Dispose()
 
             ElseIf e.ColumnIndex = 11 Then
                 Dim FormularioDetallesCalendariocopiar As New ventanaCopiarcalendario
@@ -604,6 +606,7 @@ Public Class ReformaCalendario_form
                 ' calendar.
                 AddHandler FormularioDetallesCalendariocopiar.FormClosed, AddressOf ChildFormClosedCopiaCal
                 FormularioDetallesCalendariocopiar.ShowDialog()
+                FormularioDetallesCalendariocopiar.Dispose()
             ElseIf e.ColumnIndex = 12 Then
                 Dim basedatosE As New BBDD
                 Dim sql As String = ""
@@ -657,6 +660,7 @@ Public Class ReformaCalendario_form
             FormularioAlertas._anyo_sel = ano_sel.SelectedValue
             FormularioAlertas._id_base = IIf(IsDBNull(grid_calendarios_centros.Rows(e.RowIndex).Cells(1).Value), 0, grid_calendarios_centros.Rows(e.RowIndex).Cells(1).Value)
             FormularioAlertas.ShowDialog()
+            FormularioAlertas.Dispose()
         End If
     End Sub
     Private Sub ChildFormClosedCopiaCal(sender As Object, e As EventArgs)

@@ -165,6 +165,7 @@ Public Class ResumenMensual_form
             ._id_empresa = _id_empresa
             .formResumen = Me
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
@@ -217,6 +218,7 @@ Public Class ResumenMensual_form
             ._id_empresa = _id_empresa
             .id_empleado = _auth
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
@@ -226,6 +228,7 @@ Public Class ResumenMensual_form
                 .id_hist_picaje = CInt(grid_resumen.Rows(e.RowIndex).Cells("id_hist_picaje").Value)
                 ._id_empresa = _id_empresa
                 .ShowDialog()
+                .Dispose()
             End With
         End If
     End Sub
@@ -247,6 +250,7 @@ Public Class ResumenMensual_form
             .filtros1 = "s.id_hist_picaje IN (" & String.Join(",", ids) & ")"
             .filtros2 = "hp.f_picaje BETWEEN '" & f_ini & "' AND '" & f_fin & "'"
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 

@@ -197,6 +197,7 @@ WHERE
                 v_terminar_contrato._fecha = Me.f_alta.Value.AddDays(-1).ToString("yyyy-MM-dd")
                 AddHandler v_terminar_contrato.FormClosed, AddressOf ChildFormClosed
                 v_terminar_contrato.ShowDialog()
+                v_terminar_contrato.Dispose()
             End If
         End If
     End Sub

@@ -35,8 +35,8 @@ Public Class Tools
 
                 If arrayTemp.Count > 0 And ocupado = False Then
                     ocupado = True
-                    ' The hidden Partes window that replays the queue is made, used and disposed on the windows'
-                    ' thread (libgdiplus fails when its fonts are freed on another thread while windows draw).
+                    ' The hidden Partes window that replays the queue is made and used on the windows' thread:
+                    ' a form made on the timer's thread measures its text there, which corrupts libgdiplus.
                     contexto.Send(Sub(estado)
                                       Dim seleccion As NuevoParte_form = New NuevoParte_form
 
@@ -67,7 +67,6 @@ Public Class Tools
                                               bd.cerrarConexion()
                                           End If
                                       End While
-                                      seleccion.Dispose()
                                   End Sub, Nothing)
                     arrayTemp.Clear()
 

@@ -304,5 +304,6 @@ Public Class configuracion_form
         Dim drv As DataRowView = empresa_combo.SelectedItem
         miCalendarios._id_empresa = IIf(IsDBNull(drv.Row.Item("id")), "1", drv.Row.Item("id"))
         miCalendarios.ShowDialog()
+        miCalendarios.Dispose()
     End Sub
 End Class
