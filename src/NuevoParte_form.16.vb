@@ -353,8 +353,10 @@ Partial Public Class NuevoParte_form
 
     End Sub
 
-    Private Sub dia_Leave(sender As Object, e As EventArgs) Handles dia.Leave
-
+    Private Sub dia_Leave(sender As Object, e As EventArgs) Handles dia.Leave, mes.Leave, ano.Leave
+        ' Mono's box can leave a typed number unread (one digit typed where the box had shown the same
+        ' text it got): leaving the box takes it, as Windows does, so that ValueChanged runs.
+        If IsNumeric(sender.Text) AndAlso sender.Value <> CDec(sender.Text) Then sender.Value = CDec(sender.Text)
     End Sub
 #End Region
 

@@ -176,12 +176,16 @@ Partial Public Class NuevoParte_form
         Try
 
 
-            If dia.Text <> "" And mes.Text <> "" And ano.Text <> "" Then
-                ' Only the day is zero-padded, e.g. year 2024, month 3, day 5 gives "2024-3-05".
-                Me.fechaSelect = ano.Text & "-" & mes.Text & "-" & dia.Text.PadLeft(2, "0")
-            Else
-                Me.fechaSelect = Nothing
-            End If
+            ' The boxes are read on the window's thread, as Windows does for a worker: once ValueChanged
+            ' has ended, they show the new date.
+            Invoke(Sub()
+                       If dia.Text <> "" And mes.Text <> "" And ano.Text <> "" Then
+                           ' Only the day is zero-padded, e.g. year 2024, month 3, day 5 gives "2024-3-05".
+                           Me.fechaSelect = ano.Text & "-" & mes.Text & "-" & dia.Text.PadLeft(2, "0")
+                       Else
+                           Me.fechaSelect = Nothing
+                       End If
+                   End Sub)
 
             ' Without a full date the whole employee list and id table are reloaded.
             If IsNothing(Me.fechaSelect) Then

@@ -184,9 +184,9 @@ Public Class PartesTests
         Assert.Equal(2, np.grid_partes.Rows.Count)
     End Sub
 
-    ''' <summary>Clicks a cell of a grid (as the mouse does) without waiting: it may open a dialog.</summary>
+    ''' <summary>Clicks a cell of a grid with the mouse without waiting: it may open a dialog.</summary>
     Private Sub ClicCelda(g As DataGridView, columna As String, fila As Integer)
-        abriendo = Ui.Lanzar(Sub() Ui.Llamar(g, "OnCellClick", New DataGridViewCellEventArgs(g.Columns(columna).Index, fila)))
+        abriendo = Ui.Lanzar(Sub() Ui.RatonCelda(g, g.Columns(columna).Index, fila))
     End Sub
 
     ''' <summary>The NuevoParte_form opened to edit entries, once loaded.</summary>
@@ -217,8 +217,12 @@ Public Class PartesTests
                   End Sub)
         Assert.False(ed.Visible)
         Assert.Equal({"2|600|Antes|1:6.00,2:2.00"}, Filas("SELECT h.revision, h.id_empleado_mod, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6000"))
-        ' The day grid lists the entry's hours; its Editar opens the same editor.
-        Rellenar(np, New Date(2025, 5, 6), "(P601) PARTESTEST UNO, ANE", "(P600) PARTESTEST, JEFE", "PT6000")
+        ' The day grid lists the entry's hours for the day the user types (7) and then steps down with the arrow (6); its
+        ' Editar opens the same editor.
+        Rellenar(np, New Date(2025, 5, 8), "(P601) PARTESTEST UNO, ANE", "(P600) PARTESTEST, JEFE", "PT6000")
+        Ui.Teclear(np.dia, "7")
+        Dim abajo As Point = Ui.En(Function() New Point(np.dia.Width - 8, np.dia.Height * 3 \ 4))
+        Ui.Arrastrar(np.dia, abajo.X, abajo.Y, abajo.X, abajo.Y)
         Assert.Equal(2, np.grid_picaje_dia.Rows.Count)
         ClicCelda(np.grid_picaje_dia, "acciones", 1)
         ed = Edicion()

@@ -131,6 +131,17 @@ Public Module Ui
         Listo()
     End Sub
 
+    ''' <summary>Types the text in a box as the user does, with real X events (xdotool): a click in it, Ctrl+A, the
+    ''' keys and Tab to leave it; then waits for what that started.</summary>
+    Public Sub Teclear(c As Control, texto As String)
+        Dim punto As Point = En(Function() c.PointToScreen(New Point(c.Width \ 4, c.Height \ 2)))
+        For Each paso As String In {$"mousemove {punto.X} {punto.Y}", "click 1", "key ctrl+a", $"type {texto}", "key Tab"}
+            Process.Start(New ProcessStartInfo("xdotool", paso) With {.UseShellExecute = False}).WaitForExit()
+            Thread.Sleep(100)
+        Next
+        Listo()
+    End Sub
+
     ''' <summary>Waits until the condition, checked on the UI thread, holds; fails after the timeout.</summary>
     Public Sub EsperarA(condicion As Func(Of Boolean), Optional segundos As Integer = 30)
         Dim fin As DateTime = DateTime.Now.AddSeconds(segundos)
