@@ -303,7 +303,6 @@ Public Class Inicio_form
             ._id_empresa = empresa_sel
             ._auth_id = _auth_id
             .ShowDialog()
-            .Dispose()
         End With
     End Sub
 
@@ -325,7 +324,6 @@ Public Class Inicio_form
             ._parent = Me
             ._id_empresa = empresa_sel
             .ShowDialog()
-            .Dispose()
 
         End With
     End Sub
@@ -369,7 +367,6 @@ Public Class Inicio_form
             ._miCnf = miCnf
             ._id_empresa = empresa_sel
             .ShowDialog()
-            .Dispose()
         End With
     End Sub
 

@@ -124,18 +124,19 @@ Public Module Ui
     Public Sub Arrastrar(c As Control, x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer)
         Dim desde As Point = En(Function() c.PointToScreen(New Point(x1, y1)))
         Dim hasta As Point = En(Function() c.PointToScreen(New Point(x2, y2)))
-        For Each paso As String In {$"mousemove {desde.X} {desde.Y}", "mousedown 1", $"mousemove {(desde.X + hasta.X) \ 2} {hasta.Y}", $"mousemove {hasta.X} {hasta.Y}", "mouseup 1"}
-            Process.Start(New ProcessStartInfo("xdotool", paso) With {.UseShellExecute = False}).WaitForExit()
-            Thread.Sleep(100)
-        Next
-        Listo()
+        Xdotool($"mousemove {desde.X} {desde.Y}", "mousedown 1", $"mousemove {(desde.X + hasta.X) \ 2} {hasta.Y}", $"mousemove {hasta.X} {hasta.Y}", "mouseup 1")
     End Sub
 
     ''' <summary>Types the text in a box as the user does, with real X events (xdotool): a click in it, Ctrl+A, the
     ''' keys and Tab to leave it; then waits for what that started.</summary>
     Public Sub Teclear(c As Control, texto As String)
         Dim punto As Point = En(Function() c.PointToScreen(New Point(c.Width \ 4, c.Height \ 2)))
-        For Each paso As String In {$"mousemove {punto.X} {punto.Y}", "click 1", "key ctrl+a", $"type {texto}", "key Tab"}
+        Xdotool($"mousemove {punto.X} {punto.Y}", "click 1", "key ctrl+a", $"type {texto}", "key Tab")
+    End Sub
+
+    ''' <summary>Runs each xdotool command in turn (real X events), then waits for what they started.</summary>
+    Private Sub Xdotool(ParamArray pasos() As String)
+        For Each paso As String In pasos
             Process.Start(New ProcessStartInfo("xdotool", paso) With {.UseShellExecute = False}).WaitForExit()
             Thread.Sleep(100)
         Next
