@@ -229,7 +229,9 @@ Partial Public Class NuevoParte_form
     End Sub
 
     Private Sub festivo_worker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles festivo_worker.RunWorkerCompleted
-        If e.Error Is Nothing Then
+        ' The check that an editor's save starts ends after the editor has closed (disposed in FormClosing): there is
+        ' nothing left to lock.
+        If e.Error Is Nothing AndAlso Not IsDisposed Then
             Try
 
                 Dim id_c_trabajo As String = "0"

@@ -216,6 +216,11 @@ Public Class PartesTests
                       ed.guardar.PerformClick()
                   End Sub)
         Assert.False(ed.Visible)
+        ' The date check that the save started ends after the editor has closed, and asks nothing.
+        Dim preguntas As Integer = Ui.Mensajes.Count
+        Ui.EsperarA(Function() Not ed.festivo_worker.IsBusy)
+        Ui.Listo()
+        Assert.Equal(preguntas, Ui.Mensajes.Count)
         Assert.Equal({"2|600|Antes|1:6.00,2:2.00"}, Filas("SELECT h.revision, h.id_empleado_mod, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6000"))
         ' The day grid lists the entry's hours for the day the user types (7) and then steps down with the arrow (6); its
         ' Editar opens the same editor.
