@@ -93,11 +93,13 @@ Partial Public Class NuevoParte_form
                     'Quitar horas puestas en caso de que esten inhabilitadas
                     If Not entry.Value("campo").Enabled Then
                         ' The confirmation is asked only while existing records are being
-                        ' modified.
+                        ' modified. The box was emptied above and keeps its value: a value tells
+                        ' that it held hours.
                         If _idsModificar.Count > 0 Then
-                            If entry.Value("campo").Text <> "" Then
+                            If entry.Value("campo").Value <> 0 Then
                                 'Aviso de que se van a quitar horas.
                                 If MsgBox("Tienes horas cargadas en tipos de horas no permitidas. Si continuas se borraran. ¿Quieres continuar?", vbYesNo) = vbYes Then
+                                    entry.Value("campo").Value = 0
                                     entry.Value("campo").Text = ""
                                 Else
                                     'Se cancela la modificación. Revertir cambios en los campos que se modificaron

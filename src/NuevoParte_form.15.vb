@@ -10,6 +10,12 @@ Partial Public Class NuevoParte_form
     ''' </summary>
     Private Sub cargarPicaje_work_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles cargarPicaje_work.DoWork
 
+        ' The record's hours go into the boxes that tipos_horas_worker finds and then empties, so
+        ' its completion runs first.
+        While tipos_horas_worker.IsBusy
+            Thread.Sleep(20)
+        End While
+
         Try
             Dim bbdd = New BBDD
 
@@ -198,17 +204,10 @@ Partial Public Class NuevoParte_form
             asunto.ReadOnly = True
             subasunto.ReadOnly = True
 
-            If Not IsNothing(asuntos_ids) Then
-                ' The coding is built as Asuntos.getAsuntos builds its keys: "ASUNTO" for the base
-                ' subasunto, "ASUNTO-A12X" otherwise. The key must exist in asuntos_ids.
-                Dim codificacion As String = asunto_old + IIf(subasunto_old_letra <> "" Or subasunto_old_num <> "0" Or subasunto_old_letra_post <> "", "-" + subasunto_old_letra + IIf(subasunto_old_num <> "0", subasunto_old_num, "") + subasunto_old_letra_post, "")
-                Dim id_sub As String = asuntos_ids(codificacion)("id_subasunto")
-                cargarInformacionExtra(id_sub, codificacion)
-            End If
-
             ' camposHoras and horas_old share hour type ids as keys. A type missing from the
             ' record reads as Nothing, which equals 0, so both missing and zero hours show as
-            ' blank.
+            ' blank. The hours are in their boxes before cargarInformacionExtra locks the types
+            ' that the asunto and the day don't permit: it asks about a locked type with hours.
             For Each old As DictionaryEntry In camposHoras
 
                 If horas_old(old.Key) = 0 Then
@@ -219,6 +218,14 @@ Partial Public Class NuevoParte_form
                 old.Value("campo").ReadOnly = True
 
             Next
+
+            If Not IsNothing(asuntos_ids) Then
+                ' The coding is built as Asuntos.getAsuntos builds its keys: "ASUNTO" for the base
+                ' subasunto, "ASUNTO-A12X" otherwise. The key must exist in asuntos_ids.
+                Dim codificacion As String = asunto_old + IIf(subasunto_old_letra <> "" Or subasunto_old_num <> "0" Or subasunto_old_letra_post <> "", "-" + subasunto_old_letra + IIf(subasunto_old_num <> "0", subasunto_old_num, "") + subasunto_old_letra_post, "")
+                Dim id_sub As String = asuntos_ids(codificacion)("id_subasunto")
+                cargarInformacionExtra(id_sub, codificacion)
+            End If
 
 
             If is_pdte_revisar_old = "1" Then

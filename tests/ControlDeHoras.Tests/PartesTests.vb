@@ -74,7 +74,7 @@ Public Class PartesTests
         Ui.Hacer(accion)
     End Sub
 
-    ''' <summary>Fills the single-entry tab: date, employee, responsable, asunto (list entries) and hours ("h_normales", 8, ...).</summary>
+    ''' <summary>Fills the single-entry tab: date, employee, responsable, asunto (list entries) and hours ("h_normales", 8, ...), written in their boxes as the user types them (a save empties the boxes and keeps their values).</summary>
     Private Sub Rellenar(np As NuevoParte_form, fecha As Date?, empleado As String, responsable As String, asunto As String, ParamArray horas() As Object)
         Hacer(np, Sub()
                       If Not np.ano.Enabled Then np.lock_year.PerformClick()
@@ -88,7 +88,7 @@ Public Class PartesTests
         Elegir(np, np.asunto, np.lista_asuntos, asunto)
         Hacer(np, Sub()
                       For i As Integer = 0 To horas.Length - 1 Step 2
-                          CType(np.Controls.Find(horas(i), True)(0), NumericUpDown).Value = horas(i + 1)
+                          CType(np.Controls.Find(horas(i), True)(0), NumericUpDown).Text = horas(i + 1)
                       Next
                   End Sub)
     End Sub
@@ -103,11 +103,6 @@ Public Class PartesTests
                           Clic(lista)
                       End Sub)
         End If
-    End Sub
-
-    ''' <summary>A click in an hour box's text, as the user does before typing.</summary>
-    Private Sub ClicEn(caja As NumericUpDown)
-        Ui.Hacer(Sub() Ui.Raton(caja.Controls.OfType(Of TextBox)().First(), 5, 5))
     End Sub
 
     ''' <summary>The rows of a query, each as its values joined by "|" (dates dd/MM/yyyy, as CStr gives them here).</summary>
@@ -204,24 +199,24 @@ Public Class PartesTests
         Assert.Equal("6000", np.grid_ult_picaje(0, 0).Value.ToString())
         ClicCelda(np.grid_ult_picaje, "acciones", 0)
         Dim ed As NuevoParte_form = Edicion()
-        Assert.Equal({"(P601) PARTESTEST UNO, ANE", "PT6000", "8,00", "Antes"}, {ed.empleados.Text, ed.asunto.Text, ed.h_normales.Text, ed.notas.Text})
-        ' The hours are shown read-only until the user clicks in their box.
+        ' Opening asks nothing (the entry has no hours in the types that the asunto locks), and empty boxes are blank.
+        Assert.Empty(Ui.Mensajes)
+        Assert.Equal({"(P601) PARTESTEST UNO, ANE", "PT6000", "8,00", "", "Antes"}, {ed.empleados.Text, ed.asunto.Text, ed.h_normales.Text, ed.h_extras.Text, ed.notas.Text})
+        ' The hours are shown read-only until the user clicks in their box. The user clicks at the end of the notes and adds to
+        ' them, types the hours and saves with F12.
         Assert.True(ed.h_normales.ReadOnly)
-        ClicEn(ed.h_normales)
-        ClicEn(ed.h_extras)
-        Assert.False(ed.h_normales.ReadOnly Or ed.h_extras.ReadOnly)
-        Hacer(ed, Sub()
-                      ed.h_normales.Value = 6
-                      ed.h_extras.Value = 2
-                      ed.guardar.PerformClick()
-                  End Sub)
+        Dim fin As Point = Ui.En(Function() ed.notas.PointToScreen(New Point(ed.notas.Width - 10, ed.notas.Height - 10)))
+        Ui.Xdotool($"mousemove {fin.X} {fin.Y}", "click 1", "type "" revisado""")
+        Ui.Teclear(ed.h_normales, "6")
+        Ui.Teclear(ed.h_extras, "2")
+        Ui.Xdotool("key F12")
         Assert.False(ed.Visible)
         ' The date check that the save started ends after the editor has closed, and asks nothing.
         Dim preguntas As Integer = Ui.Mensajes.Count
         Ui.EsperarA(Function() Not ed.festivo_worker.IsBusy)
         Ui.Listo()
         Assert.Equal(preguntas, Ui.Mensajes.Count)
-        Assert.Equal({"2|600|Antes|1:6.00,2:2.00"}, Filas("SELECT h.revision, h.id_empleado_mod, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6000"))
+        Assert.Equal({"2|600|Antes revisado|1:6.00,2:2.00"}, Filas("SELECT h.revision, h.id_empleado_mod, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6000"))
         ' The day grid lists the entry's hours for the day the user types (7) and then steps down with the arrow (6); its
         ' Editar opens the same editor.
         Rellenar(np, New Date(2025, 5, 8), "(P601) PARTESTEST UNO, ANE", "(P600) PARTESTEST, JEFE", "PT6000")
@@ -229,14 +224,19 @@ Public Class PartesTests
         Dim abajo As Point = Ui.En(Function() New Point(np.dia.Width - 8, np.dia.Height * 3 \ 4))
         Ui.Arrastrar(np.dia, abajo.X, abajo.Y, abajo.X, abajo.Y)
         Assert.Equal(2, np.grid_picaje_dia.Rows.Count)
+        ' With hours in a locked type, opening the entry asks before they go; Yes empties the box.
+        Datos.Ejecutar("INSERT INTO desglose_picaje (id_historico_picaje, id_tipo_hora, horas) VALUES (6000, 4, 1)")
         ClicCelda(np.grid_picaje_dia, "acciones", 1)
         ed = Edicion()
+        Assert.Equal({"Tienes horas cargadas en tipos de horas no permitidas. Si continuas se borraran. ¿Quieres continuar?"}, Ui.Mensajes.Skip(preguntas))
+        Assert.Equal({"6,00", ""}, {ed.h_normales.Text, ed.h_extras_mantenimiento.Text})
+        Datos.Ejecutar("DELETE FROM desglose_picaje WHERE id_historico_picaje = 6000 AND id_tipo_hora = 4")
         Hacer(ed, Sub()
                       ed.notas.Text = "Despues"
                       ed.guardar.PerformClick()
                   End Sub)
         Assert.Equal({"3|Despues|1:6.00,2:2.00"}, Filas("SELECT h.revision, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6000"))
-        Assert.Equal({"1|Antes|1:8.00", "2|Antes|1:6.00,2:2.00"}, Filas("SELECT v.revision, v.observaciones, (SELECT GROUP_CONCAT(d.id_tipo_hora, ':', d.horas ORDER BY d.id_tipo_hora) FROM desglose_picaje_versiones_old d WHERE d.id_historico_picaje_versiones_old = v.id_hist_picaje_versiones_old) FROM historico_picajes_versiones_old v WHERE v.id_hist_picaje = 6000 ORDER BY 1"))
+        Assert.Equal({"1|Antes|1:8.00", "2|Antes revisado|1:6.00,2:2.00"}, Filas("SELECT v.revision, v.observaciones, (SELECT GROUP_CONCAT(d.id_tipo_hora, ':', d.horas ORDER BY d.id_tipo_hora) FROM desglose_picaje_versiones_old d WHERE d.id_historico_picaje_versiones_old = v.id_hist_picaje_versiones_old) FROM historico_picajes_versiones_old v WHERE v.id_hist_picaje = 6000 ORDER BY 1"))
     End Sub
     ''' <summary>Starts an action that opens a dialog (without waiting for it) and returns the dialog once loaded.</summary>
     Private Function Abrir(Of T As Form)(desde As Control, accion As Action, Optional listo As Func(Of T, Boolean) = Nothing) As T

@@ -135,7 +135,7 @@ Public Module Ui
     End Sub
 
     ''' <summary>Runs each xdotool command in turn (real X events), then waits for what they started.</summary>
-    Private Sub Xdotool(ParamArray pasos() As String)
+    Public Sub Xdotool(ParamArray pasos() As String)
         For Each paso As String In pasos
             Process.Start(New ProcessStartInfo("xdotool", paso) With {.UseShellExecute = False}).WaitForExit()
             Thread.Sleep(100)
