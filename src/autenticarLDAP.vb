@@ -7,6 +7,10 @@ Public Class autenticarLDAP
 	Private tool As New Tools
 	Private err As New ControlErrores
 	Private permisos As New Hashtable
+	' Under Mono, closing an entry's LDAP connection (its finalizer, or Dispose) while the
+	' connection's reader thread runs can throw on either thread and end the program. The entries
+	' stay referenced, so their connections are left open until the program ends.
+	Private Shared entradas As New List(Of DirectoryEntry)
 
 	Public Function autenticarUsuarioLDAP(path As String, dominio As String, email As String, contrasena As String) As Boolean
 		Dim domainPath As String = "dc=solvirel-e,dc=com"
@@ -30,6 +34,7 @@ Public Class autenticarLDAP
 
 		' Crear el objeto DirectoryEntry
 		Dim entry As New DirectoryEntry("LDAP://" & dominio, distinguishedName, contrasena, AuthenticationTypes.None)
+		entradas.Add(entry)
 
 		' Intentar autenticar al usuario
 		Try
