@@ -74,11 +74,11 @@ Public Class Asuntos
 	                                                    AND (
 				                                                    dlg.id_empresa = " & id_empresa & "
 			                                                    OR
-				                                                    dlg.id_empresa IN ( SELECT 
+				                                                    FIND_IN_SET( dlg.id_empresa, ( SELECT 
 															                                IFNULL( GROUP_CONCAT( e2.id_empresa ), 0 ) AS ids_empresa_padre
 															                                FROM empresas AS e2
 															                                WHERE e2.id_empresa_padre = " & id_empresa & "
-															                                GROUP BY e2.id_empresa_padre)
+															                                GROUP BY e2.id_empresa_padre) )
                                                                 OR
 				                                                    dlg.id_empresa IN ( SELECT 
 															                                IFNULL( GROUP_CONCAT( e2.id_empresa_padre ), 0 ) AS ids_empresa_padre
@@ -110,6 +110,7 @@ Public Class Asuntos
 	                                                    a.asunto ASC;")
 
            todosAsuntos = New List(Of String)
+           Try
            While resultado.Read
                Dim op As New Hashtable
                op.Add("id_subasunto", resultado.Item("id_subasunto") & "")
@@ -124,8 +125,10 @@ Public Class Asuntos
            End While
            sortedList.DataSource = ht
 
+           Finally
            resultado.Close()
            BBDD.cerrarConexion()
+           End Try
            Return todosAsuntos
        End Function
        Public Function getAsuntos(ByVal centros As String, f_ini As String, f_fin As String) As List(Of String)
@@ -157,7 +160,7 @@ Public Class Asuntos
                                                     WHERE e2.id_empresa_padre = " & id_empresa & "
                                                     GROUP BY e2.id_empresa_padre
                                                 ) AS emp ON emp.id_empresa_padre = " & id_empresa & "
-                                            WHERE (dlg.id_empresa = " & id_empresa & " OR dlg.id_empresa IN (emp.ids_empresa)) AND hp.f_picaje BETWEEN " & textoSql(f_ini) & " AND " & textoSql(f_fin) & " " & IIf(centros <> "", " AND ccc.id_centro_trabajo IN (" & listaSql(centros) & ")", " AND (a.id_delegacion_libro_asuntos IN (SELECT id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & _auth_id & ") OR a.id_delegacion_proxima IN (SELECT id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & _auth_id & ") OR (a.estado_asunto_libro IN ( 'Picaje de Horas', 'Gastos Delegación', 'Gastos Generales' )))") & " GROUP BY s.id_subasunto
+                                            WHERE (dlg.id_empresa = " & id_empresa & " OR FIND_IN_SET(dlg.id_empresa, emp.ids_empresa)) AND hp.f_picaje BETWEEN " & textoSql(f_ini) & " AND " & textoSql(f_fin) & " " & IIf(centros <> "", " AND ccc.id_centro_trabajo IN (" & listaSql(centros) & ")", " AND (a.id_delegacion_libro_asuntos IN (SELECT id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & _auth_id & ") OR a.id_delegacion_proxima IN (SELECT id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & _auth_id & ") OR (a.estado_asunto_libro IN ( 'Picaje de Horas', 'Gastos Delegación', 'Gastos Generales' )))") & " GROUP BY s.id_subasunto
                                             ORDER BY a.asunto ASC")
 
 		todosAsuntos = New List(Of String)
