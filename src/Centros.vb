@@ -27,10 +27,11 @@ Public Class Centros
         ' Each call uses its own BBDD connection and closes it before returning.
         If Not dbs.isOpen() Then dbs.abrirConexion()
 
-        Dim rs As MySqlConnector.MySqlDataReader
+        Dim rs As MySqlConnector.MySqlDataReader = Nothing
         Dim parametros As New Dictionary(Of String, Object)
         parametros.Add("@id_empresa", id_empresa)
         parametros.Add("@auth_id", _auth_id)
+        Try
 
         rs = dbs.consulta("SELECT 
 		                            c.cod_ct_asesoria,
@@ -66,8 +67,10 @@ Public Class Centros
             End If
         End While
         bnd.DataSource = source
-        rs.Close()
-        dbs.cerrarConexion()
+        Finally
+            If rs IsNot Nothing Then rs.Close()
+            dbs.cerrarConexion()
+        End Try
 
         Return todosCentros
     End Function
@@ -80,7 +83,7 @@ Public Class Centros
 
         If Not dbs.isOpen() Then dbs.abrirConexion()
 
-        Dim rs As MySqlConnector.MySqlDataReader
+        Dim rs As MySqlConnector.MySqlDataReader = Nothing
         Dim parametros As New Dictionary(Of String, Object)
         ' f_ini and f_fin are passed as strings, so they must be in a form MySQL compares as
         ' dates, such as yyyy-MM-dd.
@@ -105,6 +108,7 @@ Public Class Centros
         ' This keeps contracts that began by f_fin and are either still open or ended between
         ' f_ini and f_fin. Contracts with no workplace assignment in the range are dropped by the
         ' IS NOT NULL test.
+        Try
         rs = dbs.consulta("SELECT
         DISTINCT ct.id_centro_trabajo, ct.cod_ct_asesoria, ct.centro_trabajo
         FROM historico_contratos AS hc
@@ -140,8 +144,10 @@ Public Class Centros
             End If
         End While
         bnd.DataSource = source
-        rs.Close()
-        dbs.cerrarConexion()
+        Finally
+            If rs IsNot Nothing Then rs.Close()
+            dbs.cerrarConexion()
+        End Try
 
         Return todosCentros
     End Function
