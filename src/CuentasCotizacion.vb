@@ -23,7 +23,9 @@ Public Class CuentasCotizacion
         If Not BBDD.isOpen Then BBDD.abrirConexion()
 
         ' Both ids are escaped, and a Nothing id is sent as an empty string.
-        Dim read As MySqlConnector.MySqlDataReader = BBDD.consulta("SELECT
+        Dim read As MySqlConnector.MySqlDataReader = Nothing
+        Try
+        read = BBDD.consulta("SELECT
 		                            c.id_cuenta_cotizacion,
 		                            CONCAT(c.cuenta_cotizacion, ' (', emp.empresa, ')') AS cuenta_cotizacion
                             FROM cuentas_cotizacion AS c
@@ -46,8 +48,10 @@ Public Class CuentasCotizacion
             If Not todosCC.Contains(empresaStr) Then todosCC.Add(empresaStr)
         End While
         bs.DataSource = result
-        read.Close()
-        BBDD.cerrarConexion()
+        Finally
+            If read IsNot Nothing Then read.Close()
+            BBDD.cerrarConexion()
+        End Try
         Return todosCC
     End Function
     Public Function getIds() As Hashtable
