@@ -18,6 +18,7 @@ Public Class Delegaciones
         Dim bs As New BindingSource
         Dim result As New Hashtable
         ids.Clear()
+        dids.Clear()
         Dim BBDD As New BBDD
         If Not BBDD.isOpen Then BBDD.abrirConexion()
         Dim read As MySqlConnector.MySqlDataReader = BBDD.consulta("SELECT 
