@@ -253,7 +253,7 @@ Public Class Empleados
                             LEFT JOIN centros_trabajo As ct ON ct.id_centro_trabajo = cct.id_centro_trabajo
                             LEFT JOIN empresas AS emp ON emp.cod_empresa = IFNULL(ct.cod_empresa, cc.cod_empresa)
                             LEFT JOIN emails_zimbra AS z ON z.id_email = e.id_email
-                            WHERE (hc.f_baja >= '" & fechaIni & "' OR hc.f_baja IS NULL) " & IIf(centros <> "", " AND cct.id_centro_trabajo IN (" & centros & ")", "") & " GROUP BY e.cod_empleado")
+                            WHERE (hc.f_baja >= '" & textoSeguro(fechaIni) & "' OR hc.f_baja IS NULL) " & IIf(centros <> "", " AND cct.id_centro_trabajo IN (" & listaSegura(centros) & ")", "") & " GROUP BY e.cod_empleado")
         todosEmpleados = New List(Of String)
         While datosEmpleados.Read()
             Dim empleado As New Hashtable
@@ -284,6 +284,18 @@ Public Class Empleados
 
     Public Function getIds() As Hashtable
         Return Me.ids
+    End Function
+
+    Private Function textoSeguro(ByVal texto As String) As String
+        Return (texto & "").Replace("\", "\\").Replace("'", "''")
+    End Function
+
+    Private Function listaSegura(ByVal lista As String) As String
+        Dim partes As New List(Of String)
+        For Each parte As String In lista.Split(","c)
+            partes.Add("'" & textoSeguro(parte.Trim().Trim("'"c)) & "'")
+        Next
+        Return String.Join(",", partes)
     End Function
 
     Public Sub traerNuevos(ByRef todosEmpleados As List(Of String), ByRef empleados_ids As Hashtable, fechaSelect As String)
@@ -368,16 +380,16 @@ Public Class Empleados
                                 WHERE emp.id_empresa = " & id_empresa & " AND ('" & fechaSelect & "' >= hc.f_alta AND ('" & fechaSelect & "' <= hc.f_baja OR hc.f_baja IS NULL)) AND hc.cod_empleado = " & cod_empleado)
         While datosEmpleados.Read()
             hayContrato = True
-            If empleados_ids.ContainsKey(datosEmpleados("nombre_completo")) Then
-                empleados_ids.Item(datosEmpleados("nombre_completo"))("id_centro_trabajo") = datosEmpleados("id_centro_trabajo") & ""
-                empleados_ids.Item(datosEmpleados("nombre_completo"))("centro_trabajo") = datosEmpleados("centro_trabajo") & ""
-                empleados_ids.Item(datosEmpleados("nombre_completo"))("retribucion") = datosEmpleados("retribucion") & ""
-                empleados_ids.Item(datosEmpleados("nombre_completo"))("d_i") = datosEmpleados("d_i") & ""
-                empleados_ids.Item(datosEmpleados("nombre_completo"))("id_historico_contrato") = datosEmpleados("id_historico_contrato") & ""
-                empleados_ids.Item(datosEmpleados("nombre_completo"))("estado_empleado") = datosEmpleados("estado_empleado") & ""
-                empleados_ids.Item(datosEmpleados("nombre_completo"))("f_alta") = datosEmpleados("f_alta") & ""
-                empleados_ids.Item(datosEmpleados("nombre_completo"))("f_baja") = datosEmpleados("f_baja") & ""
-                empleados_ids.Item(datosEmpleados("nombre_completo"))("porcentaje_jornada") = datosEmpleados("porcentaje_jornada") & ""
+            If empleados_ids.ContainsKey(empleado) Then
+                empleados_ids.Item(empleado)("id_centro_trabajo") = datosEmpleados("id_centro_trabajo") & ""
+                empleados_ids.Item(empleado)("centro_trabajo") = datosEmpleados("centro_trabajo") & ""
+                empleados_ids.Item(empleado)("retribucion") = datosEmpleados("retribucion") & ""
+                empleados_ids.Item(empleado)("d_i") = datosEmpleados("d_i") & ""
+                empleados_ids.Item(empleado)("id_historico_contrato") = datosEmpleados("id_historico_contrato") & ""
+                empleados_ids.Item(empleado)("estado_empleado") = datosEmpleados("estado_empleado") & ""
+                empleados_ids.Item(empleado)("f_alta") = datosEmpleados("f_alta") & ""
+                empleados_ids.Item(empleado)("f_baja") = datosEmpleados("f_baja") & ""
+                empleados_ids.Item(empleado)("porcentaje_jornada") = datosEmpleados("porcentaje_jornada") & ""
             End If
         End While
         If Not hayContrato Then
