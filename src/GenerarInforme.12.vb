@@ -24,20 +24,24 @@ Partial Public Class GenerarInforme
         End While
 
         If resultado <> "" And resultado <> "-1" Then
+            Dim ObjetoExcel As Microsoft.Office.Interop.Excel.Application = Nothing
+            Dim libro As Microsoft.Office.Interop.Excel.Workbook = Nothing
+            Dim bd As BBDD = Nothing
             Try
                 loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
 
 
+                ' Excel processes already running are the user's; only new windowless ones are ended.
+                Dim excelPrevios As List(Of Integer) = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToList()
                 ' The Excel instance stays hidden, and turning off screen updating speeds up the
                 ' cell writes below.
-                Dim ObjetoExcel As New Microsoft.Office.Interop.Excel.Application
+                ObjetoExcel = New Microsoft.Office.Interop.Excel.Application
                 ObjetoExcel.ScreenUpdating = False
-                Dim libro As Microsoft.Office.Interop.Excel.Workbook
                 libro = ObjetoExcel.Workbooks.Add
 
-                Dim bd As New BBDD
+                bd = New BBDD
                 If Not bd.isOpen() Then bd.abrirConexion()
 
                 ' The default sheet of the new workbook must be named "Hoja1"; if it is not, this
@@ -112,7 +116,7 @@ Partial Public Class GenerarInforme
                                         GROUP BY e2.id_empresa_padre
                                     ) AS emp ON emp.id_empresa_padre = " & _id_empresa & "
                                 WHERE hp.is_pdte_revisar = 1 
-                                AND (hp.f_picaje >= '" & MySqlHelper.EscapeString(fecha_inicio) & "' AND hp.f_picaje <= '" & MySqlHelper.EscapeString(fecha_fin) & "' AND (dlg.id_empresa = " & _id_empresa & " OR dlg.id_empresa IN (emp.ids_empresa) OR dlg.id_empresa IS NULL) AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & _auth_id & ") OR ccc.id_delegacion IS NULL))) AS s
+                                AND (hp.f_picaje >= '" & MySqlHelper.EscapeString(fecha_inicio) & "' AND hp.f_picaje <= '" & MySqlHelper.EscapeString(fecha_fin) & "' AND (dlg.id_empresa = " & _id_empresa & " OR FIND_IN_SET(dlg.id_empresa, emp.ids_empresa) > 0 OR dlg.id_empresa IS NULL) AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & _auth_id & ") OR ccc.id_delegacion IS NULL))) AS s
                                 LEFT JOIN empleados AS e ON e.cod_empleado = s.cod_empleado
                                 LEFT JOIN subasuntos As su ON su.id_subasunto = s.id_subasunto
                                 LEFT JOIN asuntos As a ON a.id_asunto = su.id_asunto
@@ -210,33 +214,33 @@ Partial Public Class GenerarInforme
                     ObjetoExcel.DisplayAlerts = False
 
                     libro.Close()
-                    libro = Nothing
                     ReleaseComObject(libro) ' Libero la memoria de libro
+                    libro = Nothing
 
                     ObjetoExcel.Quit()
-                    ObjetoExcel = Nothing
                     ReleaseComObject(ObjetoExcel) ' Libero la memoria de ObjetoExcel
+                    ObjetoExcel = Nothing
 
                     reader.Close()
-                    ' Ends every Excel process with a blank window title, not only the one started
-                    ' here.
+                    ' Ends the Excel processes started since this report began that still run
+                    ' with a blank window title.
                     For Each proceso As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                        If proceso.MainWindowTitle.Trim = "" Then proceso.Kill()
+                        If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then proceso.Kill()
                     Next
                 Else
                     ObjetoExcel.DisplayAlerts = False
 
                     libro.Close()
-                    libro = Nothing
                     ReleaseComObject(libro) ' Libero la memoria de libro
+                    libro = Nothing
 
                     ObjetoExcel.Quit()
-                    ObjetoExcel = Nothing
                     ReleaseComObject(ObjetoExcel) ' Libero la memoria de ObjetoExcel
+                    ObjetoExcel = Nothing
 
                     reader.Close()
                     For Each proceso As Process In System.Diagnostics.Process.GetProcessesByName("EXCEL")
-                        If proceso.MainWindowTitle.Trim = "" Then proceso.Kill()
+                        If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then proceso.Kill()
                     Next
 
                     ' The message comes after cleanup, and the method still returns "0".
@@ -249,11 +253,15 @@ Partial Public Class GenerarInforme
 
                 Return "0"
             Catch ex As MySqlException
+                cerrarRecursosInforme(ObjetoExcel, libro, bd)
+                loader.Close()
                 MsgBox(
                     err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Informe Observaciones", Nothing, Nothing, ex.Number),
                     MsgBoxStyle.Critical
                 )
+                Return ex.Message
             Catch ex As Exception
+                cerrarRecursosInforme(ObjetoExcel, libro, bd)
                 loader.Close()
                 MsgBox(
                     err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Observaciones", Nothing, Nothing, 0),
@@ -267,5 +275,22 @@ Partial Public Class GenerarInforme
         End If
 
     End Function
+
+    ''' <summary>
+    ''' For a report that failed: closes its connection and quits its hidden Excel without saving.
+    ''' What was not created yet is Nothing and is skipped.
+    ''' </summary>
+    Private Sub cerrarRecursosInforme(ObjetoExcel As Microsoft.Office.Interop.Excel.Application, libro As Microsoft.Office.Interop.Excel.Workbook, bd As BBDD)
+        Try
+            If bd IsNot Nothing Then bd.cerrarConexion()
+            If ObjetoExcel IsNot Nothing Then
+                ObjetoExcel.DisplayAlerts = False
+                ObjetoExcel.Quit()
+            End If
+        Catch
+        End Try
+        ReleaseComObject(libro)
+        ReleaseComObject(ObjetoExcel)
+    End Sub
 
 End Class
