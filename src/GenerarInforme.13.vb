@@ -19,14 +19,19 @@ Partial Public Class GenerarInforme
             nombre = comprobarNombre(documentPath, nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
         Loop
         If nombre <> "" And nombre <> "-1" Then
+            Dim objApp As Excel.Application = Nothing
+            Dim objLibro As Excel.Workbook = Nothing
+            Dim abrirBBDD As BBDD = Nothing
             Try
                 loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
-                Dim objApp As Excel.Application = New Excel.Application
+                ' Excel processes already running are the user's; only new windowless ones are ended.
+                Dim excelPrevios As List(Of Integer) = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToList()
+                objApp = New Excel.Application
                 objApp.ScreenUpdating = False
-                Dim objLibro As Excel.Workbook = objApp.Workbooks.Add
-                Dim abrirBBDD = New BBDD
+                objLibro = objApp.Workbooks.Add
+                abrirBBDD = New BBDD
                 If Not abrirBBDD.isOpen Then
                     abrirBBDD.abrirConexion()
                 End If
@@ -144,30 +149,30 @@ Partial Public Class GenerarInforme
                     ' This stops Excel from showing a save prompt that would block Close.
                     objApp.DisplayAlerts = False
                     objLibro.Close()
-                    objLibro = Nothing
                     ReleaseComObject(objLibro)
+                    objLibro = Nothing
                     objApp.Quit()
-                    objApp = Nothing
                     ReleaseComObject(objApp)
+                    objApp = Nothing
                     consulta.close()
                     Dim procesos As Process() = Process.GetProcessesByName("EXCEL")
                     For Each proceso As Process In procesos
-                        If proceso.MainWindowTitle.Trim = "" Then
+                        If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
                             proceso.Kill()
                         End If
                     Next
                 Else
                     objApp.DisplayAlerts = False
                     objLibro.Close()
-                    objLibro = Nothing
                     ReleaseComObject(objLibro)
+                    objLibro = Nothing
                     objApp.Quit()
-                    objApp = Nothing
                     ReleaseComObject(objApp)
+                    objApp = Nothing
                     consulta.close()
                     Dim procesos As Process() = Process.GetProcessesByName("EXCEL")
                     For Each proceso As Process In procesos
-                        If proceso.MainWindowTitle.Trim = "" Then
+                        If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
                             proceso.Kill()
                         End If
                     Next
@@ -182,9 +187,12 @@ Partial Public Class GenerarInforme
                 Return "0"
             Catch ex As MySqlException
                 loader.Close()
+                cerrarRecursosInforme(objApp, objLibro, abrirBBDD)
                 MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Informe Ficha Empleado", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
+                Return ex.Message
             Catch ex As Exception
                 loader.Close()
+                cerrarRecursosInforme(objApp, objLibro, abrirBBDD)
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Ficha Empleado", Nothing, Nothing, 0), MsgBoxStyle.Critical)
                 Return ex.Message
             End Try
