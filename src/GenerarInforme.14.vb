@@ -11,6 +11,9 @@ Partial Public Class GenerarInforme
 
     Public Function Generar_control_horas() As String
         Dim estado As String
+        Dim appExcel As Excel.Application = Nothing
+        Dim libro As Workbook = Nothing
+        Dim conn As BBDD = Nothing
         Dim enCabeceraFecha As Boolean = False
         Dim centro_trabajo As String = "0"
         Dim directorio As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\Cybenor\Informes"
@@ -109,17 +112,19 @@ Partial Public Class GenerarInforme
                 End If
 
                 If condiciones <> "" Then
-                    condiciones &= " AND (hp.f_picaje >= '" & fecha_inicio & "' AND  hp.f_picaje <= '" & fecha_fin & "') AND (dlg.id_empresa = " & _id_empresa & " OR dlg.id_empresa IN (emp2.ids_empresa) OR dlg.id_empresa IS NULL) "
+                    condiciones &= " AND (hp.f_picaje >= '" & fecha_inicio & "' AND  hp.f_picaje <= '" & fecha_fin & "') AND (dlg.id_empresa = " & _id_empresa & " OR FIND_IN_SET(dlg.id_empresa, emp2.ids_empresa) > 0 OR dlg.id_empresa IS NULL) "
                 Else
-                    condiciones &= " WHERE (hp.f_picaje >= '" & fecha_inicio & "' AND  hp.f_picaje <= '" & fecha_fin & "') AND (dlg.id_empresa = " & _id_empresa & " OR dlg.id_empresa IN (emp2.ids_empresa) OR dlg.id_empresa IS NULL) "
+                    condiciones &= " WHERE (hp.f_picaje >= '" & fecha_inicio & "' AND  hp.f_picaje <= '" & fecha_fin & "') AND (dlg.id_empresa = " & _id_empresa & " OR FIND_IN_SET(dlg.id_empresa, emp2.ids_empresa) > 0 OR dlg.id_empresa IS NULL) "
                 End If
                 ' Mostrar solo las cotizaciones de las delegaciones asociadas al empleado logeado
                 condiciones &= " AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & _auth_id & ") OR ccc.id_delegacion IS NULL)"
 
-                Dim appExcel As New Excel.Application
+                ' Excel processes already running are the user's; only new windowless ones are ended.
+                Dim excelPrevios As List(Of Integer) = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToList()
+                appExcel = New Excel.Application
                 appExcel.ScreenUpdating = False
-                Dim libro As Workbook = appExcel.Workbooks.Add
-                Dim conn As New BBDD
+                libro = appExcel.Workbooks.Add
+                conn = New BBDD
                 If Not conn.isOpen() Then
                     conn.abrirConexion()
                 End If
@@ -267,34 +272,34 @@ Partial Public Class GenerarInforme
 
                     appExcel.DisplayAlerts = False
                     libro.Close()
-                    libro = Nothing
                     ReleaseComObject(libro)
+                    libro = Nothing
                     appExcel.Quit()
-                    appExcel = Nothing
                     ReleaseComObject(appExcel)
+                    appExcel = Nothing
 
                     reader.Close()
 
                     Dim ExcelProcessList As Process() = Process.GetProcessesByName("EXCEL")
                     For Each proceso As Process In ExcelProcessList
-                        If proceso.MainWindowTitle.Trim = "" Then
+                        If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
                             proceso.Kill()
                         End If
                     Next
                 Else
                     appExcel.DisplayAlerts = False
                     libro.Close()
-                    libro = Nothing
                     ReleaseComObject(libro)
+                    libro = Nothing
                     appExcel.Quit()
-                    appExcel = Nothing
                     ReleaseComObject(appExcel)
+                    appExcel = Nothing
 
                     reader.Close()
 
                     Dim ExcelProcessList As Process() = Process.GetProcessesByName("EXCEL")
                     For Each proceso As Process In ExcelProcessList
-                        If proceso.MainWindowTitle.Trim = "" Then
+                        If proceso.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
                             proceso.Kill()
                         End If
                     Next
@@ -308,8 +313,12 @@ Partial Public Class GenerarInforme
                 loader.Close()
                 estado = "0"
             Catch ex As MySqlException
+                cerrarRecursosInforme(appExcel, libro, conn)
+                loader.Close()
                 MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Informe Control de horas", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
+                estado = ex.Message
             Catch ex As Exception
+                cerrarRecursosInforme(appExcel, libro, conn)
                 loader.Close()
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Control de Horas", Nothing, Nothing, 0), MsgBoxStyle.Critical)
                 estado = ex.Message
