@@ -24,6 +24,9 @@ Partial Public Class GenerarInforme
             nombreCorrecto = comprobarNombre(carpeta, nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
         End While
         If nombreCorrecto <> "" And nombreCorrecto <> "-1" Then
+            Dim appExcel As Excel.Application = Nothing
+            Dim libro As Excel.Workbook = Nothing
+            Dim conexion As BBDD = Nothing
             Try
                 loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
@@ -61,11 +64,11 @@ Partial Public Class GenerarInforme
 
                 End If
 
-                Dim appExcel As New Excel.Application
+                appExcel = New Excel.Application
                 appExcel.ScreenUpdating = False
 
-                Dim libro As Excel.Workbook = appExcel.Workbooks.Add
-                Dim conexion As New BBDD()
+                libro = appExcel.Workbooks.Add
+                conexion = New BBDD()
 
                 If Not conexion.isOpen Then
                     conexion.abrirConexion()
@@ -197,7 +200,7 @@ Partial Public Class GenerarInforme
 
                     'Se pone el formato del rango del excel.
                     libro.Worksheets("Hoja1").Range("C:C").NumberFormat = "YYYY-MM-DD"
-                    libro.Worksheets("Hoja1").Range("AE:AE").NumberFormat = "YYYY-MM-DD"
+                    libro.Worksheets("Hoja1").Range("AI:AI").NumberFormat = "YYYY-MM-DD"
                     libro.Worksheets("Hoja1").Range("AG:AG").NumberFormat = "YYYY-MM-DD"
 
 
@@ -256,9 +259,12 @@ Partial Public Class GenerarInforme
                 resultado = "0"
             Catch ex As MySqlException
                 loader.Close()
+                cerrarRecursosInforme(appExcel, libro, conexion)
                 MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Informe Control de horas por asunto", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
+                resultado = ex.Message
             Catch ex As Exception
                 loader.Close()
+                cerrarRecursosInforme(appExcel, libro, conexion)
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Control de horas por asunto", Nothing, Nothing, Nothing), MsgBoxStyle.Critical)
                 resultado = ex.Message
             End Try
