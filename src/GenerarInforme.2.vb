@@ -18,6 +18,9 @@ Partial Public Class GenerarInforme
             _nombreFichero = comprobarNombre(directorio, Me.nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
         Loop
         If _nombreFichero <> "" And _nombreFichero <> "-1" Then
+            Dim bd As BBDD = Nothing
+            Dim objExcel As Excel.Application = Nothing
+            Dim libro As Excel.Workbook = Nothing
             Try
                 DirectCast(loader.loader, ProgressBar).Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
@@ -28,7 +31,7 @@ Partial Public Class GenerarInforme
                 Dim bool_dif_contratos_primer_periodo As Boolean = False
                 Dim _con_finiquitos As Boolean = False
                 Dim _separar_por_centros As Boolean = False
-                Dim bd As New BBDD()
+                bd = New BBDD()
                 ' Both dates are spliced into quoted SQL literals many times below, so they are
                 ' escaped once here and their line breaks turned into spaces.
                 Dim _f_inicio As String = MySqlHelper.EscapeString(CStr(Me.fecha_inicio)).Replace(vbCr, " ").Replace(vbLf, " ")
@@ -117,9 +120,11 @@ Partial Public Class GenerarInforme
                     If Me.opciones.Contains("F") Then
                         _separar_por_centros = True
                     End If
-                    Dim objExcel As New Excel.Application
+                    ' Excel processes already running are the user's; only new windowless ones are ended.
+                    Dim excelPrevios As List(Of Integer) = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToList()
+                    objExcel = New Excel.Application
                     objExcel.ScreenUpdating = False 'Con esto oculto el libro al abrirlo
-                    Dim libro = objExcel.Workbooks.Add()
+                    libro = objExcel.Workbooks.Add()
 
                     ' Each hour type from tipos_horas becomes a label in column B from row 2 down,
                     ' with 0 in column C. Example: 5 types fill rows 2 to 6, leave fila_tipo at 7,
@@ -410,7 +415,7 @@ LEFT JOIN empleados AS e_p ON hcp.cod_empleado = e_p.cod_empleado
 LEFT JOIN tipos_horas AS th ON dp.id_tipo_hora = th.id_tipo_hora
 LEFT JOIN agrupacion_tipos_horas AS ah ON th.id_agrupacion_tipo_hora = ah.id_agrupacion_horas
 -- LEFT JOIN contratos AS c ON c.cod_contrato = hcp.id_contrato 
-WHERE YEAR ( hp.f_picaje ) = YEAR ( '" & _f_inicio & "' ) AND ( MONTH ( hp.f_picaje ) BETWEEN MONTH ( '" & _f_inicio & "' ) AND MONTH ( '" & _f_fin & "' ) ) 
+WHERE hp.f_picaje >= '" & _f_inicio & "' 
 AND hp.f_picaje <= '" & _f_fin & "' 
 GROUP BY hp.f_picaje, e_p.cod_empleado) AS t ON f.id_centro_trabajo = t.id_centro_trabajo AND f.fecha = t.f_picaje AND e_p.cod_RRHH = t.cod_RRHH " & _where_pais & " " & _where & " GROUP BY ccc.id_cuenta_cotizacion, cc.id_centro_cotizacion, ct.id_centro_trabajo, f.fecha, e_p.cod_RRHH, dp.id_tipo_hora ORDER BY " & _order_by.Replace("w.", "") & ";
 
@@ -440,7 +445,7 @@ IF(w.id_historico_contrato = @contrato_ant OR @contrato_ant = - 1,
 IF(( w.tipo_agrupacion = 'Extras' OR w.tipo_agrupacion IS NULL ),
 @total_horas_ext_emple + IFNULL( w.horas, 0.0 ) + IFNULL( w.horas_2, 0.0 ),
 @total_horas_ext_emple + 0.0 ),
-IF( w.tipo_agrupacion = 'Extras', IFNULL( w.horas, 0 ), 0 ) ) AS total_horas_ext_emple,
+IF( w.tipo_agrupacion = 'Extras', IFNULL( w.horas, 0 ) + IFNULL( w.horas_2, 0 ), 0 ) ) AS total_horas_ext_emple,
 @dias_lab :=
 IF(( w.id_historico_contrato = @contrato_ant OR @contrato_ant = - 1 ),
 IF(w.is_laborable = 1 AND ( DAY ( w.fecha ) <> @dia_ant ),@dias_lab + 1,@dias_lab + 0 ),
@@ -621,11 +626,11 @@ ORDER BY " & _order_by.Replace("w.", "z.") & ";"
                         ' Stops Excel from prompting on Close.
                         objExcel.DisplayAlerts = False
                         libro.Close()
-                        libro = Nothing
                         ReleaseComObject(libro)
+                        libro = Nothing
                         objExcel.Quit()
-                        objExcel = Nothing
                         ReleaseComObject(objExcel)
+                        objExcel = Nothing
                         rs.Close()
 
                         Dim myproc As Process()
@@ -633,24 +638,24 @@ ORDER BY " & _order_by.Replace("w.", "z.") & ";"
                         myproc = Process.GetProcessesByName("EXCEL")
 
                         For Each eachproc In myproc
-                            If eachproc.MainWindowTitle.Trim = "" Then
+                            If eachproc.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(eachproc.Id) Then
                                 eachproc.Kill()
                             End If
                         Next
                     Else
                         objExcel.DisplayAlerts = False
                         libro.Close()
-                        libro = Nothing
                         ReleaseComObject(libro)
+                        libro = Nothing
                         objExcel.Quit()
-                        objExcel = Nothing
                         ReleaseComObject(objExcel)
+                        objExcel = Nothing
                         Dim myproc As Process()
                         Dim eachproc As Process
                         myproc = Process.GetProcessesByName("EXCEL")
 
                         For Each eachproc In myproc
-                            If eachproc.MainWindowTitle.Trim = "" Then
+                            If eachproc.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(eachproc.Id) Then
                                 eachproc.Kill()
                             End If
                         Next
@@ -676,6 +681,8 @@ ORDER BY " & _order_by.Replace("w.", "z.") & ";"
                 loader.Close()
                 MsgBox(err.getError(Me._auth_id, , "Exception", ex.Message, "Informe Nóminas"), MsgBoxStyle.Critical)
                 rst = ex.Message
+            Finally
+                cerrarRecursosInforme(objExcel, libro, bd)
             End Try
         Else
             Dim msg_nombre_f = ""
