@@ -105,7 +105,7 @@ Partial Public Class GenerarInforme
                 olibro.Worksheets(hojaFin.Name).Range("b3").Value = lect("centro_trabajo")
                 olibro.Worksheets(hojaFin.Name).Range("b1").Value = "Finiquitos por centro"
                 'setea contador
-                filaF = filaN + 1
+                filaF = 4
             End If
         End If
         Return hoja.Name
