@@ -115,7 +115,7 @@ Partial Public Class GenerarInforme
                     ' fill k2:k4, l2:l4 and m2, and j2:j4 is merged.
                     If j Mod total_tipos = 0 And j > 0 Then
                         If col = "k" Then
-                            olibro.Worksheets("Hoja1").Range("j2:j" & fil).Merge()
+                            olibro.Worksheets("Hoja1").Range("j2:j" & fil - 1).Merge()
                             olibro.Worksheets("Hoja1").Range("j2:j" & fil).VerticalAlignment = xlCenter
                             olibro.Worksheets("Hoja1").Range("j2:j" & fil).HorizontalAlignment = xlCenter
                         End If
@@ -209,7 +209,7 @@ Partial Public Class GenerarInforme
         Else
             olibro.Worksheets(nombre).Range("b" & filaN).PasteSpecial()
 
-            olibro.ActiveSheet.Range("b" & filaN & ":h" & filaN).RowHeight = 18.75
+            olibro.Worksheets(nombre).Range("b" & filaN & ":h" & filaN).RowHeight = 18.75
             filaN = filaN + olibro.Worksheets("Hoja1").Range("horas_empleado").Rows.Count + 1
 
         End If
