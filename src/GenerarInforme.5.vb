@@ -13,15 +13,15 @@ Partial Public Class GenerarInforme
                 Else
                     c = 2
                 End If
-                olibro.Worksheets("Hoja1").Range("c" & Int(lect("fila")) + c) = IIf(IsDBNull(lect("horas")), 0, CDbl(olibro.Worksheets("Hoja1").Cells(Int(lect("fila")) + c, "c").Value) + CDbl(lect("horas")))
+                olibro.Worksheets("Hoja1").Range("c" & Int(lect("fila")) + c) = If(IsDBNull(lect("horas")), 0, CDbl(olibro.Worksheets("Hoja1").Cells(Int(lect("fila")) + c, "c").Value) + CDbl(lect("horas")))
                 If lect("id_tipo_hora") = "2" Then
                     c = 2
-                    olibro.Worksheets("Hoja1").Range("c" & Int(lect("fila")) + c) = IIf(IsDBNull(lect("horas_2")), 0, CDbl(olibro.Worksheets("Hoja1").Cells(Int(lect("fila")) + c, "c").Value) + CDbl(lect("horas_2")))
+                    olibro.Worksheets("Hoja1").Range("c" & Int(lect("fila")) + c) = If(IsDBNull(lect("horas_2")), 0, CDbl(olibro.Worksheets("Hoja1").Cells(Int(lect("fila")) + c, "c").Value) + CDbl(lect("horas_2")))
                 End If
             End If
         Else
             If Not IsDBNull(lect("fila")) Then
-                olibro.Worksheets("Hoja1").Range("c" & Int(lect("fila")) + 1) = IIf(IsDBNull(lect("horas")), 0, CDbl(olibro.Worksheets("Hoja1").Cells(Int(lect("fila")) + 1, "c").Value) + CDbl(lect("horas")))
+                olibro.Worksheets("Hoja1").Range("c" & Int(lect("fila")) + 1) = If(IsDBNull(lect("horas")), 0, CDbl(olibro.Worksheets("Hoja1").Cells(Int(lect("fila")) + 1, "c").Value) + CDbl(lect("horas")))
             End If
         End If
     End Sub
@@ -37,11 +37,13 @@ Partial Public Class GenerarInforme
             nombre = comprobarNombre(urlInforme, nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
         End While
         If nombre <> "" And nombre <> "-1" Then
+            Dim olibro As Excel.Application = Nothing
+            Dim libro As Workbook = Nothing
+            Dim base_datos As BBDD = Nothing
             Try
                 loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
-                Dim olibro As Excel.Application
                 olibro = New Excel.Application()
                 olibro.ScreenUpdating = False
 
@@ -50,9 +52,9 @@ Partial Public Class GenerarInforme
                     mostrar_fila_total = True
                 End If
 
-                Dim libro As Workbook = olibro.Workbooks.Add
+                libro = olibro.Workbooks.Add
 
-                Dim base_datos As New BBDD
+                base_datos = New BBDD
                 Dim reader As MySqlConnector.MySqlDataReader
                 If base_datos.isOpen = False Then
                     base_datos.abrirConexion()
@@ -103,6 +105,8 @@ Partial Public Class GenerarInforme
                     Else
                         where_absentismos += " AND (cc.id_cuenta_cotizacion IN(" + cuentas_cot + ") OR hc.id_historico_contrato IS NULL)"
                     End If
+                ElseIf where_absentismos <> "" Then
+                    where_absentismos += ")"
                 End If
                 where_absentismos += " AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " + _auth_id + ")  OR ccc.id_delegacion IS NULL) "
                 Dim asunto As String = ""
@@ -270,11 +274,13 @@ Partial Public Class GenerarInforme
 
             Catch ex As MySqlConnector.MySqlException
                 Me.loader.Close()
+                cerrarRecursosInforme(olibro, libro, base_datos)
 
                 MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Informe Operarios Centro", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
 
             Catch ex As Exception
                 Me.loader.Close()
+                cerrarRecursosInforme(olibro, libro, base_datos)
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Operarios Centro", Nothing, Nothing, 0), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
                 respuesta = ex.Message
             End Try
