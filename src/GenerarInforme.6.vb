@@ -20,12 +20,13 @@ Partial Public Class GenerarInforme
 
         If centrosPestaña = True Then
             ' Sheet names are capped at 30 characters, under Excel's 31 limit. Two centres with
-            ' the same first 30 characters give the same name, which Excel rejects.
+            ' the same first 30 characters get a numbered suffix so their names stay distinct.
             nombrePestaña = Strings.Left(IIf(cc.Equals(""), "Sin contrato", cc), 30)
+            nombreHoja = nombreHojaLibre(oLibro, nombrePestaña)
 
             ' Passing the last sheet as After appends the new sheet at the end of the workbook.
             oHoja = oLibro.Worksheets.Add(, oLibro.Worksheets(oLibro.Worksheets.Count))
-            oHoja.Name = nombrePestaña
+            oHoja.Name = nombreHoja
             oLibro.Worksheets(oHoja.Name).Select()
 
             oLibro.Worksheets(oHoja.Name).Range("a1:d1").Merge
@@ -131,4 +132,21 @@ Partial Public Class GenerarInforme
             oLibro.Worksheets(nombreHoja).Cells(fila, columna).VerticalAlignment = Constants.xlCenter
         Next
     End Sub
+
+    ''' <summary>
+    ''' A sheet name Excel takes for nombre (at most 30 characters): the characters it refuses
+    ''' become "_", and a name already in the book gets a suffix "_2", "_3"...
+    ''' </summary>
+    Private Function nombreHojaLibre(oLibro As Workbook, nombre As String) As String
+        For Each c As Char In ":\/?*[]"
+            nombre = nombre.Replace(c, "_"c)
+        Next
+        Dim libre As String = nombre
+        Dim n As Integer = 1
+        While BuscarHoja(oLibro, libre)
+            n = n + 1
+            libre = Strings.Left(nombre, 30 - ("_" & n).Length) & "_" & n
+        End While
+        Return libre
+    End Function
 End Class
