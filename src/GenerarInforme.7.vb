@@ -54,6 +54,9 @@ Partial Public Class GenerarInforme
 
 
         If result <> "" And result <> "-1" Then
+            Dim oApp As Microsoft.Office.Interop.Excel.Application = Nothing ' Excel
+            Dim oLibro As Workbook = Nothing
+            Dim conexion As BBDD = Nothing
             Try
 
                 loader.loader.Style = ProgressBarStyle.Blocks
@@ -61,16 +64,16 @@ Partial Public Class GenerarInforme
                 loader.Show()
 
 
-                Dim oApp As Microsoft.Office.Interop.Excel.Application ' Excel       
+                ' Excel processes already running are the user's; only new windowless ones are ended.
+                Dim excelPrevios As List(Of Integer) = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToList()
                 oApp = New Microsoft.Office.Interop.Excel.Application
                 ' Turned off so the many single-cell writes do not redraw the hidden Excel window.
                 oApp.ScreenUpdating = False
-                Dim oLibro As Workbook
                 oLibro = oApp.Workbooks.Add
 
 
                 'obtenemos los datos
-                Dim conexion As New BBDD
+                conexion = New BBDD
 
                 If Not conexion.isOpen Then conexion.abrirConexion()
 
@@ -90,7 +93,6 @@ Partial Public Class GenerarInforme
                     where = where & "WHERE s.id_empleado IN(" & empleados_select & ")"
                 End If
 
-                Dim dr As MySqlConnector.MySqlDataReader
                 ' "Hoja1" is the default name of the first sheet of a new workbook in
                 ' Spanish-language Excel. Every sheet access below uses it.
                 oLibro.Worksheets("Hoja1").Select()
@@ -154,7 +156,7 @@ Partial Public Class GenerarInforme
                                         WHERE e2.id_empresa_padre = " & literalSql(_id_empresa) & "
                                         GROUP BY e2.id_empresa_padre
                                     ) AS emp ON emp.id_empresa_padre = " & literalSql(_id_empresa) & "
-	                                WHERE hp.f_picaje >= " & literalSql(fecha_inicio) & " AND hp.f_picaje <= " & literalSql(fecha_fin) & " AND (dlg.id_empresa = " & literalSql(_id_empresa) & " OR dlg.id_empresa IN (emp.ids_empresa) OR dlg.id_empresa IS NULL) AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & literalSql(_auth_id) & ") OR ccc.id_delegacion IS NULL)) AS s
+	                                WHERE hp.f_picaje >= " & literalSql(fecha_inicio) & " AND hp.f_picaje <= " & literalSql(fecha_fin) & " AND (dlg.id_empresa = " & literalSql(_id_empresa) & " OR FIND_IN_SET(dlg.id_empresa, emp.ids_empresa) > 0 OR dlg.id_empresa IS NULL) AND (ccc.id_delegacion In (Select id_delegacion FROM relacion_empleado_delegacion WHERE cod_empleado = " & literalSql(_auth_id) & ") OR ccc.id_delegacion IS NULL)) AS s
 	                                LEFT JOIN empleados As e On e.cod_empleado = s.id_empleado
 	                                LEFT JOIN fechas AS f ON f.fecha = s.f_picaje
                                     LEFT JOIN calendarios_base As cb On cb.id_empresa = " & literalSql(_id_empresa) & " AND cb.anyo = YEAR(f.fecha)
@@ -169,7 +171,7 @@ Partial Public Class GenerarInforme
                 ' delegation belongs to the current company or one of its child companies (or has
                 ' none), and the contract's contribution account is in a delegation linked to the
                 ' user (or has none).
-                dr = conexion.consulta(sql)
+                Dim dr As MySqlConnector.MySqlDataReader = conexion.consulta(sql)
 
                 'insertamos los datos
                 Dim dt As New DataTable
@@ -263,18 +265,18 @@ Partial Public Class GenerarInforme
                     'Cerrar el libro
                     oApp.DisplayAlerts = False
                     oLibro.Close()
-                    oLibro = Nothing
                     ReleaseComObject(oLibro)
+                    oLibro = Nothing
                     'Cerrar la aplicación excel
                     oApp.Quit()
-                    oApp = Nothing
                     ReleaseComObject(oApp)
+                    oApp = Nothing
                     dr.Close()
-                    ' This ends every EXCEL process on the machine that has no main window title,
-                    ' including the hidden instance started here.
+                    ' This ends the EXCEL processes started since this report began that are
+                    ' still running without a main window title.
                     Dim myProcess() As Process = Process.GetProcessesByName("EXCEL")
                     For Each myProcess_loopVariable As Process In myProcess
-                        If myProcess_loopVariable.MainWindowTitle.Trim() = "" Then
+                        If myProcess_loopVariable.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(myProcess_loopVariable.Id) Then
                             myProcess_loopVariable.Kill()
                         End If
                     Next myProcess_loopVariable
@@ -284,16 +286,16 @@ Partial Public Class GenerarInforme
                     'Cerrar el libro
                     oApp.DisplayAlerts = False
                     oLibro.Close()
-                    oLibro = Nothing
                     ReleaseComObject(oLibro)
+                    oLibro = Nothing
                     'Cerrar la aplicación excel
                     oApp.Quit()
-                    oApp = Nothing
                     ReleaseComObject(oApp)
+                    oApp = Nothing
                     dr.Close()
                     Dim myProcess() As Process = Process.GetProcessesByName("EXCEL")
                     For Each myProcess_loopVariable As Process In myProcess
-                        If myProcess_loopVariable.MainWindowTitle.Trim() = "" Then
+                        If myProcess_loopVariable.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(myProcess_loopVariable.Id) Then
                             myProcess_loopVariable.Kill()
                         End If
                     Next myProcess_loopVariable
@@ -309,6 +311,7 @@ Partial Public Class GenerarInforme
                 ' text, or an empty string when comprobarNombre returned "-1".
                 informeGenerado = "0"
             Catch ex As Exception
+                cerrarRecursosInforme(oApp, oLibro, conexion)
                 loader.Close()
                 tool.log(_auth_id, "", "Error", "No se ha generado el informe " & nFichero, ex.Message, True)
                 informeGenerado = ex.Message
