@@ -83,7 +83,9 @@ Public Class NuevoCalendario_form
 
 
     Private Sub HighlightDates()
-        new_calendario.CreateGraphics().DrawRectangle(New Pen(Brushes.Blue, 2), 2, 2, 24, 15)
+        Using g As Graphics = new_calendario.CreateGraphics(), p As New Pen(Brushes.Blue, 2)
+            g.DrawRectangle(p, 2, 2, 24, 15)
+        End Using
     End Sub
 
     Private Function getPosiblesHoras() As DataTable
@@ -198,6 +200,8 @@ Public Class NuevoCalendario_form
             centro.Text = centro_separado
             lista_centros.Items.Clear()
             lista_centros.Hide()
+        Else
+            Exit Sub
         End If
 
         grid_horas_convenio.DataSource = Nothing
@@ -320,9 +324,10 @@ Public Class NuevoCalendario_form
 
         Dim BBDD As New BBDD
 
+        Dim ventanaCarga As ventanaLoad = Nothing
         Try
 
-            Dim ventanaCarga As ventanaLoad = New ventanaLoad()
+            ventanaCarga = New ventanaLoad()
 
             ventanaCarga.loader.Style = ProgressBarStyle.Blocks
             ventanaCarga.Show()
@@ -439,9 +444,13 @@ Public Class NuevoCalendario_form
 
             BBDD.cerrarConexion()
         Catch sql_ex As MySqlException
+            If ventanaCarga IsNot Nothing Then ventanaCarga.Close()
+            If BBDD.isOpen Then BBDD.cerrarConexion()
             MsgBox(err.getError(_auth_id, Nothing, "MySqlException", sql_ex.Message, "Guardar Calendario", Nothing, Nothing, sql_ex.Number), MsgBoxStyle.Critical)
         Catch ex As Exception
             BBDD.myTrans.Rollback()
+            If ventanaCarga IsNot Nothing Then ventanaCarga.Close()
+            If BBDD.isOpen Then BBDD.cerrarConexion()
             MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Guardar Calendario", Nothing, Nothing, 0), MsgBoxStyle.Critical)
         End Try
 
@@ -573,7 +582,7 @@ LEFT JOIN empresas AS e On e.cod_empresa = c.cod_empresa WHERE e.id_empresa = " 
 
             Dim reader As MySqlDataReader
             If lista_calendarios.Items.Count > 0 Then
-                If lista_calendarios.SelectedItem <> Nothing Then
+                If lista_calendarios.SelectedItem <> Nothing OrElse Not String.IsNullOrEmpty(id_centro) Then
                     reader = BBDD.consulta("SELECT f.fecha FROM festivos_convenio AS f WHERE f.id_centro_trabajo = " & id_centro)
                 Else
                     reader = BBDD.consulta("SELECT f.fecha FROM festivos_convenio AS f WHERE f.id_centro_trabajo IS NULL")
