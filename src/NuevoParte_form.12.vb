@@ -35,6 +35,8 @@ Partial Public Class NuevoParte_form
 
         Try
             For Each id In ids
+                mod_contrato = False : mod_asunto = False : mod_empleado = False : mod_horas = False
+                mod_observaciones = False : mod_pdteRevisar = False : mod_responsable = False : mod_fecha = False
                 If B.isOpen = False Then B.abrirConexion()
                 Dim reader As MySqlDataReader = B.consulta("SELECT 
                                                             hc.id_historico_contrato AS id_historico_contrato_old,
@@ -224,7 +226,7 @@ Partial Public Class NuevoParte_form
                 If notas <> observaciones_old And notas <> "" Then
                     B.manipuladorDatos("UPDATE historico_picajes SET observaciones = '" & MySqlHelper.EscapeString(notas) & "', id_empleado_mod = " & auth & ", fh_mod = NOW() WHERE id_hist_picaje = " & id)
                     mod_observaciones = True
-                ElseIf notas = "" Then
+                ElseIf notas = "" And observaciones_old <> "" Then
                     B.manipuladorDatos("UPDATE historico_picajes SET observaciones = null, id_empleado_mod = " & auth & ", fh_mod = NOW() WHERE id_hist_picaje = " & id)
                     mod_observaciones = True
                 End If
@@ -277,7 +279,7 @@ Partial Public Class NuevoParte_form
 
                 If mod_asunto Or mod_empleado Or mod_fecha Or mod_horas Or mod_observaciones Or mod_pdteRevisar Or mod_responsable Then
                     'inserta el historico antes de modificar////////////////////////////////////////////////////////////////////////////////////////////////
-                    B.manipuladorDatos("INSERT INTO historico_picajes_versiones_old (id_hist_picaje, revision, id_historico_contrato, id_empleado, id_subasunto, f_picaje, observaciones, is_pdte_revisar, id_empleado_creacion, fh_creacion_picaje, id_empleado_mod, fh_mod, origen_picaje, id_parte_hora) VALUES (" & id & ", " & revision_old & ", " & id_historico_contrato_old & ", " & empleado_old & ", " & IIf(id_subasunto_old = "", "NULL", id_subasunto_old) & ", '" & f_picaje_old_consulta & "', " & IIf(observaciones_old = "", "NULL", "'" & MySqlHelper.EscapeString(observaciones_old) & "'") & ", " & is_pdte_revisar_old & ", " & id_empleado_creacion_old & ", '" & fh_creacion_picaje_old & "', " & IIf(id_empleado_mod_old = "", "NULL", id_empleado_mod_old) & ", " & IIf(fh_mod_old = "", "NULL", "'" & fh_mod_old & "'") & ", '" & origen_picaje & "', " & IIf(cod_parte_horas_nuevo = 0, "NULL", cod_parte_horas_nuevo) & ");")
+                    B.manipuladorDatos("INSERT INTO historico_picajes_versiones_old (id_hist_picaje, revision, id_historico_contrato, id_empleado, id_subasunto, f_picaje, observaciones, is_pdte_revisar, id_empleado_creacion, fh_creacion_picaje, id_empleado_mod, fh_mod, origen_picaje, id_parte_hora) VALUES (" & id & ", " & revision_old & ", " & id_historico_contrato_old & ", " & empleado_old & ", " & IIf(id_subasunto_old = "", "NULL", id_subasunto_old) & ", '" & f_picaje_old_consulta & "', " & IIf(observaciones_old = "", "NULL", "'" & MySqlHelper.EscapeString(observaciones_old) & "'") & ", " & is_pdte_revisar_old & ", " & id_empleado_creacion_old & ", '" & fh_creacion_picaje_old & "', " & IIf(id_empleado_mod_old = "", "NULL", id_empleado_mod_old) & ", " & IIf(fh_mod_old = "", "NULL", "'" & fh_mod_old & "'") & ", '" & origen_picaje & "', " & IIf(id_parte_hora = "", "NULL", id_parte_hora) & ");")
                     'inserta detp tp////////////////////////////////////////////////////////////////////////////////////////////////////
                     Dim id_historico_picaje_versiones_old As Long = B.ultimo_id("historico_picajes_versiones_old")
 
@@ -313,6 +315,8 @@ Partial Public Class NuevoParte_form
         Catch ex As Exception
             B.myTrans.Rollback()
             B.cerrarConexion()
+            tool.log(auth, "", "Error", "Error modificando picajes " & String.Join(",", _idsModificar) & ": " & ex.Message, "", True)
+            If segundoPlano = False Then MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
 
     End Sub
