@@ -16,8 +16,10 @@ Partial Public Class NuevoParte_form
             Thread.Sleep(20)
         End While
 
+        Dim bbdd As BBDD = Nothing
+        Dim rd As MySqlDataReader = Nothing
         Try
-            Dim bbdd = New BBDD
+            bbdd = New BBDD
 
             If Not bbdd.isOpen Then
                 bbdd.abrirConexion()
@@ -26,7 +28,7 @@ Partial Public Class NuevoParte_form
             ' One row comes back per desglose_picaje line, so the loop below runs once per hour
             ' type. The record's own columns repeat unchanged on every row, and each row adds one
             ' entry to horas_old.
-            Dim rd As MySqlDataReader = bbdd.consulta("SELECT 
+            rd = bbdd.consulta("SELECT 
                                         hc.id_historico_contrato AS id_historico_contrato_old,
                                         ct.centro_trabajo,
                                         CONCAT(IFNULL(tr.cod_retribucion, ''),IFNULL(hc.id_contrato, '')) AS retribucion,
@@ -144,15 +146,21 @@ Partial Public Class NuevoParte_form
 
             End While
 
-            rd.Close()
-            bbdd.cerrarConexion()
-
         Catch ex As MySqlException
-            ' Errors are logged and swallowed here, so RunWorkerCompleted still sees e.Error as
-            ' Nothing. It then fills the form with whatever fields were set before the failure.
+            ' Errors are logged and passed on, so RunWorkerCompleted sees them in e.Error and
+            ' does not fill the form.
             err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Carga Picaje", Nothing, Nothing, ex.Number)
+            Throw
         Catch ex As Exception
             err.getError(_auth_id, Nothing, "Exception", ex.Message, "Carga Picaje", Nothing, Nothing, 0)
+            Throw
+        Finally
+            If rd IsNot Nothing AndAlso Not rd.IsClosed Then
+                rd.Close()
+            End If
+            If bbdd IsNot Nothing AndAlso bbdd.isOpen Then
+                bbdd.cerrarConexion()
+            End If
         End Try
 
 
@@ -272,8 +280,7 @@ Partial Public Class NuevoParte_form
                         Connstr = My.Settings.db_prod
                     End If
 
-                    Dim conn As MySqlConnector.MySqlConnection
-                    conn = New MySqlConnector.MySqlConnection(Connstr)
+                    Using conn As New MySqlConnector.MySqlConnection(Connstr)
                     conn.Open()
 
                     Dim sql As String
@@ -342,6 +349,7 @@ Partial Public Class NuevoParte_form
                     End If
 
 
+                    End Using
                 End If
             Catch ex As MySqlException
                 err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Cods Partes Responsable", Nothing, Nothing, ex.Number)
@@ -358,6 +366,9 @@ Partial Public Class NuevoParte_form
             End If
             empleados_ids = empl.getIds()
 
+        Else
+            MsgBox("No se pueden cargar datos", MsgBoxStyle.Critical)
+            Me.Close()
         End If
 
     End Sub
