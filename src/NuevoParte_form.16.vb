@@ -19,7 +19,7 @@ Partial Public Class NuevoParte_form
         Dim oBooks As Excel.Workbook = Nothing
         Dim oSheet As Excel.Worksheet = Nothing
 
-        Dim OK As Boolean = False
+        Dim OK As Boolean = True
 
         Dim eliminar_excel As Boolean = False
 
@@ -146,9 +146,13 @@ Partial Public Class NuevoParte_form
             Finally
 
 
-                oBooks.Close()
+                If oBooks IsNot Nothing Then
+                    oBooks.Close()
+                End If
                 oBooks = Nothing
-                oExcel.Quit()
+                If oExcel IsNot Nothing Then
+                    oExcel.Quit()
+                End If
                 oExcel = Nothing
 
 
@@ -227,8 +231,8 @@ Partial Public Class NuevoParte_form
 
 
             bbdd.manipuladorDatos(scriptSQL)
-            bbdd.cerrarConexion()
         Next
+        bbdd.cerrarConexion()
 
     End Sub
 
@@ -315,12 +319,12 @@ Partial Public Class NuevoParte_form
 
             End If
 
-            bbdd.cerrarConexion()
-
         Catch myex As MySqlException
             err.getError(_auth_id, Nothing, "MySqlException", myex.Message, "Carga Fechas Nacionales", Nothing, Nothing, myex.Number)
         Catch ex As Exception
             err.getError(_auth_id, Nothing, "Exception", ex.Message, "Carga Carga Fechas Nacionales", Nothing, Nothing, Nothing)
+        Finally
+            bbdd.cerrarConexion()
         End Try
 
     End Sub
@@ -433,11 +437,14 @@ Partial Public Class NuevoParte_form
 
         Catch myex As MySqlException
             err.getError(_auth_id, Nothing, "MySqlException", myex.Message, "Borrar Subasunto Total", Nothing, Nothing, myex.Number)
+            total = "-1"
         Catch ex As Exception
             err.getError(_auth_id, Nothing, "Exception", ex.Message, "Borrar Subasunto Total", Nothing, Nothing, Nothing)
+            total = "-1"
         End Try
 
-        ' An empty total, which covers no rows and a failed query, counts as zero uses.
+        ' An empty total, which covers no rows, counts as zero uses. A failed query leaves -1, so
+        ' nothing is deleted.
         If total = "" Then total = "0"
 
         If Integer.Parse(total) = 0 Then
@@ -452,7 +459,7 @@ Partial Public Class NuevoParte_form
                     bbdd.manipuladorDatos(scriptSQL)
 
                     todosAsuntos.RemoveAt(todosAsuntos.IndexOf(asuntos_ids((asunto.Text & "-" & subasunto.Text))("subasunto")))
-                    asuntos_ids.Remove(id_subasunto)
+                    asuntos_ids.Remove(asunto.Text & "-" & subasunto.Text)
 
                     lista_asuntos.Items.Clear()
                     lista_asuntos.Items.AddRange(todosAsuntos.ToArray)
