@@ -150,7 +150,7 @@ Partial Public Class NuevoParte_form
                                     WHERE ph.id_empleado_parte = @responsable AND ph.fh_parte_hora = @fecha GROUP BY h.id_parte_hora, IFNULL(e.cod_empleado, e2.cod_empleado)
                                     ORDER BY h.fh_creacion_picaje, h.id_parte_hora"
 				Else
-					parteSeleccionada = cod_parte.SelectedValue
+					parteSeleccionada = Me.cod_parteSelect
 					' This query filters by the timesheet id alone, so supervisor and date are
 					' ignored.
 					timesheets = "SELECT 
@@ -244,7 +244,7 @@ Partial Public Class NuevoParte_form
 						Else
 							conn = New BBDD().db_dev
 						End If
-						Dim connection = New MySqlConnection(conn)
+						Using connection = New MySqlConnection(conn)
 
 						connection.Open()
 						' CONCAT returns the id as text, so the "Nuevo" string fits in the same
@@ -296,6 +296,7 @@ Partial Public Class NuevoParte_form
 							cod_parteSelect = 0
 						End If
 
+						End Using
 					End If
 				Catch msqlex As MySqlException
 					err.getError(Me._auth_id, Nothing, "MySqlException", msqlex.Message(), "Cods Partes Responsable", Nothing, Nothing, msqlex.Number)
