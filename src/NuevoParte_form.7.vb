@@ -13,7 +13,7 @@ Partial Public Class NuevoParte_form
         grid_picaje_dia.DataSource = Nothing
         grid_picaje_dia.Refresh()
         grid_picaje_dia.Columns.Clear()
-        If e.Error Is Nothing And e.Result IsNot Nothing Then
+        If e.Error Is Nothing AndAlso e.Result IsNot Nothing Then
             grid_picaje_dia.DataSource = e.Result
             Dim cmdBtn1 As New DataGridViewButtonColumn
             cmdBtn1.Name = "acciones"
@@ -280,6 +280,8 @@ Partial Public Class NuevoParte_form
                     If Int32.Parse(dia.Text) > meses(Int32.Parse(mes.Text)) Then
                         dia.Text = meses(Int32.Parse(mes.Text))
                     End If
+                ElseIf Int32.Parse(dia.Text) > meses(Int32.Parse(n.Value)) Then
+                    dia.Text = meses(Int32.Parse(n.Value))
                 End If
             Else
                 If Int32.Parse(n.Value) > 12 Then
@@ -288,6 +290,8 @@ Partial Public Class NuevoParte_form
                     If Int32.Parse(dia.Text) > meses(Int32.Parse(mes.Text)) Then
                         dia.Text = meses(Int32.Parse(mes.Text))
                     End If
+                ElseIf Int32.Parse(dia.Text) > meses(Int32.Parse(n.Value)) Then
+                    dia.Text = meses(Int32.Parse(n.Value))
                 End If
             End If
 
