@@ -44,8 +44,10 @@ Public Class NuevoSubasunto_form
 
         If go Then
 
+            Dim db As BBDD = Nothing
+            Dim datos_creado As MySqlDataReader = Nothing
             Try
-                Dim db As New BBDD
+                db = New BBDD
                 If db.isOpen() = False Then
                     db.abrirConexion()
                 End If
@@ -125,7 +127,7 @@ Public Class NuevoSubasunto_form
                                                 WHERE s.id_subasunto = " & db.ultimo_id("subasuntos") & " GROUP BY s.id_subasunto
                                                 ORDER BY a.asunto ASC"
 
-                Dim datos_creado As MySqlDataReader = db.consulta(sql2)
+                datos_creado = db.consulta(sql2)
 
                 Dim hash_aux As Hashtable = New Hashtable
                 ' GROUP BY yields at most one row, and Add would throw on a second one. With no
@@ -163,6 +165,13 @@ Public Class NuevoSubasunto_form
             Catch ex As Exception
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Subasuntos",
                     Nothing, Nothing, 0), vbCritical)
+            Finally
+                If datos_creado IsNot Nothing AndAlso Not datos_creado.IsClosed Then
+                    datos_creado.Close()
+                End If
+                If db IsNot Nothing AndAlso db.isOpen() Then
+                    db.cerrarConexion()
+                End If
             End Try
         End If
 
