@@ -206,6 +206,7 @@ Public Class Subcontratas
 
         Dim bd = New BBDD
         If bd.isOpen() = False Then bd.abrirConexion()
+        Try
 
         ' getSubcontratas rebuilds ids before the lookup below, so seleccionado is resolved
         ' against a fresh list.
@@ -237,7 +238,9 @@ Public Class Subcontratas
         End While
         resultado.DataSource = tabla
         reader.Close()
-        bd.cerrarConexion()
+        Finally
+            bd.cerrarConexion()
+        End Try
         Return todosPedidos
     End Function
 
@@ -705,7 +708,7 @@ LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cot
             AddHandler bt.Click, AddressOf seleccionar_boton_unico
             tlp.Controls.Add(bt, co, fi)
 
-            If co < col Then
+            If co < col - 1 Then
                 co = co + 1
             Else
                 co = 0
