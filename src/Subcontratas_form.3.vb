@@ -42,15 +42,25 @@ Partial Public Class Subcontratas_form
     Private Sub BackgroundWorker_cargarDatos_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker_cargarDatos.DoWork
 
         Dim subcontrata As New Subcontratas(_id_empresa, _auth_id)
-        fechaSelect = f_alta.Value.ToString()
-        todosEmpleados = subcontrata.getEmpleados()
-        Empleados_ids = subcontrata.getIdsEmpleados()
-        todasEtts_centro_cotiz = subcontrata.getEtts_centro_cotiz()
-        todosCategorias = subcontrata.getCategoriasPortugal()
-        todosCategoriasPortugal = subcontrata.getCategoriasPortugal()
-        categorias_ids = subcontrata.getIdsCategoriasPortugal()
-        categoriasPortugal_ids = subcontrata.getIdsCategoriasPortugal()
-        idsEtts_centro_cotiz = subcontrata.getIdsEtts_centro_cotiz()
+        Me.Invoke(New MethodInvoker(Sub() fechaSelect = f_alta.Value.ToString()))
+        Dim empleados = subcontrata.getEmpleados()
+        Dim empleadosIds = subcontrata.getIdsEmpleados()
+        Dim ettsCentroCotiz = subcontrata.getEtts_centro_cotiz()
+        Dim categorias = subcontrata.getCategoriasPortugal()
+        Dim categoriasPortugal = subcontrata.getCategoriasPortugal()
+        Dim categoriasIds = subcontrata.getIdsCategoriasPortugal()
+        Dim categoriasPortugalIds = subcontrata.getIdsCategoriasPortugal()
+        Dim ettsCentroCotizIds = subcontrata.getIdsEtts_centro_cotiz()
+        Me.Invoke(New MethodInvoker(Sub()
+                                        todosEmpleados = empleados
+                                        Empleados_ids = empleadosIds
+                                        todasEtts_centro_cotiz = ettsCentroCotiz
+                                        todosCategorias = categorias
+                                        todosCategoriasPortugal = categoriasPortugal
+                                        categorias_ids = categoriasIds
+                                        categoriasPortugal_ids = categoriasPortugalIds
+                                        idsEtts_centro_cotiz = ettsCentroCotizIds
+                                    End Sub))
     End Sub
 
     Public Sub cargar_empresas_solvirel(ByVal sender As ComboBox, ByVal tbl As DataTable)
@@ -194,7 +204,9 @@ Partial Public Class Subcontratas_form
                 Lista_empleados.SelectedIndex = 0
             End If
 
+            RemoveHandler Empleado.TextChanged, AddressOf Empleado_TextChanged
             Me.Empleado.Text = Me.Lista_empleados.SelectedItem.ToString()
+            AddHandler Empleado.TextChanged, AddressOf Empleado_TextChanged
             Me.Lista_empleados.Hide()
 
             elegirEmpleado()
