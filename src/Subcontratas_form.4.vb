@@ -42,7 +42,7 @@ Partial Public Class Subcontratas_form
                     ElseIf (item.Key = "Porc_H_Nocturna") Then
                         tb_incr_Nocturna.Text = IIf(IsDBNull(item.Value), "", item.Value)
                     ElseIf (item.Key = "Porc_H_Festiva") Then
-                        tb_incr_Festivo.Text = item.Value
+                        tb_incr_Festivo.Text = IIf(IsDBNull(item.Value), "", item.Value)
                     End If
                 Next
             End If
