@@ -160,7 +160,7 @@ FROM
 	historico_contratos AS hc 
 WHERE
 	hc.cod_empleado = " & Empleados_ids(Empleado.Text)("cod_empleado") & " 
-	AND (('" & f_alta & "' >= hc.f_alta AND '" & f_alta & "' <= hc.f_baja) OR ('" & f_baja & "' >= hc.f_alta AND '" & f_baja & "' <= hc.f_baja))"
+	AND (('" & f_alta & "' >= hc.f_alta AND '" & f_alta & "' <= hc.f_baja) OR ('" & f_baja & "' >= hc.f_alta AND '" & f_baja & "' <= hc.f_baja) OR ('" & f_alta & "' <= hc.f_alta AND '" & f_baja & "' >= hc.f_baja))"
         Dim query As MySqlDataReader = conn.consulta(cons)
         Dim id_historico_contrato As Long = -1
         ' The loop keeps the last id read. Only whether any row came back matters.
