@@ -111,7 +111,8 @@ Public Class VentanaAyuda
     ''' </summary>
     Private Sub insertarImagen(img As Bitmap, tamañoX As Integer, tamañoY As Integer, aligment As HorizontalAlignment)
         ' Insert the bitmap into the clipboard.
-        Clipboard.SetImage(New Bitmap(img, New Size(tamañoX, tamañoY)))
+        Using escalada As New Bitmap(img, New Size(tamañoX, tamañoY))
+        Clipboard.SetImage(escalada)
         ' Paste the clipboard contents into the RichTextBox.
         texto_informativo.Paste()
         ' The alignment is set after the paste so it applies to the paragraph holding the picture.
@@ -119,6 +120,8 @@ Public Class VentanaAyuda
 
         ' Clear the clipboard.
         Clipboard.Clear()
+        End Using
+        img.Dispose()
     End Sub
 
     ''' <summary>
