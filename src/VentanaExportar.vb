@@ -68,7 +68,9 @@ Public Class VentanaExportar
         'selecciona donde poner el pdf, en este caso, en la carpeta "Mis Documentos", le pongo ejemplo.pdf
         Dim rutaOsalida As String = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "ejemplo.pdf")
         ' FileMode.Create overwrites any existing ejemplo.pdf in Documents.
-        PdfWriter.GetInstance(doc, New System.IO.FileStream(rutaOsalida, System.IO.FileMode.Create))
+        Dim fs As New System.IO.FileStream(rutaOsalida, System.IO.FileMode.Create)
+        Try
+        PdfWriter.GetInstance(doc, fs)
         doc.Open()
         'Resumen Picajes
         Dim fuenteTitulo As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 12, iTextSharp.text.Font.BOLDITALIC Or iTextSharp.text.Font.UNDERLINE, BaseColor.LightGray)
@@ -144,7 +146,10 @@ Public Class VentanaExportar
             doc.Add(pdftable0)
         End If
 
-        doc.Close()
+        Finally
+            If doc.IsOpen() Then doc.Close()
+            fs.Close()
+        End Try
         MsgBox("PDF Creado correctamente !!!")
     End Sub
 End Class
