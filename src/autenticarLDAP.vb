@@ -32,18 +32,20 @@ Public Class autenticarLDAP
 		' Crear el nombre distinguido del directorio activo
 		Dim distinguishedName As String = "uid=" & emailUser & ",ou=people," & domainPath
 
+		Dim BBDD As BBDD = Nothing
+		Dim obtenerIdEmpleado As MySqlDataReader = Nothing
 		' Crear el objeto DirectoryEntry
 		Dim entry As New DirectoryEntry("LDAP://" & dominio, distinguishedName, contrasena, AuthenticationTypes.None)
 		entradas.Add(entry)
 
 		' Intentar autenticar al usuario
 		Try
-			Dim BBDD As New BBDD
+			BBDD = New BBDD
 			If Not BBDD.isOpen Then BBDD.abrirConexion()
 			entry.RefreshCache()
 			validado = True
 			Dim emailConsulta As String = (emailUser & "@" & _domainEmail).Replace("\", "\\").Replace("'", "''")
-			Dim obtenerIdEmpleado As MySqlDataReader = BBDD.consulta("SELECT cod_empleado, IFNULL(is_activo_doraemon, 0) AS is_activo_doraemon FROM empleados WHERE email = '" & emailConsulta & "'")
+			obtenerIdEmpleado = BBDD.consulta("SELECT cod_empleado, IFNULL(is_activo_doraemon, 0) AS is_activo_doraemon FROM empleados WHERE email = '" & emailConsulta & "'")
 			Dim is_activo As Integer = 0
 			While obtenerIdEmpleado.Read
 				id_empleado_auth = Long.Parse(obtenerIdEmpleado.Item("cod_empleado"))
@@ -72,6 +74,9 @@ Public Class autenticarLDAP
 		Catch ex As Exception
 			MsgBox(err.getError(id_empleado_auth, emailUser, "Auth", ex.Message, "Loging", Nothing, Nothing, 0), vbCritical)
 			Return False
+		Finally
+			If obtenerIdEmpleado IsNot Nothing AndAlso Not obtenerIdEmpleado.IsClosed Then obtenerIdEmpleado.Close()
+			If BBDD IsNot Nothing AndAlso BBDD.isOpen Then BBDD.cerrarConexion()
 		End Try
 	End Function
 End Class
