@@ -257,6 +257,10 @@ Public Class configuracion_form
         da.Fill(table)
     End Sub
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            MsgBox(err.getError(_auth_id, Nothing, "Exception", e.Error.Message, "Configuración Alertas Load", Nothing, Nothing, 0), vbCritical)
+            Exit Sub
+        End If
         For iRows = 0 To table.Rows.Count - 1
             asuntos_mtto.Rows.Add()
             ' As a Boolean: Mono's check box cell draws nothing else as ticked.
@@ -269,7 +273,7 @@ Public Class configuracion_form
     End Sub
 #End Region
 
-    Private Sub asuntos_mtto_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles asuntos_mtto.CellClick
+    Private Sub asuntos_mtto_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles asuntos_mtto.CellContentClick
         If e.ColumnIndex = 0 AndAlso e.RowIndex >= 0 Then
             Dim miBbdd As New BBDD()
             If Not miBbdd.isOpen = True Then
@@ -280,7 +284,7 @@ Public Class configuracion_form
             dgv = CType(sender, DataGridView)
 
             Dim checked As Integer = 0
-            If dgv.Rows(e.RowIndex).Cells(0).Value = 0 Then
+            If CBool(dgv.Rows(e.RowIndex).Cells(0).EditedFormattedValue) Then
                 checked = 1
             Else
                 checked = 0
