@@ -15,7 +15,7 @@ Partial Public Class GenerarInforme
             oHoja = oLibro.Worksheets.Add(System.Reflection.Missing.Value, oLibro.Worksheets(oLibro.Worksheets.Count), System.Reflection.Missing.Value, System.Reflection.Missing.Value)
             ' Excel caps sheet names at 31 characters; an empty centre name becomes "Sin
             ' contrato".
-            oHoja.Name = Strings.Left(IIf(cc.Equals(""), "Sin contrato", cc), 30)
+            oHoja.Name = nombreHojaLibre(oLibro, Strings.Left(IIf(cc.Equals(""), "Sin contrato", cc), 30))
             'insertamos la tabla de fases a la hoja
             oLibro.Worksheets(oHoja.Name).Select()
 

@@ -22,12 +22,14 @@ Partial Public Class GenerarInforme
 
         ' "-1" means the name check failed and no file is written.
         If nuevo_nombre <> "" And nuevo_nombre <> "-1" Then 'Se ha introducido un nombre
+            Dim appXL As Excel.Application = Nothing ' Para abrir Excel
+            Dim wbXl As Excel.Workbook = Nothing ' Para el libro de trabajo
+            Dim bd As BBDD = Nothing
             Try
                 loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
-                Dim appXL As Excel.Application ' Para abrir Excel
-                Dim wbXl As Excel.Workbook ' Para el libro de trabajo
+                Dim excelPrevios As List(Of Integer) = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToList()
                 ' Para abrir Excel
                 appXL = New Excel.Application
                 ' Screen updating is off while the sheet is filled, so Excel does not redraw after
@@ -37,7 +39,7 @@ Partial Public Class GenerarInforme
                 wbXl = appXL.Workbooks.Add
 
 
-                Dim bd As New BBDD
+                bd = New BBDD
                 If bd.isOpen = False Then
                     bd.abrirConexion()
                 End If
@@ -351,16 +353,16 @@ Partial Public Class GenerarInforme
                     ' Alerts are turned off so closing the workbook does not prompt to save again.
                     appXL.DisplayAlerts = False
                     wbXl.Close()
-                    wbXl = Nothing
                     ReleaseComObject(wbXl)
+                    wbXl = Nothing
 
                     appXL.Quit()
-                    appXL = Nothing
                     ReleaseComObject(appXL)
+                    appXL = Nothing
 
                     resultado.Close()
                     For Each srProcess As Process In Process.GetProcessesByName("EXCEL")
-                        If (srProcess.MainWindowTitle.Trim() = "") Then
+                        If (srProcess.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(srProcess.Id)) Then
                             srProcess.Kill()
                         End If
                     Next
@@ -369,16 +371,16 @@ Partial Public Class GenerarInforme
                     ' is shown.
                     appXL.DisplayAlerts = False
                     wbXl.Close()
-                    wbXl = Nothing
                     ReleaseComObject(wbXl)
+                    wbXl = Nothing
 
                     appXL.Quit()
-                    appXL = Nothing
                     ReleaseComObject(appXL)
+                    appXL = Nothing
 
                     resultado.Close()
                     For Each srProcess As Process In Process.GetProcessesByName("EXCEL")
-                        If (srProcess.MainWindowTitle.Trim() = "") Then
+                        If (srProcess.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(srProcess.Id)) Then
                             srProcess.Kill()
                         End If
                     Next
@@ -393,8 +395,12 @@ Partial Public Class GenerarInforme
                 ' the message is returned instead.
                 data = "0" 'Ningun error
             Catch myerror As MySqlConnector.MySqlException
+                cerrarRecursosInforme(appXL, wbXl, bd)
+                loader.Close()
                 MsgBox(err.getError(_auth_id, Nothing, "MySqlException", myerror.Message, "Informe Alertas", Nothing, Nothing, myerror.Number), vbOKOnly + MsgBoxStyle.Critical)
+                data = myerror.Message
             Catch ex As Exception
+                cerrarRecursosInforme(appXL, wbXl, bd)
                 loader.Close()
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Alertas", Nothing, Nothing, 0), vbOKOnly + MsgBoxStyle.Critical)
                 data = ex.Message

@@ -19,17 +19,21 @@ Partial Public Class GenerarInforme
         End While
 
         If r <> "" And r <> "-1" Then
+            Dim xlapp As Excel.Application = Nothing
+            Dim xLibro As Excel.Workbook = Nothing
+            Dim baseDatos As BBDD = Nothing
             Try
                 CType(loader.loader, ProgressBar).Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
                 '1. Creamos el libro de Excel'
-                Dim xlapp As New Excel.Application
+                Dim excelPrevios As List(Of Integer) = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToList()
+                xlapp = New Excel.Application
                 xlapp.ScreenUpdating = False
 
-                Dim xLibro As Excel.Workbook = xlapp.Workbooks.Add
+                xLibro = xlapp.Workbooks.Add
 
-                Dim baseDatos As New BBDD
+                baseDatos = New BBDD
 
                 If baseDatos.isOpen = False Then baseDatos.abrirConexion()
 
@@ -108,7 +112,7 @@ Partial Public Class GenerarInforme
                                                 ) AS emp2 ON emp2.id_empresa_padre = '" & idEmpresa & "'  " &
                     "WHERE " & IIf(Me.fecha_inicio <> "0", filtros2 & " AND ", "") &
                     " (dlg.id_empresa = '" & idEmpresa &
-                    "' OR dlg.id_empresa IN (emp2.ids_empresa) OR dlg.id_empresa IS NULL) " &
+                    "' OR FIND_IN_SET(dlg.id_empresa, emp2.ids_empresa) > 0 OR dlg.id_empresa IS NULL) " &
                     " GROUP BY hp.id_hist_picaje ) AS s " &
                     " WHERE " & filtros1 & " ORDER BY s.Empleado ASC, s.Fecha ASC"
 
@@ -182,12 +186,12 @@ Partial Public Class GenerarInforme
 
                     xlapp.DisplayAlerts = False
                     xLibro.Close()
-                    xLibro = Nothing
                     ReleaseComObject(xLibro)
+                    xLibro = Nothing
 
                     xlapp.Quit()
-                    xlapp = Nothing
                     ReleaseComObject(xlapp)
+                    xlapp = Nothing
                     dr.Close()
                     'Comprobar si hay excel abiertos y cerrar'
 
@@ -201,7 +205,7 @@ Partial Public Class GenerarInforme
                         Dim appProcess As Process
                         appProcess = AProcess(Ifor)
 
-                        If appProcess.MainWindowTitle.Trim = "" Then
+                        If appProcess.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(appProcess.Id) Then
                             appProcess.Kill()
                         End If
 
@@ -210,12 +214,12 @@ Partial Public Class GenerarInforme
                     'Cerramos Excel y el Libro'
                     xlapp.DisplayAlerts = False
                     xLibro.Close()
-                    xLibro = Nothing
                     ReleaseComObject(xLibro)
+                    xLibro = Nothing
 
                     xlapp.Quit()
-                    xlapp = Nothing
                     ReleaseComObject(xlapp)
+                    xlapp = Nothing
 
                     dr.Close()
                     'Comprobar si hay excel abiertos y cerrar'
@@ -230,7 +234,7 @@ Partial Public Class GenerarInforme
                         Dim appProcess As Process
                         appProcess = AProcess(Ifor)
 
-                        If appProcess.MainWindowTitle.Trim = "" Then
+                        If appProcess.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(appProcess.Id) Then
                             appProcess.Kill()
                         End If
 
@@ -246,8 +250,12 @@ Partial Public Class GenerarInforme
                 Return "0"
 
             Catch ex As MySqlException
+                cerrarRecursosInforme(xlapp, xLibro, baseDatos)
+                loader.Close()
                 MsgBox(Me.err.getError(Me._auth_id, Nothing, "MySqlException", ex.Message, "Informe Tabla Resumen", Nothing, Nothing, ex.Number), vbCritical)
+                Return ex.Message
             Catch ex As Exception
+                cerrarRecursosInforme(xlapp, xLibro, baseDatos)
                 loader.Close()
                 MsgBox(Me.err.getError(Me._auth_id, Nothing, "Exception", ex.Message, "Informe Tabla Resumen", Nothing, Nothing, 0), vbCritical)
                 Return ex.Message

@@ -64,6 +64,7 @@ Partial Public Class GenerarInforme
 
                 End If
 
+                Dim excelPrevios As List(Of Integer) = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToList()
                 appExcel = New Excel.Application
                 appExcel.ScreenUpdating = False
 
@@ -228,7 +229,7 @@ Partial Public Class GenerarInforme
 
                     Dim ObjetoProceso As Process() = Process.GetProcessesByName("EXCEL")
                     For Each Cadauno As Process In ObjetoProceso
-                        If Cadauno.MainWindowTitle.Trim = "" Then
+                        If Cadauno.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Cadauno.Id) Then
                             Cadauno.Kill()
                         End If
                     Next
@@ -247,7 +248,7 @@ Partial Public Class GenerarInforme
 
                     Dim ObjetoProceso As Process() = Process.GetProcessesByName("EXCEL")
                     For Each Cadauno As Process In ObjetoProceso
-                        If Cadauno.MainWindowTitle.Trim = "" Then
+                        If Cadauno.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(Cadauno.Id) Then
                             Cadauno.Kill()
                         End If
                     Next

@@ -44,6 +44,7 @@ Partial Public Class GenerarInforme
                 loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
+                Dim excelPrevios As List(Of Integer) = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToList()
                 olibro = New Excel.Application()
                 olibro.ScreenUpdating = False
 
@@ -179,7 +180,7 @@ Partial Public Class GenerarInforme
                                                     WHERE e2.id_empresa_padre = " + _id_empresa + "
                                                     GROUP BY e2.id_empresa_padre
                                                 ) AS emp ON emp.id_empresa_padre = " + _id_empresa + "
-                                    WHERE (dlg.id_empresa = " + _id_empresa + " OR dlg.id_empresa IN (emp.ids_empresa) OR dlg.id_empresa IS NULL) GROUP BY s.id_centro_cotizacion, s.id_centro_trabajo, s.id_empleado"
+                                    WHERE (dlg.id_empresa = " + _id_empresa + " OR FIND_IN_SET(dlg.id_empresa, emp.ids_empresa) > 0 OR dlg.id_empresa IS NULL) GROUP BY s.id_centro_cotizacion, s.id_centro_trabajo, s.id_empleado"
 
                 reader = base_datos.consulta(consulta_horas)
                 Dim tabla As New System.Data.DataTable
@@ -235,32 +236,32 @@ Partial Public Class GenerarInforme
 
                     olibro.DisplayAlerts = False
                     libro.Close()
-                    libro = Nothing
                     ReleaseComObject(libro)
+                    libro = Nothing
                     olibro.Quit()
-                    olibro = Nothing
                     ReleaseComObject(olibro)
+                    olibro = Nothing
 
                     'VACIAR ERRORES
                     reader.Close()
                     For Each proceso As Process In Process.GetProcessesByName("EXCEL")
-                        If proceso.MainWindowTitle.Trim() = "" Then
+                        If proceso.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
                             proceso.Kill()
                         End If
                     Next
                 Else
                     olibro.DisplayAlerts = False
                     libro.Close()
-                    libro = Nothing
                     ReleaseComObject(libro)
+                    libro = Nothing
                     olibro.Quit()
-                    olibro = Nothing
                     ReleaseComObject(olibro)
+                    olibro = Nothing
 
                     'VACIAR ERRORES
                     reader.Close()
                     For Each proceso As Process In Process.GetProcessesByName("EXCEL")
-                        If proceso.MainWindowTitle.Trim() = "" Then
+                        If proceso.MainWindowTitle.Trim() = "" AndAlso Not excelPrevios.Contains(proceso.Id) Then
                             proceso.Kill()
                         End If
                     Next
@@ -277,6 +278,7 @@ Partial Public Class GenerarInforme
                 cerrarRecursosInforme(olibro, libro, base_datos)
 
                 MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Informe Operarios Centro", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+                respuesta = ex.Message
 
             Catch ex As Exception
                 Me.loader.Close()

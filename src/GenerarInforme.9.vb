@@ -23,14 +23,17 @@ Partial Public Class GenerarInforme
             test = comprobarNombre(ruta, nombreFichero, "El fichero ya existe, debes guardarlo con otro nombre")
         End While
         If test <> "" And test <> "-1" Then
+            Dim app As Excel.Application = Nothing
+            Dim oLibro As Excel.Workbook = Nothing
+            Dim dbcon As BBDD = Nothing
             Try
                 loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
-                Dim app As New Excel.Application
+                Dim excelPrevios As List(Of Integer) = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToList()
+                app = New Excel.Application
                 ' Turning off screen updating spares Excel a redraw for every cell written.
                 app.ScreenUpdating = False
-                Dim oLibro As Excel.Workbook
                 Dim select_tipo_hora As String = ""
                 Dim group_by_tipo_hora As String = ""
                 Dim is_fra As Boolean = False
@@ -50,7 +53,7 @@ Partial Public Class GenerarInforme
                     is_imputaciones = True
                 End If
                 oLibro = app.Workbooks.Add
-                Dim dbcon = New BBDD
+                dbcon = New BBDD
                 If Not dbcon.isOpen Then dbcon.abrirConexion()
 
                 Dim centros_where As String = ""
@@ -248,18 +251,18 @@ Partial Public Class GenerarInforme
                     ' Alerts are turned off so closing shows no Excel dialog.
                     app.DisplayAlerts = False
                     oLibro.Close()
-                    oLibro = Nothing
                     ReleaseComObject(oLibro)
+                    oLibro = Nothing
                     app.Quit()
-                    app = Nothing
                     ReleaseComObject(app)
+                    app = Nothing
                     lect.Close()
 
                     ' Borrado de procesos sepultados "Microsoft Excel EXCEL"
                     For Each p In Process.GetProcessesByName("EXCEL")
-                        ' Ends every EXCEL process whose main window title is blank, not only the
-                        ' instance created here.
-                        If p.MainWindowTitle.Trim = "" Then
+                        ' Ends the EXCEL processes started since this report began whose main
+                        ' window title is blank.
+                        If p.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If
                     Next
@@ -267,18 +270,17 @@ Partial Public Class GenerarInforme
                     ' With alerts off, the unsaved workbook closes without a save prompt.
                     app.DisplayAlerts = False
                     oLibro.Close()
-                    oLibro = Nothing
                     ReleaseComObject(oLibro)
+                    oLibro = Nothing
                     app.Quit()
-                    app = Nothing
                     ReleaseComObject(app)
+                    app = Nothing
                     lect.Close()
 
                     ' Borrado de procesos sepultados "Microsoft Excel EXCEL"
                     For Each p In Process.GetProcessesByName("EXCEL")
-                        ' Same rule as above: any EXCEL process with a blank window title is
-                        ' ended.
-                        If p.MainWindowTitle.Trim = "" Then
+                        ' Same rule as above.
+                        If p.MainWindowTitle.Trim = "" AndAlso Not excelPrevios.Contains(p.Id) Then
                             p.Kill()
                         End If
                     Next
@@ -289,8 +291,12 @@ Partial Public Class GenerarInforme
                 loader.Close()
                 Return "0"
             Catch ex As MySqlException
+                cerrarRecursosInforme(app, oLibro, dbcon)
+                loader.Close()
                 MsgBox(err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Informe Coste Fases", Nothing, Nothing, ex.Number), MsgBoxStyle.Critical)
+                Return ex.Message
             Catch ex As Exception
+                cerrarRecursosInforme(app, oLibro, dbcon)
                 loader.Close()
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Informe Coste Fases", Nothing, Nothing, 0), MsgBoxStyle.Critical)
                 Return ex.Message
