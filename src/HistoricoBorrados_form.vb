@@ -141,7 +141,7 @@ Public Class HistoricoBorrados_form
                                                     WHERE e2.id_empresa_padre = @id_empresa
                                                     GROUP BY e2.id_empresa_padre
                                                 ) AS emp ON emp.id_empresa_padre = @id_empresa
-                                WHERE (dlg.id_empresa = @id_empresa OR dlg.id_empresa IN (emp.ids_empresa) OR dlg.id_empresa IS NULL)  GROUP BY hb.id_hist_picaje
+                                WHERE (dlg.id_empresa = @id_empresa OR FIND_IN_SET(dlg.id_empresa, emp.ids_empresa) > 0 OR dlg.id_empresa IS NULL)  GROUP BY hb.id_hist_picaje
                                 UNION
                                 SELECT
 	                                hvb.id_hist_picaje,
@@ -198,7 +198,7 @@ Public Class HistoricoBorrados_form
                                                 WHERE e2.id_empresa_padre = @id_empresa
                                                 GROUP BY e2.id_empresa_padre
                                             ) AS emp ON emp.id_empresa_padre = @id_empresa
-                                WHERE (dlg.id_empresa = @id_empresa OR dlg.id_empresa IN (emp.ids_empresa) OR dlg.id_empresa IS NULL) GROUP BY hvb.id_hist_picaje) AS s
+                                WHERE (dlg.id_empresa = @id_empresa OR FIND_IN_SET(dlg.id_empresa, emp.ids_empresa) > 0 OR dlg.id_empresa IS NULL) GROUP BY hvb.id_hist_picaje) AS s
                                 ORDER BY s.id_hist_picaje, s.f_picaje"
 
             connStr = con.conectionString

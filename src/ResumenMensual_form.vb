@@ -90,7 +90,7 @@ Public Class ResumenMensual_form
                 LEFT JOIN (SELECT e2.id_empresa_padre, IFNULL(GROUP_CONCAT(e2.id_empresa), 0) AS ids_empresa
                            FROM empresas AS e2 WHERE e2.id_empresa_padre = @id_empresa GROUP BY e2.id_empresa_padre
                           ) AS emp2 ON emp2.id_empresa_padre = @id_empresa
-                WHERE (dlg.id_empresa = @id_empresa OR dlg.id_empresa IN (emp2.ids_empresa) OR dlg.id_empresa IS NULL)
+                WHERE (dlg.id_empresa = @id_empresa OR FIND_IN_SET(dlg.id_empresa, emp2.ids_empresa) > 0 OR dlg.id_empresa IS NULL)
                     AND (@ano = 0 OR YEAR(hp.f_picaje) = @ano) AND (@mes = 0 OR MONTH(hp.f_picaje) = @mes) AND (@dia = 0 OR DAY(hp.f_picaje) = @dia)
                     AND (@emple = 0 OR IFNULL(hc.cod_empleado, hp.id_empleado) = @emple) AND (@asunto = 0 OR hp.id_subasunto = @asunto)
                     AND (@responsable = 0 OR ph.id_empleado_parte = @responsable) AND (@pdte = 0 OR hp.is_pdte_revisar = 1)
