@@ -164,6 +164,7 @@ Public Class Asuntos
                                             ORDER BY a.asunto ASC")
 
 		todosAsuntos = New List(Of String)
+		Try
 		While resultado.Read
 			Dim op As New Hashtable
 			op.Add("id_subasunto", resultado.Item("id_subasunto") & "")
@@ -177,8 +178,10 @@ Public Class Asuntos
 		End While
 		sortedList.DataSource = ht
 
+		Finally
 		resultado.Close()
 		BBDD.cerrarConexion()
+		End Try
 		Return todosAsuntos
 	End Function
 	Public Function getIds() As Hashtable

@@ -28,6 +28,7 @@ Public Class Delegaciones
                             LEFT JOIN empresas As emp ON emp.id_empresa = d.id_empresa
                             WHERE emp.id_empresa = '" & MySqlConnector.MySqlHelper.EscapeString(If(id_empresa, "")) & "' AND d.is_permitido_crear_asuntos = 1 ORDER BY d.delegacion ASC")
         todosDelegaciones = New List(Of String)
+        Try
         While read.Read()
             Dim delegacionH As New Hashtable
             delegacionH.Add("id_delegacion", read("id_delegacion"))
@@ -46,8 +47,10 @@ Public Class Delegaciones
             If Not todosDelegaciones.Contains(delegacionStr) Then todosDelegaciones.Add(delegacionStr)
         End While
         bs.DataSource = result
+        Finally
         read.Close()
         BBDD.cerrarConexion()
+        End Try
         Return todosDelegaciones
     End Function
     Public Function getIds() As Hashtable

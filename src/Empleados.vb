@@ -13,6 +13,7 @@ Public Class Empleados
         Dim bbdd As New BBDD
         Dim datosEmpleados As MySqlConnector.MySqlDataReader
         If Not bbdd.isOpen Then bbdd.abrirConexion()
+        Try
         ids.Clear()
         If Not varios Then
             If fecha = Nothing And todos = 1 Then
@@ -55,18 +56,18 @@ Public Class Empleados
 	                                IF(hc.d_i <> 'I','D',hc.d_i) AS d_i,
 	                                hc.id_historico_contrato,
 	                                z.email,
-	                                If(hc.f_baja IS NULL, if(hc.f_alta > '" & fecha & "', 'Prevision de entrada', if(hc.f_alta < '" & fecha & "','Alta', 'Sin Histórico')),if(hc.f_baja < '" & fecha & "','En Cartera', 'Alta (con Baja planificada)')) as estado_empleado,
+	                                If(hc.f_baja IS NULL, if(hc.f_alta > '" & textoSeguro(fecha) & "', 'Prevision de entrada', if(hc.f_alta < '" & textoSeguro(fecha) & "','Alta', 'Sin Histórico')),if(hc.f_baja < '" & textoSeguro(fecha) & "','En Cartera', 'Alta (con Baja planificada)')) as estado_empleado,
 	                                hc.f_alta,
 	                                hc.f_baja,
                                     ROUND(hc.porcentaje_jornada, 0) AS porcentaje_jornada
                                 FROM empleados AS e 
-                                LEFT JOIN historico_contratos AS hc ON hc.cod_empleado=e.cod_empleado AND ('" & fecha & "' >= hc.f_alta AND ('" & fecha & "' <= hc.f_baja OR hc.f_baja IS NULL))
+                                LEFT JOIN historico_contratos AS hc ON hc.cod_empleado=e.cod_empleado AND ('" & textoSeguro(fecha) & "' >= hc.f_alta AND ('" & textoSeguro(fecha) & "' <= hc.f_baja OR hc.f_baja IS NULL))
                                 LEFT JOIN historico_contratos AS hc2 ON hc2.cod_empleado=e.cod_empleado
                                 LEFT JOIN centros_cotizacion AS cc ON cc.id_centro_cotizacion = hc.id_centro_cotizacion
-                                LEFT JOIN contratos_centros_trabajo As cct ON cct.id_historico_contrato = hc.id_historico_contrato AND cct.f_inicio <= '" & fecha & "' AND ('" & fecha & "' <= cct.f_fin OR cct.f_fin IS NULL)
+                                LEFT JOIN contratos_centros_trabajo As cct ON cct.id_historico_contrato = hc.id_historico_contrato AND cct.f_inicio <= '" & textoSeguro(fecha) & "' AND ('" & textoSeguro(fecha) & "' <= cct.f_fin OR cct.f_fin IS NULL)
                                 LEFT JOIN centros_trabajo As ct ON ct.id_centro_trabajo = cct.id_centro_trabajo
                                 LEFT JOIN centros_cotizacion AS cc2 ON cc2.id_centro_cotizacion = hc2.id_centro_cotizacion
-                                LEFT JOIN contratos_centros_trabajo As cct2 ON cct2.id_historico_contrato = hc2.id_historico_contrato AND cct2.f_inicio <= '" & fecha & "' AND ('" & fecha & "' <= cct2.f_fin OR cct2.f_fin IS NULL)
+                                LEFT JOIN contratos_centros_trabajo As cct2 ON cct2.id_historico_contrato = hc2.id_historico_contrato AND cct2.f_inicio <= '" & textoSeguro(fecha) & "' AND ('" & textoSeguro(fecha) & "' <= cct2.f_fin OR cct2.f_fin IS NULL)
                                 LEFT JOIN centros_trabajo As ct2 ON ct2.id_centro_trabajo = cct2.id_centro_trabajo
                                 LEFT JOIN empresas AS emp ON emp.cod_empresa = IFNULL(ct.cod_empresa, cc.cod_empresa)
                                 LEFT JOIN empresas AS emp2 ON emp2.cod_empresa = IFNULL(ct2.cod_empresa, cc2.cod_empresa)
@@ -87,14 +88,14 @@ Public Class Empleados
 				                    IF(hc.d_i <> 'I','D',hc.d_i) AS d_i,
 				                    hc.id_historico_contrato,
 		                            z.email,
-				                    If(hc.f_baja IS NULL, if(hc.f_alta > '" & fecha & "', 'Prevision de entrada', If(hc.f_alta < '" & fecha & "','Alta', 'Sin Histórico')),if(hc.f_baja < '" & fecha & "','En Cartera', 'Alta (con Baja planificada)')) as estado_empleado,
+				                    If(hc.f_baja IS NULL, if(hc.f_alta > '" & textoSeguro(fecha) & "', 'Prevision de entrada', If(hc.f_alta < '" & textoSeguro(fecha) & "','Alta', 'Sin Histórico')),if(hc.f_baja < '" & textoSeguro(fecha) & "','En Cartera', 'Alta (con Baja planificada)')) as estado_empleado,
 				                    hc.f_alta,
 				                    hc.f_baja,
                                     ROUND(hc.porcentaje_jornada, 0) AS porcentaje_jornada
                                 FROM empleados AS e 
-                                INNER JOIN historico_contratos AS hc ON hc.cod_empleado=e.cod_empleado AND ('" & fecha & "' >= hc.f_alta AND ('" & fecha & "' <= hc.f_baja OR hc.f_baja IS NULL))
+                                INNER JOIN historico_contratos AS hc ON hc.cod_empleado=e.cod_empleado AND ('" & textoSeguro(fecha) & "' >= hc.f_alta AND ('" & textoSeguro(fecha) & "' <= hc.f_baja OR hc.f_baja IS NULL))
                                 LEFT JOIN centros_cotizacion AS cc ON cc.id_centro_cotizacion = hc.id_centro_cotizacion                                
-                                LEFT JOIN contratos_centros_trabajo As cct ON cct.id_historico_contrato = hc.id_historico_contrato AND cct.f_inicio <= '" & fecha & "' AND ('" & fecha & "' <= cct.f_fin OR cct.f_fin IS NULL)
+                                LEFT JOIN contratos_centros_trabajo As cct ON cct.id_historico_contrato = hc.id_historico_contrato AND cct.f_inicio <= '" & textoSeguro(fecha) & "' AND ('" & textoSeguro(fecha) & "' <= cct.f_fin OR cct.f_fin IS NULL)
                                 LEFT JOIN centros_trabajo As ct ON ct.id_centro_trabajo = cct.id_centro_trabajo
                                 LEFT JOIN empresas AS emp ON emp.cod_empresa = IFNULL(ct.cod_empresa, cc.cod_empresa)
                                 LEFT JOIN emails_zimbra AS z ON z.id_email = e.id_email
@@ -149,7 +150,7 @@ Public Class Empleados
 	                                hc.f_baja,
                                     ROUND(hc.porcentaje_jornada, 0) AS porcentaje_jornada
                                 FROM empleados AS e 
-                                INNER JOIN fechas AS f ON f.fecha IN (" & fecha & ")
+                                INNER JOIN fechas AS f ON f.fecha IN (" & listaSegura(fecha) & ")
                                 LEFT JOIN historico_contratos AS hc ON hc.cod_empleado=e.cod_empleado AND (f.fecha >= hc.f_alta AND (f.fecha <= hc.f_baja OR hc.f_baja IS NULL))
                                 LEFT JOIN historico_contratos AS hc2 ON hc2.cod_empleado=e.cod_empleado
                                 LEFT JOIN centros_cotizacion AS cc ON cc.id_centro_cotizacion = hc.id_centro_cotizacion
@@ -182,7 +183,7 @@ Public Class Empleados
 				                    hc.f_baja,
                                     ROUND(hc.porcentaje_jornada, 0) AS porcentaje_jornada
                                 FROM empleados AS e 
-                                INNER JOIN fechas AS f ON f.fecha IN (" & fecha & ")
+                                INNER JOIN fechas AS f ON f.fecha IN (" & listaSegura(fecha) & ")
                                 INNER JOIN historico_contratos AS hc ON hc.cod_empleado=e.cod_empleado AND (f.fecha >= hc.f_alta AND (f.fecha <= hc.f_baja OR hc.f_baja IS NULL))
                                 LEFT JOIN centros_cotizacion AS cc ON cc.id_centro_cotizacion = hc.id_centro_cotizacion                                
                                 LEFT JOIN contratos_centros_trabajo As cct ON cct.id_historico_contrato = hc.id_historico_contrato AND cct.f_inicio <= f.fecha AND (f.fecha <= cct.f_fin OR cct.f_fin IS NULL)
@@ -218,7 +219,9 @@ Public Class Empleados
         End While
         bs.DataSource = empleados_ids
         datosEmpleados.Close()
-        bbdd.cerrarConexion()
+        Finally
+            bbdd.cerrarConexion()
+        End Try
         Return todosEmpleados
     End Function
 
@@ -228,6 +231,7 @@ Public Class Empleados
         Dim bbdd As New BBDD
         Dim datosEmpleados As MySqlConnector.MySqlDataReader
         If Not bbdd.isOpen Then bbdd.abrirConexion()
+        Try
         ids.Clear()
         datosEmpleados = bbdd.consulta("SELECT
 	                            e.cod_empleado,
@@ -277,7 +281,9 @@ Public Class Empleados
         End While
         bs.DataSource = empleados_ids
         datosEmpleados.Close()
-        bbdd.cerrarConexion()
+        Finally
+            bbdd.cerrarConexion()
+        End Try
         Return todosEmpleados
     End Function
 
@@ -302,6 +308,7 @@ Public Class Empleados
         Dim bbdd As New BBDD
         Dim datosEmpleados As MySqlConnector.MySqlDataReader
         If Not bbdd.isOpen Then bbdd.abrirConexion()
+        Try
         datosEmpleados = bbdd.consulta("SELECT 
 				                    e.cod_empleado,
 				                    e.cod_RRHH,
@@ -313,14 +320,14 @@ Public Class Empleados
 				                    IF(hc.d_i <> 'I','D',hc.d_i) AS d_i,
 				                    hc.id_historico_contrato,
 		                            z.email,
-				                    If(hc.f_baja IS NULL, if(hc.f_alta > '" & fechaSelect & "', 'Prevision de entrada', If(hc.f_alta < '" & fechaSelect & "','Alta', 'Sin Histórico')),if(hc.f_baja < '" & fechaSelect & "','En Cartera', 'Alta (con Baja planificada)')) as estado_empleado,
+				                    If(hc.f_baja IS NULL, if(hc.f_alta > '" & textoSeguro(fechaSelect) & "', 'Prevision de entrada', If(hc.f_alta < '" & textoSeguro(fechaSelect) & "','Alta', 'Sin Histórico')),if(hc.f_baja < '" & textoSeguro(fechaSelect) & "','En Cartera', 'Alta (con Baja planificada)')) as estado_empleado,
 				                    hc.f_alta,
 				                    hc.f_baja,
                                     ROUND(hc.porcentaje_jornada, 0) AS porcentaje_jornada
                                 FROM empleados AS e 
-                                INNER JOIN historico_contratos AS hc ON hc.cod_empleado=e.cod_empleado AND ('" & fechaSelect & "' >= hc.f_alta AND ('" & fechaSelect & "' <= hc.f_baja OR hc.f_baja IS NULL))
+                                INNER JOIN historico_contratos AS hc ON hc.cod_empleado=e.cod_empleado AND ('" & textoSeguro(fechaSelect) & "' >= hc.f_alta AND ('" & textoSeguro(fechaSelect) & "' <= hc.f_baja OR hc.f_baja IS NULL))
                                 LEFT JOIN centros_cotizacion AS cc ON cc.id_centro_cotizacion = hc.id_centro_cotizacion                                
-                                LEFT JOIN contratos_centros_trabajo As cct ON cct.id_historico_contrato = hc.id_historico_contrato AND cct.f_inicio <= '" & fechaSelect & "' AND ('" & fechaSelect & "' <= cct.f_fin OR cct.f_fin IS NULL)
+                                LEFT JOIN contratos_centros_trabajo As cct ON cct.id_historico_contrato = hc.id_historico_contrato AND cct.f_inicio <= '" & textoSeguro(fechaSelect) & "' AND ('" & textoSeguro(fechaSelect) & "' <= cct.f_fin OR cct.f_fin IS NULL)
                                 LEFT JOIN centros_trabajo As ct ON ct.id_centro_trabajo = cct.id_centro_trabajo
                                 LEFT JOIN empresas AS emp ON emp.cod_empresa = IFNULL(ct.cod_empresa, cc.cod_empresa)
                                 LEFT JOIN emails_zimbra AS z ON z.id_email = e.id_email
@@ -349,7 +356,9 @@ Public Class Empleados
             If Not todosEmpleados.Contains(empleado_string) Then todosEmpleados.Add(empleado_string)
         End While
         datosEmpleados.Close()
-        bbdd.cerrarConexion()
+        Finally
+            bbdd.cerrarConexion()
+        End Try
     End Sub
 
     Public Function actualizarContrato(ByRef todosEmpleados As List(Of String), ByRef empleados_ids As Hashtable, id_estado_alerta As String, fechaSelect As String, cod_empleado As String, empleado As String, ByRef Aeliminar As ArrayList) As Boolean
@@ -360,6 +369,7 @@ Public Class Empleados
         Dim hayContrato As Boolean = False
         Dim noCualificado As Boolean = False
 
+        Try
         datosEmpleados = bbdd.consulta("SELECT 
 				                    UPPER(CONCAT(e.apellidos, ', ', e.nombre)) AS nombre_completo,
 				                    ct.id_centro_trabajo,
@@ -367,17 +377,17 @@ Public Class Empleados
 				                    CONCAT(IFNULL(IF(hc.h <> 'H','S',hc.h), ''),IFNULL(hc.id_contrato, '')) AS retribucion,
 				                    IF(hc.d_i <> 'I','D',hc.d_i) AS d_i,
 				                    hc.id_historico_contrato,
-				                    If(hc.f_baja IS NULL, if(hc.f_alta > '" & fechaSelect & "', 'Prevision de entrada', If(hc.f_alta < '" & fechaSelect & "','Alta', 'Sin Histórico')),if(hc.f_baja < '" & fechaSelect & "','En Cartera', 'Alta (con Baja planificada)')) as estado_empleado,
+				                    If(hc.f_baja IS NULL, if(hc.f_alta > '" & textoSeguro(fechaSelect) & "', 'Prevision de entrada', If(hc.f_alta < '" & textoSeguro(fechaSelect) & "','Alta', 'Sin Histórico')),if(hc.f_baja < '" & textoSeguro(fechaSelect) & "','En Cartera', 'Alta (con Baja planificada)')) as estado_empleado,
 				                    hc.f_alta,
 				                    hc.f_baja,
                                     ROUND(hc.porcentaje_jornada, 0) AS porcentaje_jornada
                                 FROM historico_contratos AS hc
                                 INNER JOIN empleados AS e ON hc.cod_empleado=e.cod_empleado 
                                 LEFT JOIN centros_cotizacion AS cc ON cc.id_centro_cotizacion = hc.id_centro_cotizacion                                
-                                LEFT JOIN contratos_centros_trabajo As cct ON cct.id_historico_contrato = hc.id_historico_contrato AND cct.f_inicio <= '" & fechaSelect & "' AND ('" & fechaSelect & "' <= cct.f_fin OR cct.f_fin IS NULL)
+                                LEFT JOIN contratos_centros_trabajo As cct ON cct.id_historico_contrato = hc.id_historico_contrato AND cct.f_inicio <= '" & textoSeguro(fechaSelect) & "' AND ('" & textoSeguro(fechaSelect) & "' <= cct.f_fin OR cct.f_fin IS NULL)
                                 LEFT JOIN centros_trabajo As ct ON ct.id_centro_trabajo = cct.id_centro_trabajo
                                 LEFT JOIN empresas AS emp ON emp.cod_empresa = IFNULL(ct.cod_empresa, cc.cod_empresa)
-                                WHERE emp.id_empresa = " & id_empresa & " AND ('" & fechaSelect & "' >= hc.f_alta AND ('" & fechaSelect & "' <= hc.f_baja OR hc.f_baja IS NULL)) AND hc.cod_empleado = " & cod_empleado)
+                                WHERE emp.id_empresa = " & id_empresa & " AND ('" & textoSeguro(fechaSelect) & "' >= hc.f_alta AND ('" & textoSeguro(fechaSelect) & "' <= hc.f_baja OR hc.f_baja IS NULL)) AND hc.cod_empleado = " & cod_empleado)
         While datosEmpleados.Read()
             hayContrato = True
             If empleados_ids.ContainsKey(empleado) Then
@@ -409,7 +419,9 @@ Public Class Empleados
             noCualificado = True
         End If
         datosEmpleados.Close()
-        bbdd.cerrarConexion()
+        Finally
+            bbdd.cerrarConexion()
+        End Try
         Return noCualificado
     End Function
 End Class

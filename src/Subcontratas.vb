@@ -42,6 +42,7 @@ Public Class Subcontratas
 
         Dim bd = New BBDD
         If bd.isOpen() = False Then bd.abrirConexion()
+        Try
         Dim empresa_murano = Me.empresa_murano(id_empresa)
 
         ' This list is always read for CodigoEmpresa 1001, whatever id_empresa holds.
@@ -66,7 +67,9 @@ Public Class Subcontratas
         End While
         resultado.DataSource = tabla
         reader.Close()
-        bd.cerrarConexion()
+        Finally
+            bd.cerrarConexion()
+        End Try
         Return todosProveedores
     End Function
 
@@ -85,6 +88,7 @@ Public Class Subcontratas
 
         Dim bd = New BBDD
         If bd.isOpen() = False Then bd.abrirConexion()
+        Try
         Dim empresa_murano = Me.empresa_murano(id_empresa)
 
         ' The INNER JOIN on etts_contrato_pedido keeps only suppliers whose centre has at
@@ -112,7 +116,9 @@ Public Class Subcontratas
         End While
         resultado.DataSource = tabla
         reader.Close()
-        bd.cerrarConexion()
+        Finally
+            bd.cerrarConexion()
+        End Try
         Return todosEtts
     End Function
 
@@ -128,6 +134,7 @@ Public Class Subcontratas
 
         Dim bd = New BBDD
         If bd.isOpen() = False Then bd.abrirConexion()
+        Try
 
         Dim reader = bd.consulta("SELECT
 	                                                cc.id_cuenta_cotizacion as codigo,
@@ -147,7 +154,9 @@ Public Class Subcontratas
         End While
         resultado.DataSource = tabla
         reader.Close()
-        bd.cerrarConexion()
+        Finally
+            bd.cerrarConexion()
+        End Try
         Return todosCodigoCuentaCotizacion
     End Function
 
@@ -165,6 +174,7 @@ Public Class Subcontratas
 
         Dim bd = New BBDD
         If bd.isOpen() = False Then bd.abrirConexion()
+        Try
 
         ' The WHERE tests columns from the left-joined tables. A centre with no account or
         ' company is therefore dropped, just as with inner joins.
@@ -191,7 +201,9 @@ Public Class Subcontratas
         End While
         resultado.DataSource = tabla
         reader.Close()
-        bd.cerrarConexion()
+        Finally
+            bd.cerrarConexion()
+        End Try
         Return todosCentrosCotizacion
     End Function
 
@@ -314,6 +326,7 @@ WHERE pd.estado= 0 ) as pd on pd.codigo = p.id_codigoPedidoMurano WHERE p.id_cen
 
         Dim bd = New BBDD
         If bd.isOpen() = False Then bd.abrirConexion()
+        Try
 
         idsEmpleados.Clear()
         ' GROUP BY gives one row per cod_empleado, even if the code repeats in the table.
@@ -341,7 +354,9 @@ WHERE pd.estado= 0 ) as pd on pd.codigo = p.id_codigoPedidoMurano WHERE p.id_cen
         End While
         resultado.DataSource = tabla
         reader.Close()
-        bd.cerrarConexion()
+        Finally
+            bd.cerrarConexion()
+        End Try
 
         Return todosEmpleados
 
@@ -358,6 +373,7 @@ WHERE pd.estado= 0 ) as pd on pd.codigo = p.id_codigoPedidoMurano WHERE p.id_cen
 
         Dim bd = New BBDD
         If bd.isOpen() = False Then bd.abrirConexion()
+        Try
 
         ' Posts with no puesto_pt are left out. For a repeated category, the first id_puesto
         ' read keeps the key.
@@ -381,7 +397,9 @@ ORDER BY fr.puesto_pt")
         End While
         resultado.DataSource = tabla
         reader.Close()
-        bd.cerrarConexion()
+        Finally
+            bd.cerrarConexion()
+        End Try
         Return todosCategoriasPortugal
     End Function
 
@@ -396,6 +414,7 @@ ORDER BY fr.puesto_pt")
 
         Dim bd = New BBDD
         If bd.isOpen() = False Then bd.abrirConexion()
+        Try
         Dim empresa_murano = Me.empresa_murano(id_empresa)
 
         ' Unlike getEtts, this keys by IdProveedor and stores the centre id.
@@ -423,7 +442,9 @@ ORDER BY fr.puesto_pt")
         End While
         resultado.DataSource = tabla
         reader_.Close()
-        bd.cerrarConexion()
+        Finally
+            bd.cerrarConexion()
+        End Try
         Return todosEtts_centro_cotiz
     End Function
 
@@ -437,6 +458,7 @@ ORDER BY fr.puesto_pt")
     Public Function empresa_murano(id_empresa As Integer) As String
         Dim bd = New BBDD
         If bd.isOpen() = False Then bd.abrirConexion()
+        Try
 
         Dim reader = bd.consulta("SELECT e.cod_empresa_murano FROM empresas AS e WHERE e.id_empresa = " & id_empresa)
 
@@ -447,8 +469,10 @@ ORDER BY fr.puesto_pt")
             cod_empresa = reader("cod_empresa_murano")
         End While
         reader.Close()
-        bd.cerrarConexion()
         Return cod_empresa
+        Finally
+            bd.cerrarConexion()
+        End Try
     End Function
 
     ''' <summary>
@@ -457,6 +481,7 @@ ORDER BY fr.puesto_pt")
     Public Function proveedor_murano(IdProveedor As String) As String
         Dim bd = New BBDD
         If bd.isOpen() = False Then bd.abrirConexion()
+        Try
 
         Dim cmd As New MySqlCommand("SELECT p.RazonSocial FROM murano_Proveedores AS p WHERE p.IdProveedor = @IdProveedor", bd.conexion)
         cmd.Parameters.AddWithValue("@IdProveedor", IdProveedor)
@@ -467,8 +492,10 @@ ORDER BY fr.puesto_pt")
             empresa_murano = reader("RazonSocial")
         End While
         reader.Close()
-        bd.cerrarConexion()
         Return empresa_murano
+        Finally
+            bd.cerrarConexion()
+        End Try
     End Function
 
     ''' <summary>
@@ -479,6 +506,7 @@ ORDER BY fr.puesto_pt")
     Public Function id_proveedor_murano(etts As String) As String
         Dim bd = New BBDD
         If bd.isOpen() = False Then bd.abrirConexion()
+        Try
 
         Dim cmd As New MySqlCommand("SELECT p.RazonSocial FROM murano.murano_Proveedores AS p 
 LEFT JOIN centros_cotizacion as cc on cc.murano_CodigoEmpresa=p.CodigoEmpresa and cc.murano_CodigoProveedor=p.CodigoProveedor
@@ -491,8 +519,10 @@ LEFT JOIN etts_contrato_pedido as cp on cp.id_centro_cotizacion=cc.id_centro_cot
             razonSocial = reader("RazonSocial")
         End While
         reader.Close()
-        bd.cerrarConexion()
         Return razonSocial
+        Finally
+            bd.cerrarConexion()
+        End Try
     End Function
 
     ''' <summary>
