@@ -58,7 +58,9 @@ Partial Public Class Subcontratas_form
                 Lista_categorias.SelectedIndex = 0
             End If
             'Seleccionar de la lista
+            RemoveHandler tb_categorias.TextChanged, AddressOf Categoria_TextChanged
             tb_categorias.Text = Lista_categorias.SelectedItem.ToString
+            AddHandler tb_categorias.TextChanged, AddressOf Categoria_TextChanged
             Lista_categorias.Hide()
             elegirCategorias()
         End If
@@ -148,7 +150,9 @@ Partial Public Class Subcontratas_form
                 Lista_categorias_portugal.SelectedIndex = 0
             End If
             'Seleccionar de la lista
+            RemoveHandler tb_categorias_portugal.TextChanged, AddressOf CategoriaPortugal_TextChanged
             tb_categorias_portugal.Text = Lista_categorias_portugal.SelectedItem.ToString
+            AddHandler tb_categorias_portugal.TextChanged, AddressOf CategoriaPortugal_TextChanged
             Lista_categorias_portugal.Hide()
             elegirCategoriasPortugal()
         End If
