@@ -227,7 +227,7 @@ Partial Public Class NuevoParte_form
         grid_ult_picaje.DataSource = Nothing
         grid_ult_picaje.Refresh()
         grid_ult_picaje.Columns.Clear()
-        If Not (e.Error IsNot Nothing Or e.Result Is Nothing) Then
+        If Not (e.Error IsNot Nothing OrElse e.Result Is Nothing) Then
             grid_ult_picaje.DataSource = e.Result
             Dim butonUP As New DataGridViewButtonColumn
             butonUP.Name = "acciones"

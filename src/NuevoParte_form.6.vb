@@ -204,7 +204,7 @@ Partial Public Class NuevoParte_form
 		grid_partes.Refresh()
 		grid_partes.Columns.Clear()
 
-		If e.Error Is Nothing And e.Result IsNot Nothing Then
+		If e.Error Is Nothing AndAlso e.Result IsNot Nothing Then
 			grid_partes.DataSource = e.Result
 			' Column indexes follow the SELECT column order. Reordering the query changes which
 			' header lands where.
