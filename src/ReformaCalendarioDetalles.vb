@@ -486,6 +486,9 @@ Public Class ReformaCalendarioDetalles
             MsgBox(err.getError(_auth_id, Nothing, "MySqlException", myex.Message, "Insertar horario por defecto.", Nothing, Nothing, myex.Number), MsgBoxStyle.Critical)
         Catch ex As Exception
             MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Insertar horario por defecto.", Nothing, Nothing, 0), MsgBoxStyle.Critical)
+        Finally
+            conexion.cerrarConexion()
+            conexion2.cerrarConexion()
         End Try
     End Sub
 
@@ -687,6 +690,8 @@ Public Class ReformaCalendarioDetalles
                 MsgBox(err.getError(_auth_id, Nothing, "MySqlException", myex.Message, "Insertar periodo.", Nothing, Nothing, myex.Number), MsgBoxStyle.Critical)
             Catch ex As Exception
                 MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Insertar periodo.", Nothing, Nothing, 0), MsgBoxStyle.Critical)
+            Finally
+                conexion.cerrarConexion()
             End Try
 
         Else
@@ -902,6 +907,8 @@ Public Class ReformaCalendarioDetalles
             MsgBox(err.getError(_auth_id, Nothing, "MySqlException", myex.Message, "Guardar fechas.", Nothing, Nothing, myex.Number), MsgBoxStyle.Critical)
         Catch ex As Exception
             MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Guardar Fechas.", Nothing, Nothing, 0), MsgBoxStyle.Critical)
+        Finally
+            conexion.cerrarConexion()
         End Try
     End Sub
 
