@@ -410,6 +410,8 @@ Partial Public Class NuevoParte_form
             ' the next date.
             conn.myTrans.Rollback()
             conn.cerrarConexion()
+            tool.log(auth, "", "Error", "Error insertando picaje " & e & " " & f & ": " & ex.Message, "", True)
+            If Me.Visible Then MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
 
     End Sub
