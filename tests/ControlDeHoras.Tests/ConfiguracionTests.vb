@@ -130,6 +130,12 @@ Public Class ConfiguracionTests
         Assert.Equal({"False", "0"}, {fila.Cells(0).EditedFormattedValue.ToString(), Datos.Valor("SELECT mtto_nobita FROM asuntos WHERE id_asunto = 900").ToString()})
         Ui.Hacer(Sub() Ui.RatonCelda(cfg.asuntos_mtto, 0, fila.Index))
         Assert.Equal({"True", "1"}, {fila.Cells(0).EditedFormattedValue.ToString(), Datos.Valor("SELECT mtto_nobita FROM asuntos WHERE id_asunto = 900").ToString()})
+        ' A click in the cell beside the box changes neither.
+        Ui.Hacer(Sub()
+                     Dim r As Rectangle = cfg.asuntos_mtto.GetCellDisplayRectangle(0, fila.Index, False)
+                     Ui.Raton(cfg.asuntos_mtto, r.X + 3, r.Y + r.Height \ 2)
+                 End Sub)
+        Assert.Equal({"True", "1"}, {fila.Cells(0).EditedFormattedValue.ToString(), Datos.Valor("SELECT mtto_nobita FROM asuntos WHERE id_asunto = 900").ToString()})
     End Sub
 
     <Fact>

@@ -265,6 +265,8 @@ REPLACE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_tipo_h
         Assert.Equal("INFORMES UNO, IKER", r.Cell("E").GetString())
         Assert.Equal(8.0, r.Cell("I").GetDouble())
         Assert.Equal(1.5, r.Cell("J").GetDouble())
+        ' The last modification date, not the responsable, gets the date format.
+        Assert.Equal("YYYY-MM-DD", r.Cell("AI").Style.NumberFormat.Format)
     End Sub
 
     <Fact>

@@ -36,7 +36,7 @@ Public Class PartesTests
             UPDATE subasuntos SET id_delegacion = 600 WHERE id_subasunto = 601;
             DELETE FROM subasuntos WHERE id_asunto = 600 AND id_subasunto NOT IN (600, 601, 603) OR id_asunto IN (SELECT id_asunto FROM asuntos WHERE asunto LIKE 'PTE6%');
             DELETE FROM asuntos WHERE asunto LIKE 'PTE6%';
-            DELETE FROM festivos_convenio WHERE id_centro_trabajo = 600;
+            DELETE FROM festivos_convenio WHERE id_centro_trabajo = 600 OR id_festivo = 600;
             INSERT IGNORE INTO horas_convenio (id_hora_conv, id_centro_trabajo, id_tipo_dia, tipo_agrupacion, hora_min, hora_max, f_ini) VALUES
                 (600, 600, 1, 'Convencionales', 8, 8, '2020-01-01'), (601, 600, 2, 'Extras', 0, 8, '2020-01-01'), (602, 600, 3, 'Extras', 0, 8, '2020-01-01');
             INSERT IGNORE INTO horas_convenio_dias (id_hora_convenio_dia, id_hora_conv, id_dia_semana) VALUES (600, 600, 1), (601, 600, 2), (602, 600, 3), (603, 600, 4), (604, 600, 5);
@@ -112,6 +112,25 @@ Public Class PartesTests
 
     ''' <summary>SQL column with the hours of entry h: "id_tipo_hora:horas,...".</summary>
     Private Const Desglose As String = "(SELECT GROUP_CONCAT(d.id_tipo_hora, ':', d.horas ORDER BY d.id_tipo_hora) FROM desglose_picaje d WHERE d.id_historico_picaje = h.id_hist_picaje)"
+
+    <Fact>
+    Public Sub Asuntos_de_todas_las_empresas_hijas_se_listan()
+        ' Companies 602 and 603 belong to company 1; each has an office of the user with an asunto.
+        Datos.Ejecutar("INSERT IGNORE INTO empresas (id_empresa, empresa, cod_empresa, id_empresa_padre, is_internal) VALUES (602, 'Pt Hija Uno', '602', 1, 1), (603, 'Pt Hija Dos', '603', 1, 1);
+            INSERT IGNORE INTO delegaciones (id_delegacion, delegacion, id_empresa, is_permitido_crear_asuntos) VALUES (602, 'Pt Deleg Hija Uno', 602, 0), (603, 'Pt Deleg Hija Dos', 603, 0);
+            INSERT IGNORE INTO relacion_empleado_delegacion (cod_empleado, id_delegacion) VALUES (600, 602), (600, 603);
+            INSERT IGNORE INTO asuntos (id_asunto, asunto, estado_asunto_libro, id_delegacion_libro_asuntos) VALUES (602, 'PT6020', 'Abierto', 602), (603, 'PT6030', 'Abierto', 603);
+            INSERT IGNORE INTO subasuntos (id_subasunto, id_asunto, subasunto, nombre_subasunto, id_delegacion) VALUES (604, 602, 0, 'Pt hija uno', 602), (605, 603, 0, 'Pt hija dos', 603);")
+        Try
+            Dim np As NuevoParte_form = Partes()
+            Hacer(np, Sub() np.asunto.Text = "pt60")
+            Dim lista As String() = Ui.En(Function() np.lista_asuntos.Items.Cast(Of String)().ToArray())
+            Assert.Contains("PT6020", lista)
+            Assert.Contains("PT6030", lista)
+        Finally
+            Datos.Ejecutar("DELETE FROM empresas WHERE id_empresa IN (602, 603)")
+        End Try
+    End Sub
 
     <Fact>
     Public Sub Guardar_registra_un_parte_con_horas_de_varios_tipos()
@@ -360,6 +379,8 @@ Public Class PartesTests
     End Sub
     <Fact>
     Public Sub Nuevo_calendario_guarda_los_festivos_y_las_horas_del_centro()
+        ' The centre's own holiday stays, and the national one is not copied to it.
+        Datos.Ejecutar("INSERT INTO festivos_convenio (id_festivo, fecha, id_centro_trabajo) VALUES (600, @p0, NULL), (601, @p1, 600)", New Date(Today.Year, 5, 1), New Date(Today.Year, 6, 24))
         Dim np As NuevoParte_form = Partes()
         Hacer(np, Sub() np.TabPicaje.SelectedIndex = 1)
         Dim nc As NuevoCalendario_form = Abrir(Of NuevoCalendario_form)(np, Sub() np.new_calendario.PerformClick())
@@ -385,7 +406,8 @@ Public Class PartesTests
                       g(4, fila).Value = "01/01/" & Today.Year
                       nc.guardar_calendario.PerformClick()
                   End Sub)
-        Assert.Contains("19/03/" & Today.Year, Filas("SELECT fecha FROM festivos_convenio WHERE id_centro_trabajo = 600"))
+        Datos.Ejecutar("DELETE FROM festivos_convenio WHERE id_festivo = 600")
+        Assert.Equal({"19/03/" & Today.Year, "24/06/" & Today.Year}, Filas("SELECT fecha FROM festivos_convenio WHERE id_centro_trabajo = 600 ORDER BY fecha"))
         ' The centre's hours, loaded in the grid, are written again with the row typed in.
         Assert.Equal({"1|Convencionales|8,00|8,00|01/01/2020|", "2|Extras|8,00|0,00|01/01/2020|", "3|Extras|8,00|0,00|01/01/2020|", "1|Convencionales|8,00|7,00|01/01/" & Today.Year & "|"},
                      Filas("SELECT id_tipo_dia, tipo_agrupacion, hora_max, hora_min, f_ini, f_fin FROM horas_convenio WHERE id_centro_trabajo = 600 AND id_hora_conv > 602 ORDER BY id_hora_conv"))

@@ -20,7 +20,7 @@ INSERT IGNORE INTO murano.murano_CabeceraPedidoProveedor (IdPedidoPro, CodigoEmp
 INSERT IGNORE INTO fr_puestos (id_puesto, puesto, puesto_pt) VALUES (1000, 'Carretillero', 'operador de empilhador');
 INSERT IGNORE INTO tipos_ficheros (id_tipo_fichero, tipo_fichero, id_submodulo) VALUES (1000, 'Certificado de la ETT', 32);
 INSERT IGNORE INTO empleados (cod_empleado, cod_RRHH, nombre, apellidos, nombre_completo, is_activo_doraemon) VALUES (1000, '1000', 'Mikel', 'Subcontrata', 'SUBCONTRATA, MIKEL', 1), (1001, '1001', 'Irati', 'Certifica', 'CERTIFICA, IRATI', 1);
-DELETE cct, hcc, hc FROM historico_contratos AS hc LEFT JOIN contratos_centros_trabajo AS cct ON cct.id_historico_contrato = hc.id_historico_contrato LEFT JOIN historico_contratos_condiciones AS hcc ON hcc.id_historico_contrato = hc.id_historico_contrato WHERE hc.cod_empleado = 1000 AND hc.id_historico_contrato <> 1000;
+DELETE cct, hcc, hc FROM historico_contratos AS hc LEFT JOIN contratos_centros_trabajo AS cct ON cct.id_historico_contrato = hc.id_historico_contrato LEFT JOIN historico_contratos_condiciones AS hcc ON hcc.id_historico_contrato = hc.id_historico_contrato WHERE hc.cod_empleado IN (1000, 1001) AND hc.id_historico_contrato NOT IN (1000, 1001);
 REPLACE INTO historico_contratos (id_historico_contrato, cod_empleado, id_centro_cotizacion, id_contrato, f_alta, f_baja, porcentaje_jornada, d_i) VALUES (1000, 1000, 1, '100', '2023-01-01', NULL, 100, 'I'), (1001, 1001, 1001, '100', '2024-01-01', '2024-12-31', 100, 'I');
 REPLACE INTO contratos_centros_trabajo (id_contrato_centro_trabajo, id_historico_contrato, id_centro_trabajo, f_inicio, f_fin) VALUES (1000, 1000, 1, '2023-01-01', NULL);
 REPLACE INTO historico_contratos_condiciones (id_condicion, id_historico_contrato, num_condicion, f_ini_condicion, f_fin_condicion, d_i, coste_hn, coste_hen, coste_hef) VALUES (1000, 1000, 1, '2023-01-01', NULL, 'I', 20.00, 25.00, 30.00);
@@ -184,6 +184,22 @@ DELETE FROM historico_documentacion_etts WHERE tipo_fichero = 1000;")
         Dim nuevo As DataRow = Datos.Tabla("SELECT h.id_centro_cotizacion, h.f_alta, h.f_baja, h.porcentaje_jornada, c.coste_hn, t.f_inicio FROM historico_contratos AS h JOIN historico_contratos_condiciones AS c USING (id_historico_contrato) JOIN contratos_centros_trabajo AS t USING (id_historico_contrato) WHERE h.cod_empleado = 1000 AND h.id_historico_contrato <> 1000").Rows.Cast(Of DataRow).Single()
         Assert.Equal({1000, #2024-03-01#, DBNull.Value, 100D, 14.5D, #2024-03-01#}, nuevo.ItemArray)
         Assert.Empty(Ui.Mensajes)
+    End Sub
+
+    <Fact>
+    Public Sub Nuevo_contrato_que_abarca_otro_no_se_crea()
+        ' Employee 1001's contract runs from 2024-01-01 to 2024-12-31; the new one starts before it and ends after it.
+        Abrir(Sub(f)
+                  f.Etts.Text = "ett mil"
+                  f.Empleado.Text = "(1001)"
+                  f.f_alta.Value = #2023-06-01#
+                  f.CheckBox6.Checked = False
+                  f.f_baja.Value = #2025-06-30#
+                  f.Coste_hora_empleado.Text = "14.5"
+                  f.bt_nuevo_contrato.PerformClick()
+              End Sub)
+        Assert.Equal({"Las fechas introducidas coinciden con otro contrato"}, Ui.Mensajes)
+        Assert.Equal(1L, CLng(Datos.Valor("SELECT COUNT(*) FROM historico_contratos WHERE cod_empleado = 1001")))
     End Sub
 
     <Fact>
