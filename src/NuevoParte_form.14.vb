@@ -287,7 +287,7 @@ Partial Public Class NuevoParte_form
     '###### END Worker Tipos de Horas ######
     '################################################################################################################
 
-    Private Sub campo_MouseClick(sender As Object, e As MouseEventArgs) Handles dia.MouseUp, ano.MouseUp, mes.MouseUp, notas.MouseUp, h_huelga.MouseUp, h_sanciones.MouseUp, h_noct.MouseUp, h_festivos.MouseUp, h_normales.MouseUp, h_extras.MouseUp, h_extras_nocturnas.MouseUp, h_extras_mantenimiento.MouseUp, h_extra_fest_mant.MouseUp, h_extra_noct_mant.MouseUp, h_vacaciones.MouseUp, h_incapac.MouseUp, h_permNoRet.MouseUp, h_permRet.MouseUp, h_sindicales.MouseUp, h_faltaInjust.MouseUp, h_altaPrev.MouseUp, h_medico.MouseUp, h_compensado.MouseUp
+    Private Sub campo_MouseUp(sender As Object, e As MouseEventArgs) Handles dia.MouseUp, ano.MouseUp, mes.MouseUp, notas.MouseUp, h_huelga.MouseUp, h_sanciones.MouseUp, h_noct.MouseUp, h_festivos.MouseUp, h_normales.MouseUp, h_extras.MouseUp, h_extras_nocturnas.MouseUp, h_extras_mantenimiento.MouseUp, h_extra_fest_mant.MouseUp, h_extra_noct_mant.MouseUp, h_vacaciones.MouseUp, h_incapac.MouseUp, h_permNoRet.MouseUp, h_permRet.MouseUp, h_sindicales.MouseUp, h_faltaInjust.MouseUp, h_altaPrev.MouseUp, h_medico.MouseUp, h_compensado.MouseUp
         ' sender is late bound, so every control in this list must expose a ReadOnly property.
         ' MouseUp: under Mono a click on a NumericUpDown's text raises no MouseClick on it.
         sender.ReadOnly = False

@@ -142,7 +142,7 @@ WHERE hc.id_centro_cotizacion = '" & ett & "' AND id_puesto = '" & MySqlHelper.E
         End If
     End Sub
 
-    Private Sub TabPage_certificar_Click(sender As Object, e As EventArgs) Handles TabPage_certificar.Enter
+    Private Sub TabPage_certificar_Enter(sender As Object, e As EventArgs) Handles TabPage_certificar.Enter
         Dim ff As New Subcontratas(_id_empresa, _auth_id)
 
         ' Enter fires on every visit to the tab, but the controls are built only the first time,
