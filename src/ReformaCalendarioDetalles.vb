@@ -633,11 +633,11 @@ Public Class ReformaCalendarioDetalles
         Dim strDias As String = getDiasCheck()
         Dim conexion As BBDD = New BBDD
         Dim consulta As String = ""
-        Dim velidacion As Integer = 0
+        Dim validacion As Integer = 0
 
-        velidacion = comprobarPeriodos()
+        validacion = comprobarPeriodos()
 
-        If velidacion = 1 Then
+        If validacion = 1 Then
 
             Try
 
@@ -696,15 +696,15 @@ Public Class ReformaCalendarioDetalles
 
         Else
 
-            If velidacion = 2 Then
+            If validacion = 2 Then
                 MsgBox("No se pueden definir horas Convencionales para el tipo de día seleccionado.", MsgBoxStyle.Critical)
-            ElseIf velidacion = 3 Then
+            ElseIf validacion = 3 Then
                 MsgBox("Fecha inicio no puede ser mayor que la fecha fin.", MsgBoxStyle.Critical)
-            ElseIf velidacion = 4 Then
+            ElseIf validacion = 4 Then
                 MsgBox("El valor máximo de horas no puede ser 0.", MsgBoxStyle.Critical)
-            ElseIf velidacion = 5 Then
+            ElseIf validacion = 5 Then
                 MsgBox("No has elegido ningún día de la semana.", MsgBoxStyle.Critical)
-            ElseIf velidacion = 6 Then
+            ElseIf validacion = 6 Then
                 MsgBox("El intervalo que intentas insertar se solapa con la fila marcada.", MsgBoxStyle.Critical)
             End If
 

@@ -282,8 +282,8 @@ WHERE
     Private Function CreateMD5Sum(ByVal texto As String) As String
         Using md5Hasher As MD5 = MD5.Create()
             Using stream As FileStream = File.OpenRead(texto)
-                Dim bashValue As Byte() = md5Hasher.ComputeHash(stream)
-                Return BitConverter.ToString(bashValue).Replace("-", String.Empty)
+                Dim hashValue As Byte() = md5Hasher.ComputeHash(stream)
+                Return BitConverter.ToString(hashValue).Replace("-", String.Empty)
             End Using
         End Using
     End Function

@@ -133,10 +133,10 @@ WHERE hc.id_centro_cotizacion = '" & ett & "' AND id_puesto = '" & MySqlHelper.E
             sqlConector.manipuladorDatos(query)
             sqlConector.cerrarConexion()
 
-            Dim beso = New BindingSource
-            beso.DataSource = todosPedidosAbiertos
+            Dim bs = New BindingSource
+            bs.DataSource = todosPedidosAbiertos
 
-            dtg_pedidos_cybenor.DataSource = beso
+            dtg_pedidos_cybenor.DataSource = bs
 
 
         End If
@@ -190,9 +190,9 @@ WHERE hc.id_centro_cotizacion = '" & ett & "' AND id_puesto = '" & MySqlHelper.E
             ' Boxes from an earlier filter are removed first, so a new period replaces them
             ' instead of stacking.
             If ctrl.Name = "gb_ett" Or ctrl.Name = "gb_asuntos" Or ctrl.Name = "gb_empleados" Or ctrl.Name = "gb_resumen" Or ctrl.Name = "gb_totales" Then
-                Dim centoslq As New GroupBox
-                centoslq = CType(ctrl, GroupBox)
-                tlp_certificar.Controls.Remove(centoslq)
+                Dim grupo As New GroupBox
+                grupo = CType(ctrl, GroupBox)
+                tlp_certificar.Controls.Remove(grupo)
             End If
         Next
 
@@ -282,9 +282,9 @@ WHERE hc.id_centro_cotizacion = '" & ett & "' AND id_puesto = '" & MySqlHelper.E
             ' Only the lower-level boxes are cleared. gb_ett and gb_asuntos stay in place, so
             ' their buttons survive the click.
             If ctrl.Name = "gb_empleados" Or ctrl.Name = "gb_resumen" Or ctrl.Name = "gb_totales" Then
-                Dim centoslq As New GroupBox
-                centoslq = CType(ctrl, GroupBox)
-                tlp_certificar.Controls.Remove(centoslq)
+                Dim grupo As New GroupBox
+                grupo = CType(ctrl, GroupBox)
+                tlp_certificar.Controls.Remove(grupo)
             End If
         Next
 

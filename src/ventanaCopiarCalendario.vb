@@ -78,9 +78,9 @@ Public Class ventanaCopiarcalendario
             rs = bd.consulta(sql)
             If Not bd2.isOpen() Then bd2.abrirConexion()
             While rs.Read
-                Dim infin As String = "null"
+                Dim f_fin As String = "null"
                 If Not IsDBNull(rs("f_fin")) Then
-                    infin = "'" & Split(rs("f_fin"), "/")(2) & "-" & Split(rs("f_fin"), "/")(1) & "-" & Split(rs("f_fin"), "/")(0) & "'"
+                    f_fin = "'" & Split(rs("f_fin"), "/")(2) & "-" & Split(rs("f_fin"), "/")(1) & "-" & Split(rs("f_fin"), "/")(0) & "'"
                 End If
                 Dim f_ini As String = "null"
                 If Not IsDBNull(rs("f_ini")) Then
@@ -95,28 +95,28 @@ Public Class ventanaCopiarcalendario
 		                    h.*
                     FROM horas_convenio AS h 
                     WHERE h.id_centro_trabajo = " & toC & " AND " & f_ini & " >= h.f_ini AND " & f_ini & " <= h.f_fin AND h.id_tipo_dia = " & rs("id_tipo_dia") & " AND h.tipo_agrupacion = '" & tipoAgrupacion & "'"
-                Dim oooa As MySqlDataReader = bd3.consulta(sql)
+                Dim solapados As MySqlDataReader = bd3.consulta(sql)
 
-                Dim pek As Boolean = False
-                While oooa.Read
-                    pek = True
+                Dim haySolape As Boolean = False
+                While solapados.Read
+                    haySolape = True
                 End While
 
-                If pek Then
+                If haySolape Then
                     f_ini = "'" & _anyo_sel & "-01-01'"
                 End If
 
-                oooa.Close()
+                solapados.Close()
                 bd3.cerrarConexion()
 
-                sqli = "INSERT INTO horas_convenio (id_centro_trabajo, id_tipo_dia, tipo_agrupacion, hora_min, hora_max, f_ini, f_fin, cod_empleado_creacion, fh_creacion) VALUES(" & toC & "," & rs("id_tipo_dia") & ",'" & tipoAgrupacion & "'," & Replace(rs("hora_min"), ",", ".") & "," & Replace(rs("hora_max"), ",", ".") & "," & f_ini & "," & infin & "," & _auth_id & ",NOW())"
+                sqli = "INSERT INTO horas_convenio (id_centro_trabajo, id_tipo_dia, tipo_agrupacion, hora_min, hora_max, f_ini, f_fin, cod_empleado_creacion, fh_creacion) VALUES(" & toC & "," & rs("id_tipo_dia") & ",'" & tipoAgrupacion & "'," & Replace(rs("hora_min"), ",", ".") & "," & Replace(rs("hora_max"), ",", ".") & "," & f_ini & "," & f_fin & "," & _auth_id & ",NOW())"
 
                 bd2.manipuladorDatos(sqli)
 
                 Dim ultimoID As Integer = CInt(bd2.ultimo_id("horas_convenio"))
                 If Not IsDBNull(rs("dias")) Then
-                    For Each ziquitaya As String In Split(rs("dias"), ",")
-                        sqli = "INSERT INTO horas_convenio_dias (id_hora_conv, id_dia_semana) VALUES(" & ultimoID & "," & ziquitaya & ")"
+                    For Each id_dia_semana As String In Split(rs("dias"), ",")
+                        sqli = "INSERT INTO horas_convenio_dias (id_hora_conv, id_dia_semana) VALUES(" & ultimoID & "," & id_dia_semana & ")"
                         bd2.manipuladorDatos(sqli)
                     Next
                 End If
@@ -166,8 +166,8 @@ Public Class ventanaCopiarcalendario
             Dim lista As ArrayList = New ArrayList()
 
             While rs.Read
-                Dim zz As String = "(" & rs("id_centro_trabajo") & ") - " & rs("centro_trabajo")
-                lista.Add(zz)
+                Dim centro As String = "(" & rs("id_centro_trabajo") & ") - " & rs("centro_trabajo")
+                lista.Add(centro)
             End While
 
             centros_list.Items.Clear()
