@@ -269,8 +269,8 @@ WHERE hc.id_contrato_ett = " & condiciones_generales_id & " AND hc.F_fin IS NULL
         ' The start date is sent as yyyy-MM-dd text, the form MySQL reads as a DATE.
         Dim fecha_inicio As String = dtp_inicio_condiciones_ett.Value.ToString("yyyy-MM-dd")
 
-        Dim h_inc_Noct As Decimal = If(tb_hora_hasta14.Text.Length = 0, 0D, Decimal.Parse(tb_hora_hasta14.Text))
-        Dim h_inc_fest As Decimal = If(tb_hora_mas14.Text.Length = 0, 0D, Decimal.Parse(tb_hora_mas14.Text))
+        Dim hasta14 As Decimal = If(tb_hora_hasta14.Text.Length = 0, 0D, Decimal.Parse(tb_hora_hasta14.Text))
+        Dim mas14 As Decimal = If(tb_hora_mas14.Text.Length = 0, 0D, Decimal.Parse(tb_hora_mas14.Text))
 
         Dim Porc_desp As Decimal = If(tb_porc_desplazamiento.Text.Length = 0, 0D, Decimal.Parse(tb_porc_desplazamiento.Text))
         Dim Porc_dieta As Decimal = If(tb_porc_dieta.Text.Length = 0, 0D, Decimal.Parse(tb_porc_dieta.Text))
@@ -300,17 +300,17 @@ WHERE hc.id_centro_cotizacion = @centro AND hc.F_fin IS NULL"
 
         'insertamos los nuevo contratos
         sql = "INSERT INTO etts_historico_condiciones_ett_comision_ett (id_centro_cotizacion, Coste_Hora_Facturada_hasta14, Coste_Hora_Facturada_mas14, Porc_Ett_Desplazamiento, Porc_Ett_Dieta, Porc_Ett_Incidencia, 
-                            F_inicio, cod_empl_creacion, Fh_creacion) VALUES (@centro, @h_inc_noct, @h_inc_fest, @porc_desp, 
+                            F_inicio, cod_empl_creacion, Fh_creacion) VALUES (@centro, @hasta14, @mas14, @porc_desp, 
                             @porc_dieta, @porc_incid, @fecha_inicio, @usuario, Now())"
 
-        ' Parameters follow the INSERT column order: @h_inc_noct (tb_hora_hasta14) fills
-        ' Coste_Hora_Facturada_hasta14 and @h_inc_fest (tb_hora_mas14) fills
+        ' Parameters follow the INSERT column order: @hasta14 (tb_hora_hasta14) fills
+        ' Coste_Hora_Facturada_hasta14 and @mas14 (tb_hora_mas14) fills
         ' Coste_Hora_Facturada_mas14, the boxes recuperar_datos_comision_ett fills back. F_fin is
         ' left out so the new row starts open.
         Dim insercion As New MySqlCommand(sql, bd.conexion)
         insercion.Parameters.AddWithValue("@centro", centro_cotizacion_id)
-        insercion.Parameters.AddWithValue("@h_inc_noct", h_inc_Noct)
-        insercion.Parameters.AddWithValue("@h_inc_fest", h_inc_fest)
+        insercion.Parameters.AddWithValue("@hasta14", hasta14)
+        insercion.Parameters.AddWithValue("@mas14", mas14)
         insercion.Parameters.AddWithValue("@porc_desp", Porc_desp)
         insercion.Parameters.AddWithValue("@porc_dieta", Porc_dieta)
         insercion.Parameters.AddWithValue("@porc_incid", Porc_incid)
@@ -339,8 +339,8 @@ WHERE hc.id_centro_cotizacion = @centro AND hc.F_fin IS NULL"
         Dim fecha_inicio As String = dtp_inicio_condiciones_ett.Value.ToString("yyyy-MM-dd")
 
         Dim h_normal As Decimal = If(tb_coste_h_normal.Text.Length = 0, 0D, Decimal.Parse(tb_coste_h_normal.Text))
-        Dim hasta14 As Decimal = If(tb_incr_Nocturna.Text.Length = 0, 0D, Decimal.Parse(tb_incr_Nocturna.Text))
-        Dim mas14 As Decimal = If(tb_incr_Festivo.Text.Length = 0, 0D, Decimal.Parse(tb_incr_Festivo.Text))
+        Dim h_inc_Noct As Decimal = If(tb_incr_Nocturna.Text.Length = 0, 0D, Decimal.Parse(tb_incr_Nocturna.Text))
+        Dim h_inc_fest As Decimal = If(tb_incr_Festivo.Text.Length = 0, 0D, Decimal.Parse(tb_incr_Festivo.Text))
 
         Dim bd As New BBDD
         If bd.isOpen = False Then bd.abrirConexion()
@@ -367,16 +367,16 @@ WHERE hc.id_centro_cotizacion = @centro AND hc.id_puesto = @puesto AND hc.F_fin 
 
         'insertamos los nuevo contratos
         sql = "INSERT INTO etts_historico_condiciones_ett_por_categoria (id_centro_cotizacion, id_puesto, Precio_H_Normal, Porc_H_Nocturna, Porc_H_Festiva, 
-                            F_inicio, cod_empl_creacion, Fh_creacion) VALUES (@centro, @puesto, @h_normal, @hasta14, @mas14, @fecha_inicio, @usuario, Now())"
+                            F_inicio, cod_empl_creacion, Fh_creacion) VALUES (@centro, @puesto, @h_normal, @h_inc_noct, @h_inc_fest, @fecha_inicio, @usuario, Now())"
 
-        ' @hasta14 (tb_incr_Nocturna) fills Porc_H_Nocturna and @mas14 (tb_incr_Festivo) fills
+        ' @h_inc_noct (tb_incr_Nocturna) fills Porc_H_Nocturna and @h_inc_fest (tb_incr_Festivo) fills
         ' Porc_H_Festiva, following the column order of the INSERT.
         Dim insercion As New MySqlCommand(sql, bd.conexion)
         insercion.Parameters.AddWithValue("@centro", centro_cotizacion_id)
         insercion.Parameters.AddWithValue("@puesto", cat_id)
         insercion.Parameters.AddWithValue("@h_normal", h_normal)
-        insercion.Parameters.AddWithValue("@hasta14", hasta14)
-        insercion.Parameters.AddWithValue("@mas14", mas14)
+        insercion.Parameters.AddWithValue("@h_inc_noct", h_inc_Noct)
+        insercion.Parameters.AddWithValue("@h_inc_fest", h_inc_fest)
         insercion.Parameters.AddWithValue("@fecha_inicio", fecha_inicio)
         insercion.Parameters.AddWithValue("@usuario", _auth_id)
         insercion.ExecuteNonQuery()
