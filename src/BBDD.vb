@@ -22,7 +22,7 @@ Public Class BBDD
         conexion = New MySqlConnection
         ' Entorno_form.entorno picks the database, and ultimo_id looks up the schema it names;
         ' 0 gives db_prod ("intranet"), any other value gives db_dev ("Preproduccion").
-        If Entorno_form.entorno = 0 Then
+        If Entorno_form.entorno = Entorno_form.E_Entorno.Produccion Then
             conexion.ConnectionString = db_prod
         Else
             conexion.ConnectionString = db_dev

@@ -4,7 +4,7 @@ Public Class Entorno_form
     ''' <summary>
     ''' Shared, so the choice outlives the dialog: 0 is production, 1 is pre-production.
     ''' </summary>
-    Public Shared entorno As Integer = 0
+    Public Shared entorno As Integer = E_Entorno.Produccion
     Public Enum E_Entorno
         Produccion = 0
         Desarrollo = 1
@@ -14,7 +14,7 @@ Public Class Entorno_form
         Tools.CenterForm(Me, Me.ParentForm)
 
         ' Any value other than 1 shows production.
-        If entorno = 1 Then
+        If entorno = E_Entorno.Desarrollo Then
             RadioButton2.Checked = True
         Else
             RadioButton1.Checked = True
@@ -30,9 +30,9 @@ Public Class Entorno_form
     ''' </summary>
     Private Sub RadioButton2_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton2.CheckedChanged
         If RadioButton2.Checked = True Then
-            entorno = 1
+            entorno = E_Entorno.Desarrollo
         Else
-            entorno = 0
+            entorno = E_Entorno.Produccion
         End If
 
     End Sub

@@ -239,7 +239,7 @@ Partial Public Class NuevoParte_form
 						' 0 selects db_prod, and any other value selects db_dev.
 						Dim entorno As Integer = Entorno_form.entorno
 						Dim conn As String
-						If entorno = 0 Then
+						If entorno = Entorno_form.E_Entorno.Produccion Then
 							conn = New BBDD().db_prod
 						Else
 							conn = New BBDD().db_dev

@@ -222,7 +222,7 @@ Public Class Tools
 
         If hayInternet() Then
             Dim dbConn As New MySqlConnection
-            If Entorno_form.entorno = 0 Then
+            If Entorno_form.entorno = Entorno_form.E_Entorno.Produccion Then
                 dbConn.ConnectionString = My.Settings.db_prod
             Else
                 dbConn.ConnectionString = My.Settings.db_dev

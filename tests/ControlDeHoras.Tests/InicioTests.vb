@@ -8,7 +8,7 @@ Public Class InicioTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Entorno_form.entorno = 0
+        Entorno_form.entorno = Entorno_form.E_Entorno.Produccion
         Ui.CerrarTodo()
     End Sub
 
