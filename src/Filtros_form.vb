@@ -1437,9 +1437,8 @@ Public Class Filtros_form
     End Sub
 
     Private Sub Filtros_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
-        ' Character 13 is Enter. With KeyPreview on, marking it handled keeps it from reaching the
-        ' focused control.
-        If Asc(e.KeyChar) = 13 Then
+        ' With KeyPreview on, marking Enter handled keeps it from reaching the focused control.
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
         End If
     End Sub

@@ -301,11 +301,10 @@ Public Class HistoricoBorrados_form
     End Sub
 
     ''' <summary>
-    ''' Character 13 is Enter. Marking it handled stops the key from being processed further on this
-    ''' form.
+    ''' Marking Enter handled stops the key from being processed further on this form.
     ''' </summary>
     Private Sub HistoricoBorrados_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
-        If (Asc(e.KeyChar) = 13) Then
+        If (Asc(e.KeyChar) = Keys.Enter) Then
             e.Handled = True
         End If
     End Sub

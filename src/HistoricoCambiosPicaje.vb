@@ -238,9 +238,8 @@ Public Class HistoricoCambiosPicaje
     End Sub
 
     Private Sub HistoricoCambiosPicaje_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress
-        ' Character 13 is the Enter key. Marking it handled stops any further processing of that
-        ' keystroke.
-        If (Asc(e.KeyChar) = 13) Then
+        ' Marking Enter handled stops any further processing of that keystroke.
+        If (Asc(e.KeyChar) = Keys.Enter) Then
             e.Handled = True
         End If
     End Sub

@@ -330,15 +330,13 @@ Public Class Inicio_form
 
     Private Sub salir_Click(sender As Object, e As EventArgs) Handles salir.Click
         Dim resp = MsgBox("Salir ordenadamente, ¿Desea desconectarse del sistema?", MsgBoxStyle.YesNo, "Desconectado")
-        ' 6 is MsgBoxResult.Yes.
-        If resp = 6 Then
+        If resp = MsgBoxResult.Yes Then
             Dim tool As New Tools()
             ' A count above zero means queued queries have not yet been written.
             If tool.getElementosArrayErrores > 0 Then
                 resp = MsgBox("Hay consultar pendientes por insertar en el sistema, ¿Esperar a que se terminen de insertar?", MsgBoxStyle.YesNo, "Desconectado")
-                ' 7 is MsgBoxResult.No. Answering Yes here returns without exiting, so the session
-                ' stays open.
-                If resp = 7 Then
+                ' Answering Yes here returns without exiting, so the session stays open.
+                If resp = MsgBoxResult.No Then
                     tool.log(_auth_id, "", "Info", "El usuario ha cerrado sesión", "", False)
                     Application.ExitThread()
                 End If

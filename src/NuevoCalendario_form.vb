@@ -511,7 +511,7 @@ Public Class NuevoCalendario_form
 
     Private Sub dpt_KeyPress(sender As Object, e As KeyPressEventArgs)
 
-        If Convert.ToInt32(e.KeyChar) = 27 Or Convert.ToInt32(e.KeyChar) = 8 Then
+        If Convert.ToInt32(e.KeyChar) = Keys.Escape Or Convert.ToInt32(e.KeyChar) = Keys.Back Then
             dpt.Hide()
             grid_horas_convenio.CurrentCell.Value = ""
         End If

@@ -149,7 +149,7 @@ Partial Public Class NuevoParte_form
         End If
     End Sub
     Private Sub lista_centros_KeyUp(sender As Object, e As KeyEventArgs) Handles lista_centros.KeyUp
-        If e.KeyCode = 13 Then      'sólo si pulsamos ENTER sobre un elemento del listbox, avanzamos
+        If e.KeyCode = Keys.Enter Then      'sólo si pulsamos ENTER sobre un elemento del listbox, avanzamos
             ' Pressing Enter with nothing selected takes the first item.
             If lista_centros.SelectedItem = Nothing Then lista_centros.SelectedIndex = 0
             Dim inicio As Integer = lista_centros.SelectedItem.ToString.IndexOf(")") + 2

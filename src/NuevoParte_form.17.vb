@@ -205,7 +205,7 @@ Partial Public Class NuevoParte_form
     End Sub
 
     Private Sub NuevoParte_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
         End If
     End Sub

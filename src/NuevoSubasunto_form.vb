@@ -205,7 +205,7 @@ Public Class NuevoSubasunto_form
     Private Sub NuevoSubasunto_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
         ' This drops the Enter character so it does not reach the control, for example as a new
         ' line in the description.
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
         End If
     End Sub

@@ -520,8 +520,7 @@ WHERE hc.id_centro_cotizacion = @centro AND hc.id_puesto = @puesto AND hc.F_fin 
     End Sub
 
     Private Sub Lista_etts_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Lista_etts.KeyUp
-        ' Key code 13 is Enter.
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             ' Pressing Enter with nothing selected takes the first item.
             If Lista_etts.SelectedItem = Nothing Then
                 Lista_etts.SelectedIndex = 0

@@ -120,7 +120,7 @@ Public Class auth_form
 
     Private Sub Aut_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
         ' The Enter character is swallowed here because KeyDown has already started the login.
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
         End If
     End Sub

@@ -297,7 +297,7 @@ Public Class configuracion_form
     End Sub
 
     Private Sub Configuracion_form_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
         End If
     End Sub
