@@ -23,7 +23,7 @@ Partial Public Class GenerarInforme
             Dim xLibro As Excel.Workbook = Nothing
             Dim baseDatos As BBDD = Nothing
             Try
-                CType(loader.loader, ProgressBar).Style = ProgressBarStyle.Blocks
+                loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
                 '1. Creamos el libro de Excel'
@@ -154,11 +154,11 @@ Partial Public Class GenerarInforme
                         Next
                         valorBarra += lim
                         If valorBarra > 100 Then
-                            CType(loader.loader, ProgressBar).Value = 100
+                            loader.loader.Value = 100
                         Else
-                            CType(loader.loader, ProgressBar).Value = Math.Round(valorBarra)
+                            loader.loader.Value = Math.Round(valorBarra)
                         End If
-                        loader.loader.Text = CStr(CType(loader.loader, ProgressBar).Value) + "%"
+                        loader.loader.Text = CStr(loader.loader.Value) + "%"
                         y += 1
                     Next
                     Dim n As String = String.Empty

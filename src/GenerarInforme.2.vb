@@ -22,7 +22,7 @@ Partial Public Class GenerarInforme
             Dim objExcel As Excel.Application = Nothing
             Dim libro As Excel.Workbook = Nothing
             Try
-                DirectCast(loader.loader, ProgressBar).Style = ProgressBarStyle.Blocks
+                loader.loader.Style = ProgressBarStyle.Blocks
                 loader.loader.Text = "Preparando..."
                 loader.Show()
                 Dim _where_pais As String = ""
@@ -34,8 +34,8 @@ Partial Public Class GenerarInforme
                 bd = New BBDD()
                 ' Both dates are spliced into quoted SQL literals many times below, so they are
                 ' escaped once here and their line breaks turned into spaces.
-                Dim _f_inicio As String = MySqlHelper.EscapeString(CStr(Me.fecha_inicio)).Replace(vbCr, " ").Replace(vbLf, " ")
-                Dim _f_fin As String = MySqlHelper.EscapeString(CStr(Me.fecha_fin)).Replace(vbCr, " ").Replace(vbLf, " ")
+                Dim _f_inicio As String = MySqlHelper.EscapeString(Me.fecha_inicio).Replace(vbCr, " ").Replace(vbLf, " ")
+                Dim _f_fin As String = MySqlHelper.EscapeString(Me.fecha_fin).Replace(vbCr, " ").Replace(vbLf, " ")
 
                 ' The connection is opened only when it is not already open. The temporary tables
                 ' below live on this connection, so every query in the method must run on bd.
@@ -587,11 +587,11 @@ ORDER BY " & _order_by.Replace("w.", "z.") & ";"
 
                             advance = advance + _increm_loader
                             If advance > 100 Then
-                                DirectCast(loader.loader, ProgressBar).Value = 100
+                                loader.loader.Value = 100
                             Else
-                                DirectCast(loader.loader, ProgressBar).Value = advance
+                                loader.loader.Value = advance
                             End If
-                            loader.loader.Text = DirectCast(loader.loader, ProgressBar).Value & "%"
+                            loader.loader.Text = loader.loader.Value & "%"
                             veces = veces + 1
 
                         Next

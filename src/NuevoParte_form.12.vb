@@ -130,19 +130,19 @@ Partial Public Class NuevoParte_form
 
                 If ids.Length = 1 Then
                     For Each hora As DictionaryEntry In horas
-                        If horas_old_aux.ContainsKey(CType(hora.Key, Object)) = False Then
+                        If horas_old_aux.ContainsKey(hora.Key) = False Then
                             If Double.Parse(IIf(hora.Value("valor") = "", 0, hora.Value("valor"))) <> 0 Then
                                 B.manipuladorDatos("UPDATE historico_picajes Set id_empleado_mod = " & auth & ", fh_mod = Now() WHERE id_hist_picaje = " & id)
                                 B.manipuladorDatos("INSERT INTO desglose_picaje (id_historico_picaje, id_tipo_hora, horas) VALUES (" & id & ", " & hora.Key & ", '" & MySqlHelper.EscapeString(hora.Value("valor").Replace(",", ".")) & "')")
                                 mod_horas = True
                             End If
                         Else
-                            If hora.Value("valor") <> IIf(horas_old_aux(CType(hora.Key, Object)) = 0, "", CType(horas_old_aux(CType(hora.Key, Object)).ToString(), String)) And Not Double.Parse(IIf(hora.Value("valor") = "", 0, hora.Value("valor"))) = Nothing Then
+                            If hora.Value("valor") <> IIf(horas_old_aux(hora.Key) = 0, "", horas_old_aux(hora.Key).ToString()) And Not Double.Parse(IIf(hora.Value("valor") = "", 0, hora.Value("valor"))) = Nothing Then
                                 B.manipuladorDatos("UPDATE historico_picajes Set id_empleado_mod = " & auth & ", fh_mod = Now() WHERE id_hist_picaje = " & id)
-                                B.manipuladorDatos("UPDATE desglose_picaje Set horas = '" & MySqlHelper.EscapeString(hora.Value("valor").Replace(",", ".")) & "' WHERE id_historico_picaje = " & id & " And id_tipo_hora = " & CType(hora.Key, Object))
+                                B.manipuladorDatos("UPDATE desglose_picaje Set horas = '" & MySqlHelper.EscapeString(hora.Value("valor").Replace(",", ".")) & "' WHERE id_historico_picaje = " & id & " And id_tipo_hora = " & hora.Key)
                                 mod_horas = True
                             ElseIf Double.Parse(IIf(hora.Value("valor") = "", -1, hora.Value("valor"))) = Nothing Then
-                                B.manipuladorDatos("DELETE FROM desglose_picaje WHERE id_historico_picaje = " & id & " AND id_tipo_hora = " & CType(hora.Key, Object))
+                                B.manipuladorDatos("DELETE FROM desglose_picaje WHERE id_historico_picaje = " & id & " AND id_tipo_hora = " & hora.Key)
                             End If
                         End If
                     Next

@@ -234,7 +234,7 @@ WHERE hc.id_centro_cotizacion = '" & ett & "' AND id_puesto = '" & MySqlHelper.E
         For Each btn In buttons
             Dim btn_cc As New Button
             ' Every supplier button rebuilds the employee-level boxes through filtrar_empleados.
-            AddHandler CType(btn, Button).Click, AddressOf filtrar_empleados
+            AddHandler btn.Click, AddressOf filtrar_empleados
         Next
 
         gb_ett.Controls.Add(tlp_ett)
@@ -257,7 +257,7 @@ WHERE hc.id_centro_cotizacion = '" & ett & "' AND id_puesto = '" & MySqlHelper.E
         Dim buttons2 As List(Of Button) = ff.ObtenerControles(Of Button)(tlp_asuntos)
         For Each btn In buttons2
             Dim btn_cc As New Button
-            AddHandler CType(btn, Button).Click, AddressOf filtrar_empleados
+            AddHandler btn.Click, AddressOf filtrar_empleados
         Next
 
         gb_asuntos.Controls.Add(tlp_asuntos)

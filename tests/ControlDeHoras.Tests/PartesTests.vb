@@ -434,7 +434,7 @@ Public Class PartesTests
         Dim np As NuevoParte_form = Partes()
         ' D: picking a day with fewer hours than the minimum.
         Rellenar(np, New Date(2025, 3, 10), "(P601) PARTESTEST UNO, ANE", Nothing, "PT6000-1")
-        Assert.Equal(&HFFFF0000, CObj(np.total_convencionales.ForeColor).ToArgb())
+        Assert.Equal(&HFFFF0000, np.total_convencionales.ForeColor.ToArgb())
         ' C: more normal hours than the maximum; A: normal hours on a Saturday (unlocked to be typed); F: festive hours on a
         ' Saturday where the subasunto already has some; B: closed asunto; J: centre without a timetable.
         For Each caso As Object() In {New Object() {New Date(2025, 3, 4), "(P601) PARTESTEST UNO, ANE", "PT6000-1", "h_normales", 9},
@@ -475,7 +475,7 @@ Public Class PartesTests
         llenar()
         intento(Nothing)
         ' Highlighted (255, 204, 204) and not saved.
-        Assert.Equal({1L, &HFFFFCCCC}, {Picajes(601), CLng(CObj(np.h_normales.BackColor).ToArgb())})
+        Assert.Equal({1L, &HFFFFCCCC}, {Picajes(601), CLng(np.h_normales.BackColor.ToArgb())})
         intento(Nothing)
         Assert.Equal(2L, Picajes(601))
         Nivel(1, "C")
