@@ -445,12 +445,12 @@ Public Class NuevoCalendario_form
             BBDD.cerrarConexion()
         Catch sql_ex As MySqlException
             If ventanaCarga IsNot Nothing Then ventanaCarga.Close()
-            If BBDD.isOpen Then BBDD.cerrarConexion()
+            BBDD.cerrarConexion()
             MsgBox(err.getError(_auth_id, Nothing, "MySqlException", sql_ex.Message, "Guardar Calendario", Nothing, Nothing, sql_ex.Number), MsgBoxStyle.Critical)
         Catch ex As Exception
             BBDD.myTrans.Rollback()
             If ventanaCarga IsNot Nothing Then ventanaCarga.Close()
-            If BBDD.isOpen Then BBDD.cerrarConexion()
+            BBDD.cerrarConexion()
             MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Guardar Calendario", Nothing, Nothing, 0), MsgBoxStyle.Critical)
         End Try
 

@@ -158,7 +158,7 @@ Partial Public Class NuevoParte_form
             If rd IsNot Nothing AndAlso Not rd.IsClosed Then
                 rd.Close()
             End If
-            If bbdd IsNot Nothing AndAlso bbdd.isOpen Then
+            If bbdd IsNot Nothing Then
                 bbdd.cerrarConexion()
             End If
         End Try

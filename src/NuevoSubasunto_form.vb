@@ -169,7 +169,7 @@ Public Class NuevoSubasunto_form
                 If datos_creado IsNot Nothing AndAlso Not datos_creado.IsClosed Then
                     datos_creado.Close()
                 End If
-                If db IsNot Nothing AndAlso db.isOpen() Then
+                If db IsNot Nothing Then
                     db.cerrarConexion()
                 End If
             End Try

@@ -76,7 +76,7 @@ Public Class autenticarLDAP
 			Return False
 		Finally
 			If obtenerIdEmpleado IsNot Nothing AndAlso Not obtenerIdEmpleado.IsClosed Then obtenerIdEmpleado.Close()
-			If BBDD IsNot Nothing AndAlso BBDD.isOpen Then BBDD.cerrarConexion()
+			If BBDD IsNot Nothing Then BBDD.cerrarConexion()
 		End Try
 	End Function
 End Class

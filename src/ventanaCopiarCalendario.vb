@@ -140,9 +140,9 @@ Public Class ventanaCopiarcalendario
         Catch ex As Exception
             MsgBox(err.getError(_auth_id, Nothing, "Exception", ex.Message, "Copiar calendario.", Nothing, Nothing, 0), MsgBoxStyle.Critical)
         Finally
-            If bd.isOpen() Then bd.cerrarConexion()
-            If bd2.isOpen() Then bd2.cerrarConexion()
-            If bd3.isOpen() Then bd3.cerrarConexion()
+            bd.cerrarConexion()
+            bd2.cerrarConexion()
+            bd3.cerrarConexion()
         End Try
     End Sub
     Private Sub getCentros()
