@@ -56,14 +56,16 @@ Public Class ControlErrores
             If (servidor) Then
                 If (tipoExcepcion = "MySqlException") Then
                     If (accion <> Nothing) Then
-                        If (Tools.arrayErrores.ContainsKey(accion)) Then
-                            ' Failed writes are grouped by accion. Each call appends one data
-                            ' entry.
-                            Tools.arrayErrores(accion).Add(data)
-                        Else
-                            Tools.arrayErrores.Add(accion, New ArrayList())
-                            Tools.arrayErrores(accion).Add(data)
-                        End If
+                        SyncLock Tools.arrayErrores
+                            If (Tools.arrayErrores.ContainsKey(accion)) Then
+                                ' Failed writes are grouped by accion. Each call appends one data
+                                ' entry.
+                                Tools.arrayErrores(accion).Add(data)
+                            Else
+                                Tools.arrayErrores.Add(accion, New ArrayList())
+                                Tools.arrayErrores(accion).Add(data)
+                            End If
+                        End SyncLock
                         Tools.totalCola = tool.getTotalCola() + 1
                     End If
                 End If

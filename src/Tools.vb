@@ -30,8 +30,14 @@ Public Class Tools
             If hayInternet() Then
                 Dim arrayTemp As Hashtable = New Hashtable()
 
-                arrayTemp = DirectCast(arrayErrores.Clone(), Hashtable)
-                arrayErrores.Clear()
+                ' The queue is taken only when no earlier pass is replaying it, and under the lock
+                ' that the writers take, so no entry is lost between the copy and the clear.
+                SyncLock arrayErrores
+                    If ocupado = False Then
+                        arrayTemp = DirectCast(arrayErrores.Clone(), Hashtable)
+                        arrayErrores.Clear()
+                    End If
+                End SyncLock
 
                 If arrayTemp.Count > 0 And ocupado = False Then
                     ocupado = True
@@ -83,14 +89,16 @@ Public Class Tools
     End Sub
     Public Function getElementosArrayErrores() As Integer
         Dim elementos As Integer = 0
-        Dim myEnumerator As IDictionaryEnumerator = arrayErrores.GetEnumerator()
-        While myEnumerator.MoveNext()
-            Dim temp As DictionaryEntry = myEnumerator.Current
+        SyncLock arrayErrores
+            Dim myEnumerator As IDictionaryEnumerator = arrayErrores.GetEnumerator()
+            While myEnumerator.MoveNext()
+                Dim temp As DictionaryEntry = myEnumerator.Current
 
-            For Each value In temp.Value
-                elementos += 1
-            Next
-        End While
+                For Each value In temp.Value
+                    elementos += 1
+                Next
+            End While
+        End SyncLock
         Return elementos
     End Function
 
@@ -253,12 +261,14 @@ Public Class Tools
                     command2.Parameters.AddWithValue("@motivo", ex.Message.Replace("'", ""))
                     command2.ExecuteNonQuery()
                 Else
-                    If arrayErrores.ContainsKey("logs") Then
-                        arrayErrores("logs").Add(sql_insert)
-                    Else
-                        arrayErrores.Add("logs", New ArrayList())
-                        arrayErrores("logs").Add(sql_insert)
-                    End If
+                    SyncLock arrayErrores
+                        If arrayErrores.ContainsKey("logs") Then
+                            arrayErrores("logs").Add(sql_insert)
+                        Else
+                            arrayErrores.Add("logs", New ArrayList())
+                            arrayErrores("logs").Add(sql_insert)
+                        End If
+                    End SyncLock
 
                     MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, vbCritical, Nothing)
                 End If
@@ -274,26 +284,30 @@ Public Class Tools
                     command2.Parameters.AddWithValue("@motivo", ex.Message.Replace("'", ""))
                     command2.ExecuteNonQuery()
                 Else
-                    If arrayErrores.ContainsKey("logs") Then
-                        arrayErrores("logs").Add(sql_insert)
-                    Else
-                        arrayErrores.Add("logs", New ArrayList())
-                        arrayErrores("logs").Add(sql_insert)
-                    End If
+                    SyncLock arrayErrores
+                        If arrayErrores.ContainsKey("logs") Then
+                            arrayErrores("logs").Add(sql_insert)
+                        Else
+                            arrayErrores.Add("logs", New ArrayList())
+                            arrayErrores("logs").Add(sql_insert)
+                        End If
+                    End SyncLock
 
                     MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, vbCritical, Nothing)
                 End If
                 dbConn.Close()
             End Try
         Else
-            If arrayErrores.ContainsKey("logs") Then
-                arrayErrores("logs").Add(sql_insert)
-                Exit Sub
-            Else
-                arrayErrores.Add("logs", New ArrayList())
-                arrayErrores("logs").Add(sql_insert)
-                Exit Sub
-            End If
+            SyncLock arrayErrores
+                If arrayErrores.ContainsKey("logs") Then
+                    arrayErrores("logs").Add(sql_insert)
+                    Exit Sub
+                Else
+                    arrayErrores.Add("logs", New ArrayList())
+                    arrayErrores("logs").Add(sql_insert)
+                    Exit Sub
+                End If
+            End SyncLock
         End If
     End Sub
 #End Region
