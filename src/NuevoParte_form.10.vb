@@ -37,6 +37,7 @@ Partial Public Class NuevoParte_form
                     If c_max("id_hist_picaje") & "" <> "" Then
                         If c_max("is_max") = "1" Then
                             si_max = -1
+                            c_max.Close()
                             Exit For
                         End If
                     End If
@@ -176,7 +177,7 @@ Partial Public Class NuevoParte_form
                             ORDER BY h.id_hist_picaje DESC LIMIT 1")
         While fechas.Read()
             If fechas("fecha").ToString.Contains("0000-00-00") Then
-                dateFinal = DateTime.Now.Date.Year & "-" & DateTime.Now.Date.Month & DateTime.Now.Date.Day
+                dateFinal = DateTime.Now.Date.Day & "/" & DateTime.Now.Date.Month & "/" & DateTime.Now.Date.Year
             Else
                 dateFinal = fechas("fecha") & ""
             End If
