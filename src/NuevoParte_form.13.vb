@@ -262,10 +262,12 @@ Partial Public Class NuevoParte_form
                     ' Unchecking raises ItemCheck, which removes this entry from emple_select and
                     ' resets total_empleados.
                     listado_empleados.SetItemCheckState(c, CheckState.Unchecked)
+                    ' The unchecked index leaves CheckedIndices, which Mono's enumerator then refuses.
+                    Exit For
                 End If
             End If
         Next
-        total_empleados.Text = Integer.Parse(total_empleados.Text) - 1
+        total_empleados.Text = Integer.Parse(emple_select.Items.Count)
     End Sub
     'BOTON CANCELAR MULTIPLE
     Private Sub cancel_mult_Click(sender As Object, e As EventArgs) Handles cancelar.Click, cancel_mult.Click
