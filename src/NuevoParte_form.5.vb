@@ -335,159 +335,166 @@ Partial Public Class NuevoParte_form
         RemoveHandler guardar_mult.Click, AddressOf guardar_Click
         guardar.Enabled = False
         guardar_mult.Enabled = False
-        'Comprobamos si se esta insertando multiple.
-        Dim a_empleados As New List(Of String)
-        Dim a_fechas As New List(Of String)
-        ' Batch mode applies when either employees or dates have been picked. A missing list falls
-        ' back to the single employee box or the single date.
-        If emple_select.Items.Count > 0 Or listado_fechas.Items.Count > 0 Then
-            multiple = True
-        Else
-            multiple = False
-        End If
-        If multiple = True Then
-            festivo.Text = ""
-            If emple_select.Items.Count = 0 Then
-                'Metemos en un array con los empleados a modificar.
-                a_empleados.Add(empleados.Text)
+        Try
+            'Comprobamos si se esta insertando multiple.
+            Dim a_empleados As New List(Of String)
+            Dim a_fechas As New List(Of String)
+            ' Batch mode applies when either employees or dates have been picked. A missing list falls
+            ' back to the single employee box or the single date.
+            If emple_select.Items.Count > 0 Or listado_fechas.Items.Count > 0 Then
+                multiple = True
             Else
-                For Each item As String In emple_select.Items
-                    a_empleados.Add(item)
-                Next
+                multiple = False
             End If
+            If multiple = True Then
+                festivo.Text = ""
+                If emple_select.Items.Count = 0 Then
+                    'Metemos en un array con los empleados a modificar.
+                    a_empleados.Add(empleados.Text)
+                Else
+                    For Each item As String In emple_select.Items
+                        a_empleados.Add(item)
+                    Next
+                End If
 
-            If listado_fechas.Items.Count = 0 Then
-                ' Parts are joined unpadded, so month 3, day 5 gives "...-3-5".
-                Dim fecha_punt As String = ano.Text & "-" & mes.Text & "-" & dia.Text
-                a_fechas.Add(fecha_punt)
-            Else
-                For Each item As String In listado_fechas.Items
-                    ' List items are day/month/year and must have three slash-separated parts.
-                    ' "05/03/Y" becomes "Y-03-05".
-                    Dim fecha_barra() As String = item.Split("/")
-                    Dim fecha_punt As String = fecha_barra(2) & "-" & fecha_barra(1) & "-" & fecha_barra(0)
+                If listado_fechas.Items.Count = 0 Then
+                    ' Parts are joined unpadded, so month 3, day 5 gives "...-3-5".
+                    Dim fecha_punt As String = ano.Text & "-" & mes.Text & "-" & dia.Text
                     a_fechas.Add(fecha_punt)
-                Next
+                Else
+                    For Each item As String In listado_fechas.Items
+                        ' List items are day/month/year and must have three slash-separated parts.
+                        ' "05/03/Y" becomes "Y-03-05".
+                        Dim fecha_barra() As String = item.Split("/")
+                        Dim fecha_punt As String = fecha_barra(2) & "-" & fecha_barra(1) & "-" & fecha_barra(0)
+                        a_fechas.Add(fecha_punt)
+                    Next
+                End If
+
+
+            Else
+                Dim fecha As String = ano.Text & "-" & mes.Text & "-" & dia.Text
+                a_fechas.Add(fecha)
+                a_empleados.Add(empleados.Text)
             End If
 
+            ' The review checkbox is sent as 0 or 1.
+            Dim pend_rev As Integer = 0
+            If pendiente_rev.Checked = True Then
+                pend_rev = 1
+            End If
 
-        Else
-            Dim fecha As String = ano.Text & "-" & mes.Text & "-" & dia.Text
-            a_fechas.Add(fecha)
-            a_empleados.Add(empleados.Text)
-        End If
+            ' _idsModificar must be set, even as an empty list, before saving. A non-empty list
+            ' switches to editing those entries instead of inserting.
+            If _idsModificar.Count > 0 Then
+                Dim horas As New Hashtable
+                For Each Dato As DictionaryEntry In camposHoras
+                    Dim NodoTmp As DictionaryEntry = Dato
+                    Dim Temp As New Hashtable
+                    ' In edit mode every non-blank field is sent, zeros included, so an existing value
+                    ' can be set to 0.
+                    If NodoTmp.Value("campo").Text <> "" Then
+                        ' Double.Parse uses the current culture and throws FormatException on
+                        ' non-numeric text. Commas are then swapped for dots, so "1,5" under a
+                        ' comma-decimal culture is sent as "1.5".
+                        Temp.Add("valor", Double.Parse(IIf(NodoTmp.Value("campo").Text = "", 0, NodoTmp.Value("campo").Text)).ToString.Replace(",", "."))
+                        Temp.Add("grupo", NodoTmp.Value("id_grupo"))
+                        horas.Add(NodoTmp.Key, Temp)
+                    End If
+                Next
+                Try
+                    modificarPicaje(_idsModificar,
+                                                horas,
+                                                dia.Text,
+                                                mes.Text,
+                                                ano.Text,
+                                                empleados.Text,
+                                                asunto.Text,
+                                                subasunto.Text,
+                                                AsuntoSel,
+                                                notas.Text,
+                                                pend_rev,
+                                                empleados_ids,
+                                                asuntos_ids, _auth_id, Nothing, responsableSelect, cod_parteSelect)
+                Catch ex As MySqlException
+                    ' Packed in the same order as the modificarPicaje arguments, without the Nothing
+                    ' after _auth_id. Keep both lists in step if the call changes.
+                    Dim _parameters As New ArrayList
 
-        ' The review checkbox is sent as 0 or 1.
-        Dim pend_rev As Integer = 0
-        If pendiente_rev.Checked = True Then
-            pend_rev = 1
-        End If
+                    _parameters.Add(_idsModificar)
+                    _parameters.Add(horas)
+                    _parameters.Add(dia.Text)
+                    _parameters.Add(mes.Text)
+                    _parameters.Add(ano.Text)
+                    _parameters.Add(empleados.Text)
+                    _parameters.Add(asunto.Text)
+                    _parameters.Add(subasunto.Text)
+                    _parameters.Add(AsuntoSel)
+                    _parameters.Add(notas.Text)
+                    _parameters.Add(pend_rev)
+                    _parameters.Add(empleados_ids)
+                    _parameters.Add(asuntos_ids)
+                    _parameters.Add(_auth_id)
+                    _parameters.Add(responsableSelect)
+                    _parameters.Add(cod_parteSelect)
 
-        ' _idsModificar must be set, even as an empty list, before saving. A non-empty list
-        ' switches to editing those entries instead of inserting.
-        If _idsModificar.Count > 0 Then
-            Dim horas As New Hashtable
-            For Each Dato As DictionaryEntry In camposHoras
-                Dim NodoTmp As DictionaryEntry = Dato
-                Dim Temp As New Hashtable
-                ' In edit mode every non-blank field is sent, zeros included, so an existing value
-                ' can be set to 0.
-                If NodoTmp.Value("campo").Text <> "" Then
-                    ' Double.Parse uses the current culture and throws FormatException on
-                    ' non-numeric text. Commas are then swapped for dots, so "1,5" under a
-                    ' comma-decimal culture is sent as "1.5".
-                    Temp.Add("valor", Double.Parse(IIf(NodoTmp.Value("campo").Text = "", 0, NodoTmp.Value("campo").Text)).ToString.Replace(",", "."))
-                    Temp.Add("grupo", NodoTmp.Value("id_grupo"))
-                    horas.Add(NodoTmp.Key, Temp)
-                End If
-            Next
-            Try
-                modificarPicaje(_idsModificar,
-                                            horas,
-                                            dia.Text,
-                                            mes.Text,
-                                            ano.Text,
-                                            empleados.Text,
-                                            asunto.Text,
-                                            subasunto.Text,
-                                            AsuntoSel,
-                                            notas.Text,
-                                            pend_rev,
-                                            empleados_ids,
-                                            asuntos_ids, _auth_id, Nothing, responsableSelect, cod_parteSelect)
-            Catch ex As MySqlException
-                ' Packed in the same order as the modificarPicaje arguments, without the Nothing
-                ' after _auth_id. Keep both lists in step if the call changes.
-                Dim _parameters As New ArrayList
+                    err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Modificar Partes", "modificar", _parameters, ex.Number)
+                Catch ex As Exception
+                    err.getError(_auth_id, Nothing, "Exception", ex.Message, "Modificar Partes", Nothing, Nothing, Nothing)
+                End Try
+            Else
+                Dim hash_aux As New Hashtable
+                For Each Dato As DictionaryEntry In camposHoras
+                    Dim NodoTmp As DictionaryEntry = Dato
+                    Dim Temp As New Hashtable
+                    ' In insert mode a field is kept only when it is non-blank and parses to a nonzero
+                    ' value, so "0" and "0.0" produce no entry.
+                    If IIf(NodoTmp.Value("campo").Text = "", 0, NodoTmp.Value("campo").Text) <> 0 And Not Double.Parse(IIf(NodoTmp.Value("campo").Text = "", 0, NodoTmp.Value("campo").Text)) = 0 Then
+                        Temp.Add("valor", Double.Parse(IIf(NodoTmp.Value("campo").Text = "", 0, NodoTmp.Value("campo").Text)).ToString.Replace(",", "."))
+                        Temp.Add("grupo", NodoTmp.Value("id_grupo"))
+                        hash_aux.Add(NodoTmp.Key, Temp)
+                    End If
+                Next
 
-                _parameters.Add(_idsModificar)
-                _parameters.Add(horas)
-                _parameters.Add(dia.Text)
-                _parameters.Add(mes.Text)
-                _parameters.Add(ano.Text)
-                _parameters.Add(empleados.Text)
-                _parameters.Add(asunto.Text)
-                _parameters.Add(subasunto.Text)
-                _parameters.Add(AsuntoSel)
-                _parameters.Add(notas.Text)
-                _parameters.Add(pend_rev)
-                _parameters.Add(empleados_ids)
-                _parameters.Add(asuntos_ids)
-                _parameters.Add(_auth_id)
-                _parameters.Add(responsableSelect)
-                _parameters.Add(cod_parteSelect)
+                Try
+                    guardarPicaje(a_empleados, a_fechas, hash_aux, AsuntoSel, pend_rev, _
+                                                 empleados_ids,
+                                                 asuntos_ids, _auth_id, Nothing, responsableSelect, cod_parteSelect)
+                Catch exSQL As MySqlException
+                    ' Packed in the same order as the guardarPicaje arguments, without the Nothing
+                    ' after _auth_id, and then the notes, which guardarPicaje reads from the form.
+                    ' Keep both lists in step if the call changes.
+                    Dim _parameters As New ArrayList
 
-                err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Modificar Partes", "modificar", _parameters, ex.Number)
-            Catch ex As Exception
-                err.getError(_auth_id, Nothing, "Exception", ex.Message, "Modificar Partes", Nothing, Nothing, Nothing)
-            End Try
-        Else
-            Dim hash_aux As New Hashtable
-            For Each Dato As DictionaryEntry In camposHoras
-                Dim NodoTmp As DictionaryEntry = Dato
-                Dim Temp As New Hashtable
-                ' In insert mode a field is kept only when it is non-blank and parses to a nonzero
-                ' value, so "0" and "0.0" produce no entry.
-                If IIf(NodoTmp.Value("campo").Text = "", 0, NodoTmp.Value("campo").Text) <> 0 And Not Double.Parse(IIf(NodoTmp.Value("campo").Text = "", 0, NodoTmp.Value("campo").Text)) = 0 Then
-                    Temp.Add("valor", Double.Parse(IIf(NodoTmp.Value("campo").Text = "", 0, NodoTmp.Value("campo").Text)).ToString.Replace(",", "."))
-                    Temp.Add("grupo", NodoTmp.Value("id_grupo"))
-                    hash_aux.Add(NodoTmp.Key, Temp)
-                End If
-            Next
+                    _parameters.Add(a_empleados)
+                    _parameters.Add(a_fechas)
+                    _parameters.Add(hash_aux)
+                    _parameters.Add(AsuntoSel)
+                    _parameters.Add(pend_rev)
+                    _parameters.Add(empleados_ids)
+                    _parameters.Add(asuntos_ids)
+                    _parameters.Add(_auth_id)
+                    _parameters.Add(responsableSelect)
+                    _parameters.Add(cod_parteSelect)
+                    _parameters.Add(notas.Text)
 
-            Try
-                guardarPicaje(a_empleados, a_fechas, hash_aux, AsuntoSel, pend_rev, _
-                                             empleados_ids,
-                                             asuntos_ids, _auth_id, Nothing, responsableSelect, cod_parteSelect)
-            Catch exSQL As MySqlException
-                ' Packed in the same order as the guardarPicaje arguments, without the Nothing
-                ' after _auth_id, and then the notes, which guardarPicaje reads from the form.
-                ' Keep both lists in step if the call changes.
-                Dim _parameters As New ArrayList
-
-                _parameters.Add(a_empleados)
-                _parameters.Add(a_fechas)
-                _parameters.Add(hash_aux)
-                _parameters.Add(AsuntoSel)
-                _parameters.Add(pend_rev)
-                _parameters.Add(empleados_ids)
-                _parameters.Add(asuntos_ids)
-                _parameters.Add(_auth_id)
-                _parameters.Add(responsableSelect)
-                _parameters.Add(cod_parteSelect)
-                _parameters.Add(notas.Text)
-
-                err.getError(_auth_id, Nothing, "MySqlException", exSQL.Message, "Insertar Partes", "insertar", _parameters, exSQL.Number)
-            Catch ex As Exception
-                err.getError(_auth_id, Nothing, "Exception", ex.Message, "Insertar Partes", Nothing, Nothing, Nothing)
-            End Try
-        End If
-        ' Restores the buttons and handlers after either branch. The handlers are re-attached in
-        ' the same pair that was removed at the start.
-        guardar_mult.Enabled = True
-        guardar.Enabled = True
-        AddHandler guardar.Click, AddressOf guardar_Click
-        AddHandler guardar_mult.Click, AddressOf guardar_Click
+                    err.getError(_auth_id, Nothing, "MySqlException", exSQL.Message, "Insertar Partes", "insertar", _parameters, exSQL.Number)
+                Catch ex As Exception
+                    err.getError(_auth_id, Nothing, "Exception", ex.Message, "Insertar Partes", Nothing, Nothing, Nothing)
+                End Try
+            End If
+        Catch ex As Exception When TypeOf ex Is FormatException Or TypeOf ex Is InvalidCastException
+            ' An hour box holding text that is not a number (typed, then saved with F12): Parse
+            ' throws FormatException, and comparing it with 0 InvalidCastException.
+            MsgBox("Formato de horas incorrecto", MsgBoxStyle.Exclamation)
+        Finally
+            ' Restores the buttons and handlers after either branch, or after a failure. The
+            ' handlers are re-attached in the same pair that was removed at the start.
+            guardar_mult.Enabled = True
+            guardar.Enabled = True
+            AddHandler guardar.Click, AddressOf guardar_Click
+            AddHandler guardar_mult.Click, AddressOf guardar_Click
+        End Try
     End Sub
 
 End Class
