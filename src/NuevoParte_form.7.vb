@@ -178,7 +178,9 @@ Partial Public Class NuevoParte_form
 
             ' The boxes are read on the window's thread, as Windows does for a worker: once ValueChanged
             ' has ended, they show the new date.
+            Dim empleado_sel As String = ""
             Invoke(Sub()
+                       empleado_sel = empleados.Text
                        If dia.Text <> "" And mes.Text <> "" And ano.Text <> "" Then
                            ' Only the day is zero-padded, e.g. year 2024, month 3, day 5 gives "2024-3-05".
                            Me.fechaSelect = ano.Text & "-" & mes.Text & "-" & dia.Text.PadLeft(2, "0")
@@ -197,19 +199,19 @@ Partial Public Class NuevoParte_form
                 Me.empleados_ids = empl.getIds()
             Else
                 cambio_contrato = False
-                If empleados.Text <> "" Then
+                If empleado_sel <> "" Then
                     'si existe empleados.text y el empleado de la nueva fecha no es el mismo, ponerlo y refrescar horas
-                    If empleados_ids(empleados.Text)("f_baja") <> "" Then
+                    If empleados_ids(empleado_sel)("f_baja") <> "" Then
                         ' Contract dates arrive as day/month/year and are reordered to
                         ' year-month-day, e.g. "31/12/2023" becomes "2023-12-31".
-                        empl_fbaja = empleados_ids(empleados.Text)("f_baja").split("/")(2) & "-" & empleados_ids(empleados.Text)("f_baja").split("/")(1) & "-" & empleados_ids(empleados.Text)("f_baja").split("/")(0)
+                        empl_fbaja = empleados_ids(empleado_sel)("f_baja").split("/")(2) & "-" & empleados_ids(empleado_sel)("f_baja").split("/")(1) & "-" & empleados_ids(empleado_sel)("f_baja").split("/")(0)
                     Else
-                        empl_fbaja = empleados_ids(empleados.Text)("f_baja")
+                        empl_fbaja = empleados_ids(empleado_sel)("f_baja")
                     End If
-                    If empleados_ids(empleados.Text)("f_alta") <> "" Then
-                        empl_falta = empleados_ids(empleados.Text)("f_alta").split("/")(2) & "-" & empleados_ids(empleados.Text)("f_alta").split("/")(1) & "-" & empleados_ids(empleados.Text)("f_alta").split("/")(0)
+                    If empleados_ids(empleado_sel)("f_alta") <> "" Then
+                        empl_falta = empleados_ids(empleado_sel)("f_alta").split("/")(2) & "-" & empleados_ids(empleado_sel)("f_alta").split("/")(1) & "-" & empleados_ids(empleado_sel)("f_alta").split("/")(0)
                     Else
-                        empl_falta = empleados_ids(empleados.Text)("f_alta")
+                        empl_falta = empleados_ids(empleado_sel)("f_alta")
                     End If
                     ' The contract is rechecked only when an end date exists. The employee is out
                     ' of contract if the selected date is after the end date or before the start
@@ -219,7 +221,7 @@ Partial Public Class NuevoParte_form
                         Dim date2 As DateTime = Convert.ToDateTime(empl_fbaja)
                         Dim date3 As DateTime = Convert.ToDateTime(empl_falta)
                         If (DateTime.Compare(date1, date2) > 0 Or DateTime.Compare(date1, date3) < 0) Then
-                            cambio_contrato = empl.actualizarContrato(Me.todosEmpleados, Me.empleados_ids, _miCnf("E")("id_estado_alerta"), fechaSelect, Me.empleados_ids(empleados.Text)("cod_empleado"), empleados.Text, empleadosCambiados)
+                            cambio_contrato = empl.actualizarContrato(Me.todosEmpleados, Me.empleados_ids, _miCnf("E")("id_estado_alerta"), fechaSelect, Me.empleados_ids(empleado_sel)("cod_empleado"), empleado_sel, empleadosCambiados)
                         End If
                     End If
                     ' New employees for the date are only merged in when alert state E is 4.
