@@ -53,12 +53,11 @@ Partial Public Class NuevoParte_form
     End Sub
 
     Private Sub new_subasunto_Click(ByVal sender As Object, ByVal e As EventArgs) Handles new_subasunto.Click
-        If asunto.Text <> "" And asunto.Text <> Nothing Then
+        If asunto.Text <> "" And asuntos_ids.ContainsKey(asunto.Text) Then
             Dim opc As New NuevoSubasunto_form
             opc._auth_id = _auth_id
             opc._id_empresa = _id_empresa
             opc._asuntoSel = asunto.Text
-            ' The typed topic text must be a key in asuntos_ids, or this lookup fails.
             opc._id_padre = asuntos_ids(asunto.Text)("id_asunto_padre")
 
             AddHandler opc.FormClosed, AddressOf ChildFormClosed
