@@ -197,6 +197,8 @@ Partial Public Class NuevoParte_form
                 err.getError(_auth_id, Nothing, "MySqlException", ex.Message, "Cargar Empleados Asuntos", Nothing, Nothing, ex.Number)
             Catch ex As Exception
                 err.getError(_auth_id, Nothing, "Exception", ex.Message, "Cargar Empleados Asuntos", Nothing, Nothing, 0)
+            Finally
+                cbd.cerrarConexion()
             End Try
         Else
             MsgBox("No se ha seleccionado ningun asunto")
