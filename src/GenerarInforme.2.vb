@@ -567,8 +567,8 @@ ORDER BY " & _order_by.Replace("w.", "z.") & ";"
                                     libro.Worksheets(_nombre_hoja_act).Select()
                                     libro.Worksheets(_nombre_hoja_act).Range("a1").Select()
                                     If (bool_dif_contratos_primer_periodo And _separar_por_centros) Then
-                                        libro.Worksheets("Fiq " & _nombre_hoja_act).Select()
-                                        libro.Worksheets("Fiq " & _nombre_hoja_act).Range("a1").Select()
+                                        libro.Worksheets(Strings.Left("Fiq " & _nombre_hoja_act, 30)).Select()
+                                        libro.Worksheets(Strings.Left("Fiq " & _nombre_hoja_act, 30)).Range("a1").Select()
                                     ElseIf (bool_dif_contratos_primer_periodo And Not _separar_por_centros) Then
                                         libro.Worksheets("Finiquitos").Select()
                                         libro.Worksheets("Finiquitos").Range("a1").Select()
@@ -610,8 +610,8 @@ ORDER BY " & _order_by.Replace("w.", "z.") & ";"
                         libro.Worksheets(_nombre_hoja_act).Select()
                         libro.Worksheets(_nombre_hoja_act).Range("a1").Select()
                         If (bool_dif_contratos_primer_periodo And _separar_por_centros) Then
-                            libro.Worksheets("Fiq " & _nombre_hoja_act).Select()
-                            libro.Worksheets("Fiq " & _nombre_hoja_act).Range("a1").Select()
+                            libro.Worksheets(Strings.Left("Fiq " & _nombre_hoja_act, 30)).Select()
+                            libro.Worksheets(Strings.Left("Fiq " & _nombre_hoja_act, 30)).Range("a1").Select()
                         ElseIf (bool_dif_contratos_primer_periodo And Not _separar_por_centros) Then
                             libro.Worksheets("Finiquitos").Select()
                             libro.Worksheets("Finiquitos").Range("a1").Select()

@@ -192,7 +192,7 @@ Partial Public Class GenerarInforme
         ' employee.
         olibro.Worksheets("Hoja1").Range("horas_empleado").Copy()
         If finiquitosPestaña And finiquito And centroPestaña Then
-            olibro.Worksheets("Fiq " & nombre).Range("b" & filaF).PasteSpecial()
+            olibro.Worksheets(Strings.Left("Fiq " & nombre, 30)).Range("b" & filaF).PasteSpecial()
 
             olibro.ActiveSheet.Range("b" & filaF & ":h" & filaF).RowHeight = 18.75
 
