@@ -183,7 +183,7 @@ Partial Public Class GenerarInforme
                          "GROUP BY cod_empleado, psc.f_picaje " &
                          ") AS s ON s.id_historico_contrato = hcu.id_historico_contrato AND hccu.f_ini_condicion = s.max_f_ini_condicion " &
                          ") AS hccAnt ON hccAnt.cod_empleado = e_p.cod_empleado AND hccAnt.f_picaje = hp.f_picaje " &
-                         "LEFT JOIN historico_condicionesPeriodos_defecto As pd ON pd.f_inicio <= hp.f_picaje AND (pd.f_fin IS NULL OR hp.f_picaje <= pd.f_fin) AND pd.G_R = 'R' AND IF(hc.d_i <> 'I', pd.d_i = 'D', pd.d_i = 'I') " &
+                         "LEFT JOIN historico_condicionesPeriodos_defecto As pd ON pd.f_inicio <= hp.f_picaje AND (pd.f_fin IS NULL OR hp.f_picaje <= pd.f_fin) AND pd.G_R = 'R' AND IF(hc.d_i <> 'I' OR hc.d_i IS NULL, pd.d_i = 'D', pd.d_i = 'I') " &
                          "WHERE hp.f_picaje >= " & literalSql(fecha_inicio) & " AND hp.f_picaje <= " & literalSql(fecha_fin) & " AND (" & sub_where & ") " & sub_and & " " &
                          ") AS s " &
                          "GROUP BY s.id_centro_cotizacion, s.id_centro_trabajo, " & select_tipo_hora & "s.asunto_completo " &
