@@ -258,7 +258,9 @@ Public Class ReformaCalendarioDetalles
                 campos.Add("origen", 0)
                 If cambiosFechas.ContainsKey(fecha) Then
                     If cambiosFechas(fecha)("origen") = 1 Then
-                        campos.Add("estado", cambiosFechas(fecha)("estado"))
+                        ' A stored holiday marked again stays stored: the delete that unmarking it set is undone.
+                        campos("origen") = 1
+                        campos.Add("estado", IIf(cambiosFechas(fecha)("estado") = 2, 0, cambiosFechas(fecha)("estado")))
                     Else
                         campos.Add("estado", 1)
                     End If
@@ -279,7 +281,9 @@ Public Class ReformaCalendarioDetalles
                     campos.Add("origen", 0)
                     If cambiosFechas.ContainsKey(fecha) Then
                         If cambiosFechas(fecha)("origen") = 1 Then
-                            campos.Add("estado", cambiosFechas(fecha)("estado"))
+                            ' A stored holiday marked again stays stored: the delete that unmarking it set is undone.
+                            campos("origen") = 1
+                            campos.Add("estado", IIf(cambiosFechas(fecha)("estado") = 2, 0, cambiosFechas(fecha)("estado")))
                         Else
                             campos.Add("estado", 1)
                         End If
@@ -299,7 +303,9 @@ Public Class ReformaCalendarioDetalles
                     campos.Add("origen", 0)
                     If cambiosFechas.ContainsKey(fecha) Then
                         If cambiosFechas(fecha)("origen") = 1 Then
-                            campos.Add("estado", cambiosFechas(fecha)("estado"))
+                            ' A stored holiday marked again stays stored: the delete that unmarking it set is undone.
+                            campos("origen") = 1
+                            campos.Add("estado", IIf(cambiosFechas(fecha)("estado") = 2, 0, cambiosFechas(fecha)("estado")))
                         Else
                             campos.Add("estado", 1)
                         End If
