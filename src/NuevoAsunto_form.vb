@@ -252,9 +252,9 @@ Public Class NuevoAsunto_form
         Dim sql As String = "INSERT INTO asuntos (asunto, f_notificacion, id_delegacion_almacen, cod_cn, id_division, id_actividad, " & vbCrLf &
                             "estado_asunto_libro, id_delegacion_proxima, id_delegacion_libro_asuntos, cliente, cod_oferta, num_pedido_contrato, observaciones) " & vbCrLf &
                             "VALUES ('" & escaparSql(asunto.Text) & "', NOW(), " & delegacion.SelectedValue & ", " &
-                                        "" & IIf(cn.SelectedIndex = 0, "NULL", "'" & escaparSql(cn.SelectedValue) & "'") & ", " &
-                                        "" & IIf(div.SelectedIndex = 0, "NULL", div.SelectedValue) & ", " &
-                                        "" & IIf(act.SelectedIndex = 0, "NULL", act.SelectedValue) & ", " &
+                                        "" & IIf(cn.SelectedIndex = -1, "NULL", "'" & escaparSql(cn.SelectedValue) & "'") & ", " &
+                                        "" & IIf(div.SelectedIndex = -1, "NULL", div.SelectedValue) & ", " &
+                                        "" & IIf(act.SelectedIndex = -1, "NULL", act.SelectedValue) & ", " &
                                         "'" & escaparSql(estado.SelectedValue) & "'" & ", " &
                                         delegacion.SelectedValue & ", " &
                                         delegacion.SelectedValue & ", " &
@@ -349,8 +349,8 @@ Public Class NuevoAsunto_form
         dr.Close()
 
         Dim sql As String = "UPDATE asuntos SET f_notificacion = NOW(), id_delegacion_almacen = " & delegacion.SelectedValue & ", " &
-                            "cod_cn = " & IIf(cn.SelectedIndex = 0, "NULL", "'" & escaparSql(cn.SelectedValue) & "'") & ", " &
-                            "id_division = " & IIf(div.SelectedIndex = 0, "NULL", div.SelectedValue) & ", id_actividad = " & IIf(act.SelectedIndex = 0, "NULL", act.SelectedValue) & ", " &
+                            "cod_cn = " & IIf(cn.SelectedIndex = -1, "NULL", "'" & escaparSql(cn.SelectedValue) & "'") & ", " &
+                            "id_division = " & IIf(div.SelectedIndex = -1, "NULL", div.SelectedValue) & ", id_actividad = " & IIf(act.SelectedIndex = -1, "NULL", act.SelectedValue) & ", " &
                             "estado_asunto_libro = '" & escaparSql(estado.SelectedValue) & "', id_delegacion_proxima = " & delegacion.SelectedValue & ", " &
                             "id_delegacion_libro_asuntos = " & delegacion.SelectedValue & ", cliente = " & IIf(cliente.Text = "", "NULL", "'" & escaparSql(cliente.Text) & "'") & ", " &
                             "cod_oferta = " & IIf(cod_oferta.Text = "", "NULL", "'" & escaparSql(cod_oferta.Text) & "'") & ", " &
