@@ -1,7 +1,7 @@
 #!/bin/bash
 # Local servers for ControlDeHoras: MariaDB on 127.0.0.1:23306 and slapd on ldap://127.0.0.1/ (port 389).
 #
-#   db/servers.sh install   apt-get install mariadb-server/-client, slapd, ldap-utils (non-interactive, idempotent)
+#   db/servers.sh install   apt-get install mariadb-server/-client, slapd, ldap-utils, openssl (non-interactive, idempotent)
 #   db/servers.sh start     fresh MariaDB + fresh LDAP directory (stops any earlier run of this script first)
 #   db/servers.sh stop      stops both
 #   db/servers.sh status    says what is running
@@ -39,7 +39,7 @@ pid_alive() { [ -f "$1" ] && kill -0 "$(cat "$1")" 2>/dev/null; }
 do_install() {
     export DEBIAN_FRONTEND=noninteractive
     local need=""
-    for p in mariadb-server mariadb-client slapd ldap-utils; do
+    for p in mariadb-server mariadb-client slapd ldap-utils openssl; do
         dpkg -s "$p" 2>/dev/null | grep -q '^Status: install ok installed' || need="$need $p"
     done
     if [ -z "$need" ]; then log "install: all packages present"; return 0; fi
@@ -84,9 +84,14 @@ start_mariadb() {
     mariadb-install-db --no-defaults --datadir="$D/data" --user=root --auth-root-authentication-method=normal \
         --skip-test-db --lower-case-table-names=1 >"$D/install.log" 2>&1 \
         || { cat "$D/install.log" >&2; exit 1; }
+    # A self-signed certificate, so that the program's connections (SslMode=Required) are encrypted.
+    openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=127.0.0.1" \
+        -keyout "$D/mysqld-key.pem" -out "$D/mysqld-cert.pem" >>"$D/install.log" 2>&1 \
+        || { cat "$D/install.log" >&2; exit 1; }
     mariadbd --no-defaults --datadir="$D/data" --port=$PORT --bind-address=127.0.0.1 --socket="$SOCK" \
         --pid-file="$D/mysqld.pid" --user=root --lower-case-table-names=1 \
-        --character-set-server=utf8mb4 --collation-server=utf8mb4_general_ci >"$D/mysqld.log" 2>&1 &
+        --character-set-server=utf8mb4 --collation-server=utf8mb4_general_ci \
+        --ssl-cert="$D/mysqld-cert.pem" --ssl-key="$D/mysqld-key.pem" >"$D/mysqld.log" 2>&1 &
     for _ in $(seq 150); do
         mariadb-admin --no-defaults --socket="$SOCK" -uroot ping >/dev/null 2>&1 && break
         sleep 0.2

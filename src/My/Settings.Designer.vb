@@ -45,7 +45,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("server=127.0.0.1;port=23306;user id=app;password=apppw;database=intranet;SslMode=none;Allow User Variables=True;UseCompression=True;")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("server=127.0.0.1;port=23306;user id=app;password=apppw;database=intranet;SslMode=Required;Allow User Variables=True;UseCompression=True;")>  _
         Public ReadOnly Property db_prod() As String
             Get
                 Return CType(Me("db_prod"),String)
@@ -53,7 +53,7 @@ Namespace My
         End Property
         
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("server=127.0.0.1;port=23306;user id=app;password=apppw;database=Preproduccion;SslMode=none;Allow User Variables=True;UseCompression=True;")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("server=127.0.0.1;port=23306;user id=app;password=apppw;database=Preproduccion;SslMode=Required;Allow User Variables=True;UseCompression=True;")>  _
         Public ReadOnly Property db_dev() As String
             Get
                 Return CType(Me("db_dev"),String)
