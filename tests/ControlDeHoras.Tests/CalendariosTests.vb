@@ -117,6 +117,15 @@ Public Class CalendariosTests
         Assert.Equal({"Solvirel-e", "1", "1"}, {centro.Cells(4).Value.ToString(), centro.Cells(5).Value.ToString(), centro.Cells(6).Value.ToString()})
         Assert.Equal({"2014-03-19 801 2", "2014-12-24 801 3"}, Datos.Tabla("SELECT CONCAT_WS(' ', fecha, id_calendario_base, id_tipo_festivo) FROM festivos_convenio WHERE id_centro_trabajo = 802 ORDER BY fecha").Rows.Cast(Of DataRow)().Select(Function(r) r(0)))
         Assert.Equal(1, Datos.Valor("SELECT cod_empleado_desvalida FROM calendarios_validaciones WHERE id_centro_trabajo = 802"))
+        ' A stored holiday unmarked and marked again before saving stays stored.
+        det = Detalles(cal, 802)
+        Ui.Hacer(Sub()
+                det.MonthCalendar3.ClickDate(#3/19/2014#)
+                det.MonthCalendar3.ClickDate(#3/19/2014#)
+                det.guardar_calendario.PerformClick()
+            End Sub)
+        Cerrada(det)
+        Assert.Equal({"2014-03-19 801 2", "2014-12-24 801 3"}, Datos.Tabla("SELECT CONCAT_WS(' ', fecha, id_calendario_base, id_tipo_festivo) FROM festivos_convenio WHERE id_centro_trabajo = 802 ORDER BY fecha").Rows.Cast(Of DataRow)().Select(Function(r) r(0)))
         Assert.Empty(Ui.Mensajes)
     End Sub
 

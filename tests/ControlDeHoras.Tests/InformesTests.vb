@@ -29,7 +29,11 @@ INSERT IGNORE INTO horas_convenio (id_hora_conv, id_centro_trabajo, id_tipo_dia,
 INSERT IGNORE INTO horas_convenio_dias (id_hora_convenio_dia, id_hora_conv, id_dia_semana) VALUES (500, 500, 1), (501, 500, 2), (502, 500, 3), (503, 500, 4), (504, 500, 5);
 INSERT IGNORE INTO historico_picajes (id_hist_picaje, id_historico_contrato, id_empleado, id_subasunto, f_picaje, observaciones, id_empleado_creacion, fh_creacion_picaje, is_pdte_revisar, origen_picaje) VALUES
  (5000, 500, 500, 500, '2033-03-07', 'Informes lunes', 1, NOW(), 0, 'Nobita'), (5001, 500, 500, 500, '2033-03-08', 'Informes revisar', 1, NOW(), 1, 'Nobita'), (5002, 501, 501, 500, '2033-03-07', NULL, 1, NOW(), 0, 'Nobita'), (5003, 502, 502, 500, '2033-03-09', NULL, 1, NOW(), 0, 'Nobita');
-INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_tipo_hora, horas) VALUES (5000, 5000, 1, 8.00), (5001, 5000, 2, 1.50), (5002, 5001, 1, 7.50), (5003, 5002, 1, 6.00), (5004, 5003, 1, 4.00);")
+INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_tipo_hora, horas) VALUES (5000, 5000, 1, 8.00), (5001, 5000, 2, 1.50), (5002, 5001, 1, 7.50), (5003, 5002, 1, 6.00), (5004, 5003, 1, 4.00);
+UPDATE centros_trabajo SET centro_trabajo = 'Centro Informes' WHERE id_centro_trabajo = 500;
+UPDATE historico_contratos SET d_i = 'I' WHERE id_historico_contrato = 501;
+UPDATE historico_contratos_condiciones SET coste_hn = 10.00 WHERE id_condicion = 501;
+DELETE FROM historico_condicionesPeriodos_defecto WHERE id IN (500, 501);")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -121,6 +125,18 @@ INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_
     End Sub
 
     <Fact>
+    Public Sub Nominas_con_una_pestana_por_centro_de_nombre_largo_lleva_el_finiquito_a_la_del_centro()
+        Datos.Ejecutar("UPDATE centros_trabajo SET centro_trabajo = 'Centro Informes del Polígono Norte' WHERE id_centro_trabajo = 500")
+        Dim f As Filtros_form = Abrir("Nóminas y finiquitos")
+        Filtrar(f, "C", "F")
+        Centro(f)
+        Ui.Hacer(Sub() f.listado_empleados_filtrado.SelectedIndex = 0) ' (Todos)
+        ' Both tabs of the centre are cut to 30 characters, as Excel's sheet names must be.
+        Dim fin As IXLWorksheet = Generar(f, "Nobita", "informe500_1f").Worksheet("Fiq Centro Informes del Polígo")
+        Assert.Equal(4.0, fin.Cell(Fila(fin, "B", "502 INFORMES TRES, UNAI").RowNumber() + 1, "D").GetDouble())
+    End Sub
+
+    <Fact>
     Public Sub Total_horas_operarios_por_centro_da_una_fila_por_empleado_y_el_total()
         Dim f As Filtros_form = Abrir("Total horas operarios por centro")
         Filtrar(f, "F")
@@ -162,6 +178,20 @@ INSERT IGNORE INTO desglose_picaje (id_desglose_picaje, id_historico_picaje, id_
         Assert.Equal(25.5, conv.Cell("D").GetDouble())
         Assert.Equal(410.0, conv.Cell("E").GetDouble()) ' 8×20 + 7.5×20 + 6×10 + 4×10
         Assert.Equal(45.0, Fila(hoja, "C", "Extras").Cell("E").GetDouble()) ' 1.5×30
+    End Sub
+
+    <Fact>
+    Public Sub Resumen_de_coste_por_asunto_cuesta_un_contrato_sin_D_I_como_directo()
+        ' 501's contract has no D/I and its condition no cost: its entry takes the default period D (12), not I (99).
+        Datos.Ejecutar("INSERT INTO historico_condicionesPeriodos_defecto (id, f_inicio, G_R, d_i, coste_hn) VALUES (500, '2033-01-01', 'R', 'D', 12), (501, '2033-01-01', 'R', 'I', 99);
+            UPDATE historico_contratos SET d_i = NULL WHERE id_historico_contrato = 501;
+            UPDATE historico_contratos_condiciones SET coste_hn = NULL WHERE id_condicion = 501;")
+        Dim f As Filtros_form = Abrir("Resumen de coste por asunto")
+        Filtrar(f, "H")
+        Centro(f)
+        Escribir(f, f.asunto, "IN2500")
+        Dim hoja As IXLWorksheet = Generar(f, "Nobita", "informe500_4d").Worksheet("Resumen costes por centro")
+        Assert.Equal(422.0, Fila(hoja, "C", "Convencionales").Cell("E").GetDouble()) ' 8×20 + 7.5×20 + 6×12 + 4×10
     End Sub
 
     <Fact>

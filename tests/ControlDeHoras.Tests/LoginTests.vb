@@ -46,6 +46,8 @@ Public Class LoginTests
         Assert.Equal(1L, inicio._auth_id)
         Assert.False(login.Visible)
         Ui.EsperarA(Function() Datos.Valor("SELECT COUNT(*) FROM log_picajes WHERE id_empleado = 1 AND mensaje LIKE '%demo ha iniciado sesión'") = antes + 1)
+        ' The program's connections to the database are encrypted.
+        Assert.NotEqual("", Datos.Tabla("SHOW SESSION STATUS LIKE 'Ssl_cipher'").Rows(0)(1))
     End Sub
 
     <Fact>

@@ -151,6 +151,16 @@ Public Class PartesTests
                   End Sub)
         Assert.Equal({"Falta el asunto"}, Ui.Mensajes)
         Assert.Single(Filas("SELECT h.id_hist_picaje FROM historico_picajes h WHERE h.id_historico_contrato = 601"))
+        ' Hours typed that are no number and saved with F12 are refused; the window then saves the corrected hours.
+        Elegir(np, np.asunto, np.lista_asuntos, "PT6000-1")
+        Dim punto As Point = Ui.En(Function() np.h_normales.PointToScreen(New Point(np.h_normales.Width \ 4, np.h_normales.Height \ 2)))
+        Ui.Xdotool($"mousemove {punto.X} {punto.Y}", "click 1", "key ctrl+a", "type 2,5,5", "key F12")
+        Assert.Equal({"Falta el asunto", "Formato de horas incorrecto"}, Ui.Mensajes)
+        Hacer(np, Sub()
+                      np.h_normales.Value = 2
+                      Ui.Llamar(np, "OnKeyUp", New KeyEventArgs(Keys.F12))
+                  End Sub)
+        Assert.Equal(2, Filas("SELECT h.id_hist_picaje FROM historico_picajes h WHERE h.id_historico_contrato = 601").Length)
     End Sub
 
     <Fact>
@@ -165,6 +175,14 @@ Public Class PartesTests
                       np.calendario.ClickDate(New Date(Today.Year, 2, 4))
                   End Sub)
         Assert.Equal({"2", "2"}, {np.total_empleados.Text, np.total_fechas.Text})
+        ' A double click takes a chosen employee off, and the count follows; he is then chosen again.
+        Hacer(np, Sub()
+                      np.emple_select.SelectedIndex = 0
+                      Ui.Llamar(np.emple_select, "OnDoubleClick", EventArgs.Empty)
+                  End Sub)
+        Assert.Equal({"1", "1"}, {np.total_empleados.Text, np.emple_select.Items.Count.ToString()})
+        Hacer(np, Sub() np.listado_empleados.SetItemChecked(np.listado_empleados.Items.IndexOf("(P601) PARTESTEST UNO, ANE"), True))
+        Assert.Equal({"2", "2"}, {np.total_empleados.Text, np.emple_select.Items.Count.ToString()})
         ' With the dates taken from the calendar, no parte of the responsable is chosen: each entry goes to the one of its date.
         Hacer(np, Sub() np.TabPicaje.SelectedIndex = 0)
         Rellenar(np, Nothing, Nothing, "(P600) PARTESTEST, JEFE", "PT6000-1", "h_normales", 8)
@@ -276,6 +294,10 @@ Public Class PartesTests
     <Fact>
     Public Sub Nuevo_subasunto_se_crea_y_queda_elegido()
         Dim np As NuevoParte_form = Partes()
+        ' A text that several asuntos start with is no asunto: no window opens.
+        Hacer(np, Sub() np.asunto.Text = "pt600")
+        Hacer(np, Sub() np.new_subasunto.PerformClick())
+        Assert.Equal({"No has seleccionado el asunto"}, Ui.Mensajes)
         Elegir(np, np.asunto, np.lista_asuntos, "PT6000")
         ' Closed twice without creating: the asunto list stays as it was.
         For vez As Integer = 1 To 2
@@ -296,7 +318,7 @@ Public Class PartesTests
                   End Sub)
         Volver(np)
         Assert.Equal({"600|A|7||Pt montaje"}, Filas("SELECT id_asunto, siglas_prev, subasunto, siglas_post, nombre_subasunto FROM subasuntos WHERE id_asunto = 600 AND siglas_prev = 'A'"))
-        Assert.Equal({"Creado subasunto A7 correctamente"}, Ui.Mensajes)
+        Assert.Equal({"No has seleccionado el asunto", "Creado subasunto A7 correctamente"}, Ui.Mensajes)
         Assert.Equal("A7", np.subasunto.Text)
     End Sub
 
@@ -314,7 +336,8 @@ Public Class PartesTests
                       na.cliente.Text = "Cliente Pt"
                       na.crearAsunto.PerformClick()
                   End Sub)
-        Assert.Equal({"Cerrado|Cliente Pt|600|600|0|Pt asunto nuevo"}, Filas("SELECT a.estado_asunto_libro, a.cliente, a.id_delegacion_libro_asuntos, a.id_delegacion_proxima, s.subasunto, s.nombre_subasunto FROM asuntos a JOIN subasuntos s ON s.id_asunto = a.id_asunto WHERE a.asunto = 'PTE61/601'"))
+        ' The division is the first of its list; no business centre was chosen.
+        Assert.Equal({"Cerrado|Cliente Pt|600|600|0|Pt asunto nuevo|1|"}, Filas("SELECT a.estado_asunto_libro, a.cliente, a.id_delegacion_libro_asuntos, a.id_delegacion_proxima, s.subasunto, s.nombre_subasunto, a.id_division, a.cod_cn FROM asuntos a JOIN subasuntos s ON s.id_asunto = a.id_asunto WHERE a.asunto = 'PTE61/601'"))
         ' Typing an existing asunto loads it: saving modifies it, and "Cambiar estado" reopens it.
         Hacer(na, Sub()
                       na.asunto.Text = "PTE61/601"
@@ -452,9 +475,27 @@ Public Class PartesTests
                           np.guardar.PerformClick()
                       End Sub)
         Next
+        ' F again, for two dates picked in the calendar (this year's): first a Saturday that already has festive hours, then the next one.
+        Dim sabado As Date = New Date(Today.Year, 3, 1).AddDays((DayOfWeek.Saturday - New Date(Today.Year, 3, 1).DayOfWeek + 7) Mod 7)
+        Datos.Ejecutar("INSERT INTO historico_picajes (id_hist_picaje, id_historico_contrato, id_subasunto, f_picaje, id_empleado_creacion, fh_creacion_picaje, origen_picaje) VALUES (6005, 601, 601, @p0, 600, NOW(), 'Nobita');
+            INSERT INTO desglose_picaje (id_historico_picaje, id_tipo_hora, horas) VALUES (6005, 5, 2);", sabado)
+        Hacer(np, Sub() np.TabPicaje.SelectedIndex = 1)
+        Hacer(np, Sub()
+                      np.calendario.ClickDate(sabado)
+                      np.calendario.ClickDate(sabado.AddDays(7))
+                  End Sub)
+        Hacer(np, Sub() np.TabPicaje.SelectedIndex = 0)
+        Rellenar(np, Nothing, "(P601) PARTESTEST UNO, ANE", "(P600) PARTESTEST, JEFE", "PT6000-1")
+        Hacer(np, Sub()
+                      np.desbloquear_horas.PerformClick()
+                      np.h_normales.Value = 0
+                      np.h_festivos.Value = 4
+                      np.guardar.PerformClick()
+                  End Sub)
         Assert.Equal({"Horas convencionales por debajo del mínimo diario", "Horas convencionales por encima del máximo diario", "Horas normales en día no laborable o festivo",
-                      "Horas festivas ya imputadas ese día en el subasunto", "Asunto cerrado", "Centro sin horario de convenio para la fecha (Pt Centro Sur)"}, Ui.Mensajes)
-        Assert.Equal({2L, 0L}, {Picajes(601), Picajes(602)})
+                      "Horas festivas ya imputadas ese día en el subasunto", "Asunto cerrado", "Centro sin horario de convenio para la fecha (Pt Centro Sur)",
+                      "Horas festivas ya imputadas ese día en el subasunto"}, Ui.Mensajes)
+        Assert.Equal({3L, 0L}, {Picajes(601), Picajes(602)})
     End Sub
 
     <Fact>
@@ -535,5 +576,17 @@ Public Class PartesTests
         Sin(Function() cola.getElementosArrayErrores() = 0 AndAlso Picajes(602) = 1)
         Assert.Equal({"602|12/03/2025|Sin red|1:7.00"}, Filas("SELECT h.id_historico_contrato, h.f_picaje, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_historico_contrato = 602"))
         Sin(Function() Filas("SELECT h.revision, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6004")(0) = "2|1:5.00")
+        ' What is queued while a pass still replays (its windows' thread busy) waits for the next pass.
+        Dim encolar = Sub(mensaje As String)
+                          SyncLock Tools.arrayErrores
+                              Tools.arrayErrores.Add("logs", New ArrayList From {"INSERT INTO log_picajes (id_empleado, fh_log, tipo_mensaje, mensaje) VALUES (600, NOW(), 'Info', '" & mensaje & "')"})
+                          End SyncLock
+                      End Sub
+        Datos.Ejecutar("DELETE FROM log_picajes WHERE mensaje LIKE 'Pt cola _'")
+        Dim ocupado As IAsyncResult = Ui.Lanzar(Sub() Threading.Thread.Sleep(7000))
+        encolar("Pt cola 1")
+        Threading.Thread.Sleep(3000)
+        encolar("Pt cola 2")
+        Sin(Function() ocupado.IsCompleted AndAlso cola.getElementosArrayErrores() = 0 AndAlso Datos.Valor("SELECT COUNT(*) FROM log_picajes WHERE mensaje LIKE 'Pt cola _'") = 2)
     End Sub
 End Class
