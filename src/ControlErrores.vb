@@ -56,16 +56,9 @@ Public Class ControlErrores
             If (servidor) Then
                 If (tipoExcepcion = "MySqlException") Then
                     If (accion <> Nothing) Then
-                        SyncLock Tools.arrayErrores
-                            If (Tools.arrayErrores.ContainsKey(accion)) Then
-                                ' Failed writes are grouped by accion. Each call appends one data
-                                ' entry.
-                                Tools.arrayErrores(accion).Add(data)
-                            Else
-                                Tools.arrayErrores.Add(accion, New ArrayList())
-                                Tools.arrayErrores(accion).Add(data)
-                            End If
-                        End SyncLock
+                        ' Failed writes are grouped by accion. Each call appends one data
+                        ' entry.
+                        Tools.encolar(accion, data)
                         Tools.totalCola = tool.getTotalCola() + 1
                     End If
                 End If

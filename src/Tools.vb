@@ -87,6 +87,15 @@ Public Class Tools
             erroresCola += 1
         End Try
     End Sub
+    ' Adds one entry to the queue under its accion, with the lock that vaciarArray takes to copy
+    ' and clear the queue.
+    Public Shared Sub encolar(accion As String, dato As Object)
+        SyncLock arrayErrores
+            If Not arrayErrores.ContainsKey(accion) Then arrayErrores.Add(accion, New ArrayList())
+            arrayErrores(accion).Add(dato)
+        End SyncLock
+    End Sub
+
     Public Function getElementosArrayErrores() As Integer
         Dim elementos As Integer = 0
         SyncLock arrayErrores
@@ -261,14 +270,7 @@ Public Class Tools
                     command2.Parameters.AddWithValue("@motivo", ex.Message.Replace("'", ""))
                     command2.ExecuteNonQuery()
                 Else
-                    SyncLock arrayErrores
-                        If arrayErrores.ContainsKey("logs") Then
-                            arrayErrores("logs").Add(sql_insert)
-                        Else
-                            arrayErrores.Add("logs", New ArrayList())
-                            arrayErrores("logs").Add(sql_insert)
-                        End If
-                    End SyncLock
+                    encolar("logs", sql_insert)
 
                     MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, vbCritical, Nothing)
                 End If
@@ -284,30 +286,14 @@ Public Class Tools
                     command2.Parameters.AddWithValue("@motivo", ex.Message.Replace("'", ""))
                     command2.ExecuteNonQuery()
                 Else
-                    SyncLock arrayErrores
-                        If arrayErrores.ContainsKey("logs") Then
-                            arrayErrores("logs").Add(sql_insert)
-                        Else
-                            arrayErrores.Add("logs", New ArrayList())
-                            arrayErrores("logs").Add(sql_insert)
-                        End If
-                    End SyncLock
+                    encolar("logs", sql_insert)
 
                     MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, vbCritical, Nothing)
                 End If
                 dbConn.Close()
             End Try
         Else
-            SyncLock arrayErrores
-                If arrayErrores.ContainsKey("logs") Then
-                    arrayErrores("logs").Add(sql_insert)
-                    Exit Sub
-                Else
-                    arrayErrores.Add("logs", New ArrayList())
-                    arrayErrores("logs").Add(sql_insert)
-                    Exit Sub
-                End If
-            End SyncLock
+            encolar("logs", sql_insert)
         End If
     End Sub
 #End Region

@@ -577,11 +577,7 @@ Public Class PartesTests
         Assert.Equal({"602|12/03/2025|Sin red|1:7.00"}, Filas("SELECT h.id_historico_contrato, h.f_picaje, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_historico_contrato = 602"))
         Sin(Function() Filas("SELECT h.revision, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6004")(0) = "2|1:5.00")
         ' What is queued while a pass still replays (its windows' thread busy) waits for the next pass.
-        Dim encolar = Sub(mensaje As String)
-                          SyncLock Tools.arrayErrores
-                              Tools.arrayErrores.Add("logs", New ArrayList From {"INSERT INTO log_picajes (id_empleado, fh_log, tipo_mensaje, mensaje) VALUES (600, NOW(), 'Info', '" & mensaje & "')"})
-                          End SyncLock
-                      End Sub
+        Dim encolar = Sub(mensaje As String) Tools.encolar("logs", "INSERT INTO log_picajes (id_empleado, fh_log, tipo_mensaje, mensaje) VALUES (600, NOW(), 'Info', '" & mensaje & "')")
         Datos.Ejecutar("DELETE FROM log_picajes WHERE mensaje LIKE 'Pt cola _'")
         Dim ocupado As IAsyncResult = Ui.Lanzar(Sub() Threading.Thread.Sleep(7000))
         encolar("Pt cola 1")
