@@ -66,9 +66,14 @@ Public Class Tools
                                               Dim bd = New BBDD()
 
                                               If (Not bd.isOpen()) Then : bd.abrirConexion() : End If
+                                              ' A statement that fails is counted as an error, and the rest still run.
                                               For Each sentencia In temp.Value
-                                                  bd.manipuladorDatos(sentencia)
-                                                  correctosCola += 1
+                                                  Try
+                                                      bd.manipuladorDatos(sentencia)
+                                                      correctosCola += 1
+                                                  Catch ex As Exception
+                                                      erroresCola += 1
+                                                  End Try
                                               Next
                                               bd.cerrarConexion()
                                           End If
@@ -214,7 +219,9 @@ Public Class Tools
         Me.mensaje = mensaje
         Me.motivo = motivo
 
-        Dim hilo As Thread = New Thread(AddressOf insertarLog)
+        ' The thread writes from a copy, so a second call on this instance cannot change its fields first.
+        Dim copia As Tools = DirectCast(MemberwiseClone(), Tools)
+        Dim hilo As Thread = New Thread(AddressOf copia.insertarLog)
         hilo.IsBackground = asincrono
         hilo.Start()
     End Sub
@@ -268,7 +275,12 @@ Public Class Tools
                     }
                     command2.Parameters.AddWithValue("@id_empleado", valorParametro(auth_id))
                     command2.Parameters.AddWithValue("@motivo", ex.Message.Replace("'", ""))
-                    command2.ExecuteNonQuery()
+                    ' If this insert fails too, the message is queued, as without a connection.
+                    Try
+                        command2.ExecuteNonQuery()
+                    Catch
+                        encolar("logs", sql_insert)
+                    End Try
                 Else
                     encolar("logs", sql_insert)
 
@@ -284,7 +296,12 @@ Public Class Tools
                     }
                     command2.Parameters.AddWithValue("@id_empleado", valorParametro(auth_id))
                     command2.Parameters.AddWithValue("@motivo", ex.Message.Replace("'", ""))
-                    command2.ExecuteNonQuery()
+                    ' If this insert fails too, the message is queued, as without a connection.
+                    Try
+                        command2.ExecuteNonQuery()
+                    Catch
+                        encolar("logs", sql_insert)
+                    End Try
                 Else
                     encolar("logs", sql_insert)
 
