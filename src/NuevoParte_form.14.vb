@@ -122,6 +122,10 @@ Partial Public Class NuevoParte_form
                                     AddHandler mes.ValueChanged, AddressOf mes_ValueChanged
                                     AddHandler ano.ValueChanged, AddressOf ano_ValueChanged
 
+                                    ' The box keeps its hours, shown and editable, and nothing more is asked.
+                                    entry.Value("campo").Enabled = True
+                                    entry.Value("campo").Text = entry.Value("campo").Value
+                                    Exit For
                                 End If
                             End If
                         End If

@@ -194,8 +194,8 @@ Partial Public Class NuevoParte_form
             If tableUP.Rows.Count > 0 Then
                 ' Expands desglose into one column per hour type, each holding that type's hours
                 ' in row 0. For example, "Normales#8,Extra#1.5" adds a Normales column with 8 and
-                ' an Extra column with 1.5.
-                If tableUP.Rows(0).Item(4) <> Nothing Then
+                ' an Extra column with 1.5. An entry without hours has a NULL desglose and adds none.
+                If Not IsDBNull(tableUP.Rows(0).Item(4)) AndAlso tableUP.Rows(0).Item(4) <> Nothing Then
                     Dim columnas() As String = tableUP.Rows(0).Item(4).Split(",")
                     For Each columna As String In columnas
                         Dim valored() As String = columna.Split("#")
