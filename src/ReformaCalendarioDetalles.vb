@@ -589,7 +589,7 @@ Public Class ReformaCalendarioDetalles
                             FROM fechas AS f 
                             LEFT JOIN dias_semana AS d ON d.id_dia_semana = f.id_dia_semana
                             LEFT JOIN tipos_dia AS t ON t.id_tipo_dia = d.id_tipo_dia
-                            LEFT JOIN festivos_convenio As fc ON fc.fecha = f.fecha AND (fc.id_centro_trabajo = " & _centro_sel_id & "  OR fc.id_centro_trabajo IS NULL)
+                            LEFT JOIN festivos_convenio As fc ON fc.fecha = f.fecha AND (fc.id_centro_trabajo = " & _centro_sel_id & "  OR fc.id_centro_trabajo IS NULL) AND fc.id_calendario_base = " & _id_base & "
                             LEFT JOIN (
 	                            SELECT 
 	                            hc.id_hora_conv,
@@ -732,10 +732,10 @@ Public Class ReformaCalendarioDetalles
             Dim consulta As String = "SELECT
                                     IF(hd.id_hora_conv IS NULL, 0, 1) AS solapados
                                 FROM horas_convenio As h
-                                INNER JOIN horas_convenio_dias AS hd ON hd.id_hora_conv = h.id_hora_conv AND hd.id_dia_semana IN (SELECT d.id_dia_semana FROM dias_semana AS d WHERE d.nombre_corto IN (" & getDiasCheck() & "))
+                                INNER JOIN horas_convenio_dias AS hd ON hd.id_hora_conv = h.id_hora_conv AND hd.id_dia_semana IN (SELECT d.id_dia_semana FROM dias_semana AS d WHERE d.nombre_corto IN (" & IIf(getDiasCheck() = "", "NULL", getDiasCheck()) & "))
                                 WHERE h.id_centro_trabajo = @id_centro_trabajo AND h.id_tipo_dia = @id_tipo_dia AND h.tipo_agrupacion = @tipo_agrupacion AND 
                                 (
-		                            (h.f_ini <= @f_ini AND h.f_fin IS NULL) OR ( h.f_ini <= @f_ini AND @f_ini <= h.f_fin ) 
+		                            (h.f_fin IS NULL OR @f_ini <= h.f_fin) AND (@f_fin IS NULL OR h.f_ini <= @f_fin)
 	                            )
                                 GROUP BY h.id_hora_conv"
             Dim conexion As BBDD = New BBDD
@@ -747,6 +747,7 @@ Public Class ReformaCalendarioDetalles
             cmd.Parameters.AddWithValue("@id_tipo_dia", combo_tipos_dias.SelectedValue)
             cmd.Parameters.AddWithValue("@tipo_agrupacion", combo_tipos_horas.SelectedValue)
             cmd.Parameters.AddWithValue("@f_ini", f_ini_periodo.Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture))
+            cmd.Parameters.AddWithValue("@f_fin", IIf(periodo_abierto.Checked, DBNull.Value, f_fin_periodo.Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)))
             Dim dataReader As MySqlDataReader = cmd.ExecuteReader()
             While dataReader.Read()
                 If Integer.Parse(dataReader("solapados")) = "1" Then
@@ -922,8 +923,11 @@ Public Class ReformaCalendarioDetalles
         Dim myEnumerator As IDictionaryEnumerator = cambiosFechas.GetEnumerator()
         While myEnumerator.MoveNext()
             Dim ent As DictionaryEntry = CType(myEnumerator.Current, DictionaryEntry)
-            cambiosFechas(ent.Key)("estado") = 3
+            ' Only stored days move to the new base; days marked or unmarked keep their insert or delete.
+            If cambiosFechas(ent.Key)("estado") = 0 Then cambiosFechas(ent.Key)("estado") = 3
         End While
+        ' The national holidays shown are the new base's alone.
+        festivosNac.Clear()
         Call getFesNacionales()
         For Each mc As Object In Panel1.Controls
             mc.ResetDateInfo()

@@ -253,7 +253,7 @@ Public Class ReformaCalendario_form
 		                                            WHERE hc.id_tipo_dia = 1 AND hc.tipo_agrupacion = 'Convencionales'
 		                                            ) AS s ON s.id_dia_semana = d.id_dia_semana AND s.f_ini <= f.fecha AND (s.f_fin >= f.fecha Or s.f_fin IS NULL) AND s.id_centro_trabajo = ct.id_centro_trabajo
 		                                            LEFT JOIN horas_convenio AS hc ON hc.id_hora_conv = s.id_hora_conv 
-		                                            LEFT JOIN horas_convenio AS he ON he.f_ini <= f.fecha AND (he.f_fin >= f.fecha Or he.f_fin IS NULL) AND he.id_centro_trabajo = fc.id_centro_trabajo AND he.id_tipo_dia = IF(fc.id_festivo IS NOT NULL, 3, t.id_tipo_dia) AND he.tipo_agrupacion = 'Extras'                        
+		                                            LEFT JOIN horas_convenio AS he ON he.f_ini <= f.fecha AND (he.f_fin >= f.fecha Or he.f_fin IS NULL) AND he.id_centro_trabajo = ct.id_centro_trabajo AND he.id_tipo_dia = IF(fc.id_festivo IS NOT NULL, 3, t.id_tipo_dia) AND he.tipo_agrupacion = 'Extras'                        
 		                                            WHERE YEAR(f.fecha) = @anyo 
 		                                            GROUP BY ct.id_centro_trabajo
                                         ) AS h ON h.id_centro_trabajo = ct.id_centro_trabajo
@@ -482,7 +482,8 @@ Public Class ReformaCalendario_form
                 Dim myLector As MySqlConnector.MySqlDataReader
                 ' This lists the year's dates whose effective hora_min is null. That is a type 1
                 ' working day that is not a holiday and has no conventional hours, or any other
-                ' day with no extras rule for its day type, where a holiday counts as type 3.
+                ' day with no extras rule for its day type, where a holiday of the centre's base
+                ' calendar counts as type 3.
                 ' However many dates come back, they add a single alert, so twelve uncovered dates
                 ' still add one.
                 myLector = basedatosE.consulta("SELECT
@@ -491,7 +492,7 @@ Public Class ReformaCalendario_form
                                                         FROM fechas AS f 
                                                         LEFT JOIN dias_semana AS d ON d.id_dia_semana = f.id_dia_semana
                                                         LEFT JOIN tipos_dia AS t ON t.id_tipo_dia = d.id_tipo_dia
-                                                        LEFT JOIN festivos_convenio As fc ON fc.fecha = f.fecha AND (fc.id_centro_trabajo = " & id_centro & " OR fc.id_centro_trabajo IS NULL)
+                                                        LEFT JOIN festivos_convenio As fc ON fc.fecha = f.fecha AND (fc.id_centro_trabajo = " & id_centro & " OR fc.id_centro_trabajo IS NULL) AND fc.id_calendario_base = " & id_calendario & "
                                                         LEFT JOIN (
 	                                                        SELECT 
 	                                                        hc.id_hora_conv,
