@@ -372,7 +372,8 @@ Public Class NuevoAsunto_form
 
             Dim sql As String
 
-            sql = "UPDATE asuntos SET estado_asunto_libro = '" & escaparSql(estado.SelectedValue) & "' WHERE asunto = '" & escaparSql(asunto.Text) & "';"
+            ' Only this company's asunto with the code changes, the one that the window loaded.
+            sql = "UPDATE asuntos a JOIN delegaciones d ON a.id_delegacion_libro_asuntos = d.id_delegacion SET a.estado_asunto_libro = '" & escaparSql(estado.SelectedValue) & "' WHERE a.asunto = '" & escaparSql(asunto.Text) & "' AND d.id_empresa = '" & escaparSql(Me._id_empresa) & "';"
 
             objAsunto.manipuladorDatos(sql)
 
