@@ -20,8 +20,8 @@ Public Class BBDD
 
     Sub New()
         conexion = New MySqlConnection
-        ' Entorno_form.entorno picks the database, and ultimo_id looks up the schema it names;
-        ' 0 gives db_prod ("intranet"), any other value gives db_dev ("Preproduccion").
+        ' Entorno_form.entorno picks the database; 0 gives db_prod ("intranet"), any other value
+        ' gives db_dev ("Preproduccion").
         If Entorno_form.entorno = Entorno_form.E_Entorno.Produccion Then
             conexion.ConnectionString = db_prod
         Else
@@ -71,15 +71,12 @@ Public Class BBDD
     Public Function ultimo_id(tabla As String) As Long
         Dim rs As MySqlDataReader
         Dim val As Long
-        Dim parametros As New Dictionary(Of String, Object)
-        parametros.Add("@db", db)
-        parametros.Add("@tabla", tabla)
-        rs = Me.consulta("select auto_increment from information_schema.tables where TABLE_SCHEMA=@db and TABLE_NAME=@tabla", parametros)
+        ' LAST_INSERT_ID() is the id that this connection's last insert issued, so it must run on
+        ' the connection that made the insert into tabla, right after it. Inserts by other clients
+        ' don't change it.
+        rs = Me.consulta("select last_insert_id() as auto_increment")
         Do While rs.Read()
-            ' auto_increment is the next id the table will issue, so subtracting 1 gives the last
-            ' id issued, e.g. 101 gives 100. Only the first row is read, and with no row the
-            ' result stays 0.
-            val = (Long.Parse(CType(rs("auto_increment"), String)) - 1)
+            val = Long.Parse(CType(rs("auto_increment"), String))
             Exit Do
         Loop
         rs.Close()
