@@ -48,6 +48,7 @@ WHERE hc.id_centro_cotizacion = '" & ett & "' AND hc.F_inicio < '" & fecha_pedid
             End While
             reader.Close()
         End If
+        sqlConector.cerrarConexion()
 
         Return hashtable_datos_comision
     End Function
@@ -91,6 +92,7 @@ WHERE hc.id_centro_cotizacion = '" & ett & "' AND id_puesto = '" & MySqlHelper.E
             End While
             reader.Close()
         End If
+        sqlConector.cerrarConexion()
 
         Return hashtable_datos_ett_por_categoria
     End Function
