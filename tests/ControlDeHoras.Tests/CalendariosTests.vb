@@ -15,13 +15,14 @@ Public Class CalendariosTests
             DELETE FROM horas_convenio_dias WHERE id_hora_conv IN (SELECT id_hora_conv FROM horas_convenio WHERE id_centro_trabajo BETWEEN 800 AND 899);
             DELETE FROM horas_convenio WHERE id_centro_trabajo BETWEEN 800 AND 899;
             DELETE FROM calendarios_validaciones WHERE id_centro_trabajo BETWEEN 800 AND 899;
-            INSERT IGNORE INTO calendarios_base (id_calendario_base, id_empresa, anyo) VALUES (800, 1, 2012), (801, 1, 2014), (802, 1, 2015);
+            INSERT IGNORE INTO empresas (id_empresa, empresa, cod_empresa) VALUES (808, 'Cal Empresa 808', '808');
+            INSERT IGNORE INTO calendarios_base (id_calendario_base, id_empresa, anyo) VALUES (800, 1, 2012), (801, 1, 2014), (802, 1, 2015), (808, 808, 2012);
             INSERT INTO festivos_convenio (id_festivo, fecha, id_centro_trabajo, id_calendario_base, id_tipo_festivo) VALUES
                 (8000, '2012-01-06', NULL, 800, 1), (8001, '2012-12-25', NULL, 800, 1), (8002, '2012-03-19', 800, 800, 2), (8003, '2012-12-24', 800, 800, 3),
-                (8004, '2014-01-06', NULL, 801, 1), (8005, '2015-05-15', 804, 802, 2), (8006, '2015-12-24', 804, 802, 3);
+                (8004, '2014-01-06', NULL, 801, 1), (8005, '2015-05-15', 804, 802, 2), (8006, '2015-12-24', 804, 802, 3), (8008, '2012-08-15', NULL, 808, 1);
             INSERT INTO horas_convenio (id_hora_conv, id_centro_trabajo, id_tipo_dia, tipo_agrupacion, hora_min, hora_max, f_ini, f_fin) VALUES
                 (8000, 800, 1, 'Convencionales', 8, 8, '2012-01-01', NULL), (8001, 800, 1, 'Extras', 0, 4, '2012-01-01', NULL),
-                (8002, 800, 2, 'Extras', 0, 8, '2012-01-01', NULL), (8003, 800, 3, 'Extras', 0, 8, '2012-01-01', NULL),
+                (8002, 800, 2, 'Extras', 1, 8, '2012-01-01', NULL), (8003, 800, 3, 'Extras', 0, 8, '2012-01-01', '2012-07-31'), (8004, 800, 3, 'Extras', 0, 8, '2012-09-01', NULL),
                 (8010, 807, 1, 'Convencionales', 8, 8, '2014-01-01', NULL),
                 (8020, 804, 1, 'Convencionales', 7, 7, '2015-01-01', NULL), (8030, 805, 1, 'Convencionales', 8, 8, '2012-01-01', NULL);
             INSERT INTO horas_convenio_dias (id_hora_conv, id_dia_semana) SELECT h.id_hora_conv, d.id_dia_semana FROM horas_convenio AS h, dias_semana AS d
@@ -71,10 +72,11 @@ Public Class CalendariosTests
         Dim cal As ReformaCalendario_form = Calendarios(2012)
         Assert.Equal({"Solvirel-e", "2"}, {cal.grid_calendario_base(1, 0).Value.ToString(), cal.grid_calendario_base(2, 0).Value.ToString()})
         Dim completo As DataGridViewRow = Fila(cal.grid_calendarios_centros, 800)
-        ' 261 weekdays in 2012 less 4 holidays on weekdays, at 8 hours.
-        Assert.Equal({"Cal Deleg 800", "Cal Completo", "Solvirel-e", "1", "1", "2056,00", "..."}, Enumerable.Range(2, 7).Select(Function(i) completo.Cells(i).Value.ToString()))
+        ' 261 weekdays in 2012 less 4 holidays on weekdays, at 8 hours, and 105 weekend days at the weekend's 1 hour.
+        Assert.Equal({"Cal Deleg 800", "Cal Completo", "Solvirel-e", "1", "1", "2161,00", "..."}, Enumerable.Range(2, 7).Select(Function(i) completo.Cells(i).Value.ToString()))
         Ui.Hacer(Sub() cal.comprobarAlertas.PerformClick())
-        ' 2012 starts on a Sunday, which has no weekday hours: centre 800 still has every rule, so no alert.
+        ' 2012 starts on a Sunday, which has no weekday hours: centre 800 still has every rule, so no alert. Its holidays
+        ' have hours all year but in August, where only another company's base has a holiday.
         Assert.Equal("Sin validar", Fila(cal.grid_calendarios_centros, 800).Cells(8).Value)
         ' No base calendar, no centre or "exceso jornada" holidays, five missing hour rules and uncovered days.
         Assert.Equal("9", Fila(cal.grid_calendarios_centros, 801).Cells(8).Value)
@@ -103,11 +105,13 @@ Public Class CalendariosTests
 
     <Fact>
     Public Sub Calendario_de_centro_guarda_su_calendario_base_y_festivos_y_lo_desvalida()
+        Datos.Ejecutar("DELETE FROM log_picajes WHERE mensaje LIKE '%Cal Festivos'")
         Dim cal As ReformaCalendario_form = Calendarios(2014)
         Dim det As ReformaCalendarioDetalles = Detalles(cal, 802)
+        ' A day marked before the base is chosen is kept.
         Ui.Hacer(Sub()
-                det.combo_bases.SelectedIndex = det.combo_bases.FindStringExact("Solvirel-e")
                 det.MonthCalendar3.ClickDate(#3/19/2014#)
+                det.combo_bases.SelectedIndex = det.combo_bases.FindStringExact("Solvirel-e")
                 det.radio_exceso.Checked = True
                 det.MonthCalendar12.ClickDate(#12/24/2014#)
                 det.guardar_calendario.PerformClick()
@@ -117,6 +121,9 @@ Public Class CalendariosTests
         Assert.Equal({"Solvirel-e", "1", "1"}, {centro.Cells(4).Value.ToString(), centro.Cells(5).Value.ToString(), centro.Cells(6).Value.ToString()})
         Assert.Equal({"2014-03-19 801 2", "2014-12-24 801 3"}, Datos.Tabla("SELECT CONCAT_WS(' ', fecha, id_calendario_base, id_tipo_festivo) FROM festivos_convenio WHERE id_centro_trabajo = 802 ORDER BY fecha").Rows.Cast(Of DataRow)().Select(Function(r) r(0)))
         Assert.Equal(1, Datos.Valor("SELECT cod_empleado_desvalida FROM calendarios_validaciones WHERE id_centro_trabajo = 802"))
+        ' Each change is logged with its own message.
+        Ui.EsperarA(Function() Datos.Valor("SELECT COUNT(DISTINCT mensaje) FROM log_picajes WHERE mensaje IN ('Nuevo tipo festivo Centro (2014-03-19) para Calendario Cal Festivos',
+            'Nuevo tipo festivo Extra Jornada (2014-12-24) para Calendario Cal Festivos', '1 desvalida el calendario del centro Calendario Cal Festivos')") = 3)
         ' A stored holiday unmarked and marked again before saving stays stored.
         det = Detalles(cal, 802)
         Ui.Hacer(Sub()
@@ -129,6 +136,17 @@ Public Class CalendariosTests
         Assert.Empty(Ui.Mensajes)
     End Sub
 
+    ''' <summary>Fills in a closed period of extra hours for the day type and adds it (call it on the UI thread).</summary>
+    Private Sub AnadirExtras(det As ReformaCalendarioDetalles, tipoDia As String, desde As Date, hasta As Date, maximo As Integer)
+        det.combo_tipos_dias.SelectedIndex = det.combo_tipos_dias.FindStringExact(tipoDia)
+        det.combo_tipos_horas.SelectedIndex = det.combo_tipos_horas.FindStringExact("Extras")
+        det.periodo_abierto.Checked = False
+        det.f_ini_periodo.Value = desde
+        det.f_fin_periodo.Value = hasta
+        det.max.Value = maximo
+        det.anadir_periodo.PerformClick()
+    End Sub
+
     <Fact>
     Public Sub Centro_sin_horario_recibe_el_de_por_defecto_y_se_anyaden_y_borran_periodos()
         Dim cal As ReformaCalendario_form = Calendarios(2014)
@@ -136,18 +154,20 @@ Public Class CalendariosTests
         Assert.Equal(Datos.Valor("SELECT COUNT(*) FROM horas_convenio WHERE id_centro_trabajo IS NULL"), Datos.Valor("SELECT COUNT(*) FROM horas_convenio WHERE id_centro_trabajo = 803"))
         Assert.Contains(det.grid_horario.Rows.Cast(Of DataGridViewRow)(), Function(r) r.Cells(4).Value = "Convencionales" AndAlso r.Cells(3).Value = "L,M,X,J,V")
         ' A closed period whose start day of month is later than its end's (5 March - 1 December).
-        Ui.Hacer(Sub()
-                det.combo_tipos_dias.SelectedIndex = det.combo_tipos_dias.FindStringExact("Entre semana")
-                det.combo_tipos_horas.SelectedIndex = det.combo_tipos_horas.FindStringExact("Extras")
-                det.periodo_abierto.Checked = False
-                det.f_ini_periodo.Value = #3/5/2014#
-                det.f_fin_periodo.Value = #12/1/2014#
-                det.max.Value = 2
-                det.anadir_periodo.PerformClick()
-            End Sub)
+        Ui.Hacer(Sub() AnadirExtras(det, "Entre semana", #3/5/2014#, #12/1/2014#, 2))
         Assert.Empty(Ui.Mensajes)
         Dim id As Integer = Datos.Valor("SELECT id_hora_conv FROM horas_convenio WHERE id_centro_trabajo = 803 AND f_ini = '2014-03-05' AND f_fin = '2014-12-01' AND id_tipo_dia = 1 AND tipo_agrupacion = 'Extras' AND hora_max = 2")
         Assert.Equal(5L, Datos.Valor("SELECT COUNT(*) FROM horas_convenio_dias WHERE id_hora_conv = @p0", id))
+        ' A period that starts before that one and ends inside it overlaps it; a weekend one, with no weekday ticked, is added.
+        Ui.Hacer(Sub()
+                AnadirExtras(det, "Entre semana", #1/1/2014#, #6/30/2014#, 3)
+                For Each dia As CheckBox In det.GroupBox_dias.Controls
+                    dia.Checked = False
+                Next
+                AnadirExtras(det, "Fin de semana", #1/1/2014#, #6/30/2014#, 3)
+            End Sub)
+        Assert.Equal({"El intervalo que intentas insertar se solapa con la fila marcada."}, Ui.Mensajes)
+        Assert.Equal({"2"}, Datos.Tabla("SELECT id_tipo_dia FROM horas_convenio WHERE id_centro_trabajo = 803 AND hora_max = 3").Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()))
         Pulsar(det.grid_horario, 8, Fila(det.grid_horario, id, 7).Index, False)
         Assert.Equal(0L, Datos.Valor("SELECT COUNT(*) FROM horas_convenio WHERE id_hora_conv = @p0", id))
         Assert.Equal(0L, Datos.Valor("SELECT COUNT(*) FROM horas_convenio_dias WHERE id_hora_conv = @p0", id))

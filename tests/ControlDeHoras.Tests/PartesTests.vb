@@ -274,6 +274,21 @@ Public Class PartesTests
                   End Sub)
         Assert.Equal({"3|Despues|1:6.00,2:2.00"}, Filas("SELECT h.revision, h.observaciones, " & Desglose & " FROM historico_picajes h WHERE h.id_hist_picaje = 6000"))
         Assert.Equal({"1|Antes|1:8.00", "2|Antes revisado|1:6.00,2:2.00"}, Filas("SELECT v.revision, v.observaciones, (SELECT GROUP_CONCAT(d.id_tipo_hora, ':', d.horas ORDER BY d.id_tipo_hora) FROM desglose_picaje_versiones_old d WHERE d.id_historico_picaje_versiones_old = v.id_hist_picaje_versiones_old) FROM historico_picajes_versiones_old v WHERE v.id_hist_picaje = 6000 ORDER BY 1"))
+        ' No to that question keeps the hours in their box, and nothing more is asked.
+        Datos.Ejecutar("INSERT INTO desglose_picaje (id_historico_picaje, id_tipo_hora, horas) VALUES (6000, 4, 1), (6000, 17, 2)")
+        Dim antes As Integer = Ui.Mensajes.Count
+        Ui.Respuestas.Enqueue("No")
+        Ui.Respuestas.Enqueue("No")
+        ClicCelda(np.grid_ult_picaje, "acciones", 0)
+        ed = Edicion()
+        Assert.Single(Ui.Mensajes.Skip(antes))
+        Assert.Equal({True, True, 1D, 2D}, {ed.h_extras_mantenimiento.Enabled, ed.h_extra_noct_mant.Enabled, CDec(ed.h_extras_mantenimiento.Text), CDec(ed.h_extra_noct_mant.Text)})
+        Hacer(ed, Sub() ed.Close())
+        ' The user's latest entry, without hours, is listed as the last one.
+        Datos.Ejecutar("INSERT INTO historico_picajes (id_hist_picaje, id_historico_contrato, revision, id_subasunto, f_picaje, id_empleado_creacion, fh_creacion_picaje, origen_picaje)
+                VALUES (6009, 601, 1, 600, '2025-05-09', 600, NOW(), 'Nobita')")
+        Hacer(np, Sub() np.ultimo_picaje_worker.RunWorkerAsync())
+        Assert.Equal("6009", np.grid_ult_picaje(0, 0).Value.ToString())
     End Sub
     ''' <summary>Starts an action that opens a dialog (without waiting for it) and returns the dialog once loaded.</summary>
     Private Function Abrir(Of T As Form)(desde As Control, accion As Action, Optional listo As Func(Of T, Boolean) = Nothing) As T
@@ -351,13 +366,17 @@ Public Class PartesTests
                       na.crearAsunto.PerformClick()
                   End Sub)
         Assert.Equal({"Cerrado|Cliente Pt 2"}, Filas("SELECT estado_asunto_libro, cliente FROM asuntos WHERE asunto = 'PTE61/601'"))
+        ' Another company's asunto with the same code keeps its state.
+        Datos.Ejecutar("INSERT IGNORE INTO empresas (id_empresa, empresa, cod_empresa) VALUES (604, 'Pt Otra', '604');
+            INSERT IGNORE INTO delegaciones (id_delegacion, delegacion, id_empresa) VALUES (604, 'Pt Deleg Otra', 604);
+            INSERT INTO asuntos (asunto, estado_asunto_libro, id_delegacion_libro_asuntos) VALUES ('PTE61/601', 'Cerrado', 604);")
         Hacer(na, Sub()
                       na.asunto.Text = "PTE61/601"
                       Ui.Llamar(na.asunto, "OnLeave", EventArgs.Empty)
                       na.estado.Text = "Abierto"
                       na.Bt_CambiarEstadoAsunto.PerformClick()
                   End Sub)
-        Assert.Equal({"Abierto|Cliente Pt 2"}, Filas("SELECT estado_asunto_libro, cliente FROM asuntos WHERE asunto = 'PTE61/601'"))
+        Assert.Equal({"Abierto|Cliente Pt 2", "Cerrado|"}, Filas("SELECT estado_asunto_libro, cliente FROM asuntos WHERE asunto = 'PTE61/601' ORDER BY id_asunto"))
         ' Closing the window hands the new asunto to the main window, which finds it.
         Hacer(na, Sub() na.Close())
         Volver(np)
@@ -584,5 +603,9 @@ Public Class PartesTests
         Threading.Thread.Sleep(3000)
         encolar("Pt cola 2")
         Sin(Function() ocupado.IsCompleted AndAlso cola.getElementosArrayErrores() = 0 AndAlso Datos.Valor("SELECT COUNT(*) FROM log_picajes WHERE mensaje LIKE 'Pt cola _'") = 2)
+        ' A queued line that the database refuses (a type longer than its column) does not keep the next one from being written.
+        Tools.encolar("logs", "INSERT INTO log_picajes (id_empleado, fh_log, tipo_mensaje, mensaje) VALUES (600, NOW(), 'Informacion del sistema', 'Pt cola 3')")
+        encolar("Pt cola 4")
+        Sin(Function() cola.getElementosArrayErrores() = 0 AndAlso Datos.Valor("SELECT COUNT(*) FROM log_picajes WHERE mensaje LIKE 'Pt cola _'") = 3)
     End Sub
 End Class
