@@ -559,7 +559,7 @@ Public Class ReformaCalendario_form
             FormularioDetalles._centro_sel_title = "Calendario Base " & empresa_text
             'Enviamos como id -1 para que sistema entienda que es el calendario base
             FormularioDetalles._centro_sel_id = "-1"
-            FormularioDetalles._anyo_sel = ano_sel.SelectedValue
+            FormularioDetalles._anyo_sel = anyo_sel
 
             ' A company without a base calendar for the year passes -1 as the base id.
             FormularioDetalles._id_base = IIf(IsDBNull(grid_calendario_base.Rows(e.RowIndex).Cells(0).Value), -1, grid_calendario_base.Rows(e.RowIndex).Cells(0).Value)
@@ -583,7 +583,7 @@ Public Class ReformaCalendario_form
                 FormularioDetallesCalendario._id_empresa = _id_empresa
                 FormularioDetallesCalendario._centro_sel_title = "Calendario " & grid_calendarios_centros.Rows(e.RowIndex).Cells(3).Value
                 FormularioDetallesCalendario._centro_sel_id = grid_calendarios_centros.Rows(e.RowIndex).Cells(0).Value
-                FormularioDetallesCalendario._anyo_sel = ano_sel.SelectedValue
+                FormularioDetallesCalendario._anyo_sel = anyo_sel
                 ' A centre with no base calendar id passes 0.
                 FormularioDetallesCalendario._id_base = IIf(IsDBNull(grid_calendarios_centros.Rows(e.RowIndex).Cells(1).Value), 0, grid_calendarios_centros.Rows(e.RowIndex).Cells(1).Value)
                 FormularioDetallesCalendario._is_base = 0
@@ -602,7 +602,7 @@ Public Class ReformaCalendario_form
                 FormularioDetallesCalendariocopiar._id_empresa = _id_empresa
                 FormularioDetallesCalendariocopiar._centro_sel_title = "Calendario " & grid_calendarios_centros.Rows(e.RowIndex).Cells(3).Value
                 FormularioDetallesCalendariocopiar._id_centro_trabajo = grid_calendarios_centros.Rows(e.RowIndex).Cells(0).Value
-                FormularioDetallesCalendariocopiar._anyo_sel = ano_sel.SelectedValue
+                FormularioDetallesCalendariocopiar._anyo_sel = anyo_sel
                 ' Only the centre grid is reloaded after copying, since the copy targets a centre
                 ' calendar.
                 AddHandler FormularioDetallesCalendariocopiar.FormClosed, AddressOf ChildFormClosedCopiaCal
@@ -622,7 +622,7 @@ Public Class ReformaCalendario_form
                         End If
 
                         sql = "INSERT INTO calendarios_validaciones (id_centro_trabajo, anyo, cod_empleado_valida, fh_validacion) VALUES(" &
-                             grid_calendarios_centros.Rows(e.RowIndex).Cells(0).Value & ", " & ano_sel.SelectedValue & ", " & _auth_id & ", NOW())"
+                             grid_calendarios_centros.Rows(e.RowIndex).Cells(0).Value & ", " & anyo_sel & ", " & _auth_id & ", NOW())"
 
                         'Hacemos la consulta
                         basedatosE.manipuladorDatos(sql)
@@ -658,7 +658,7 @@ Public Class ReformaCalendario_form
             FormularioAlertas._id_empresa = _id_empresa
             FormularioAlertas._centro_sel_title = "Calendario " & grid_calendarios_centros.Rows(e.RowIndex).Cells(3).Value
             FormularioAlertas._id_centro_trabajo = grid_calendarios_centros.Rows(e.RowIndex).Cells(0).Value
-            FormularioAlertas._anyo_sel = ano_sel.SelectedValue
+            FormularioAlertas._anyo_sel = anyo_sel
             FormularioAlertas._id_base = IIf(IsDBNull(grid_calendarios_centros.Rows(e.RowIndex).Cells(1).Value), 0, grid_calendarios_centros.Rows(e.RowIndex).Cells(1).Value)
             FormularioAlertas.ShowDialog()
             FormularioAlertas.Dispose()
