@@ -208,10 +208,17 @@ Public Class CalendariosTests
 
     <Fact>
     Public Sub Validar_valida_el_anyo_aunque_el_centro_este_validado_en_otro()
-        ' Centre 806 is validated for 2015 only.
-        Dim cal As ReformaCalendario_form = Calendarios(2016)
+        ' Centre 806 is validated for 2015 only. The user picks 2016 from the open year list with the keyboard.
+        Dim cal As ReformaCalendario_form = Calendarios(2017)
+        Dim flecha As Point = Ui.En(Function() cal.ano_sel.PointToScreen(New Point(cal.ano_sel.Width - 5, cal.ano_sel.Height \ 2)))
+        Ui.Xdotool($"mousemove {flecha.X} {flecha.Y}", "click 1")
+        Ui.Xdotool("key Down", "key Return")
         Assert.Equal("", Fila(cal.grid_calendarios_centros, 806).Cells(9).Value)
-        Pulsar(cal.grid_calendarios_centros, 12, Fila(cal.grid_calendarios_centros, 806).Index, False)
+        Dim validar As Point = Ui.En(Function()
+                                         Dim r As Rectangle = cal.grid_calendarios_centros.GetCellDisplayRectangle(12, Fila(cal.grid_calendarios_centros, 806).Index, False)
+                                         Return cal.grid_calendarios_centros.PointToScreen(New Point(r.X + r.Width \ 2, r.Y + r.Height \ 2))
+                                     End Function)
+        Ui.Xdotool($"mousemove {validar.X} {validar.Y}", "click 1")
         Assert.Equal("DEMO, USUARIO", Fila(cal.grid_calendarios_centros, 806).Cells(9).Value)
         Assert.Equal(1, Datos.Valor("SELECT cod_empleado_valida FROM calendarios_validaciones WHERE id_centro_trabajo = 806 AND anyo = 2016 AND cod_empleado_desvalida IS NULL"))
         Assert.Empty(Ui.Mensajes)
