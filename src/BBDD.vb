@@ -14,7 +14,6 @@ Public Class BBDD
     Public myTrans As MySqlTransaction
     Dim tool As Tools = New Tools()
     Dim err As ControlErrores = New ControlErrores()
-    Dim db As String
     Public db_prod As String = My.Settings.db_prod
     Public db_dev As String = My.Settings.db_dev
 
@@ -27,7 +26,6 @@ Public Class BBDD
         Else
             conexion.ConnectionString = db_dev
         End If
-        db = conexion.Database
         conectionString = conexion.ConnectionString
     End Sub
 

@@ -266,27 +266,6 @@ Public Class Tools
                 command2.Parameters.AddWithValue("@motivo", valorParametro(motivo))
                 command2.ExecuteNonQuery()
                 dbConn.Close()
-            Catch ex As MySqlException
-                If hayInternet() And dbConn.State = ConnectionState.Open Then
-                    Dim command2 As New MySqlCommand With {
-                        .CommandText = "INSERT INTO log_picajes (id_empleado, id_historico_picaje, fh_log, tipo_mensaje, mensaje, motivo) VALUES (@id_empleado, NULL, NOW(), 'Error', 'Insert log', @motivo);",
-                        .CommandType = CommandType.Text,
-                        .Connection = dbConn
-                    }
-                    command2.Parameters.AddWithValue("@id_empleado", valorParametro(auth_id))
-                    command2.Parameters.AddWithValue("@motivo", ex.Message.Replace("'", ""))
-                    ' If this insert fails too, the message is queued, as without a connection.
-                    Try
-                        command2.ExecuteNonQuery()
-                    Catch
-                        encolar("logs", sql_insert)
-                    End Try
-                Else
-                    encolar("logs", sql_insert)
-
-                    MsgBox("No se puede registrar en el log el siguiente mensaje: " & mensaje, vbCritical, Nothing)
-                End If
-                dbConn.Close()
             Catch ex As Exception
                 If hayInternet() And dbConn.State = ConnectionState.Open Then
                     Dim command2 As New MySqlCommand With {
